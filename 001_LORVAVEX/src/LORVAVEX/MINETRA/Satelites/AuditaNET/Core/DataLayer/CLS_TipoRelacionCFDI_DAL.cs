@@ -1,0 +1,39 @@
+using System.Data.SqlClient;
+using LORVAVEX.PROCNASA.DataAccess;
+using LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
+using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
+using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
+using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
+using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
+{
+    internal class CLS_TipoRelacionCFDI_DAL : Zalrevik.Core.DataLayer.CLS_TipoRelacionCFDI_DAL
+    {
+
+        public override string BookName
+        {
+            get
+            {
+                return "TipoRelacionCFDISAT";
+            }
+            
+        }
+
+        private EntityObjects.CLS_TipoRelacionCFDI_Info _FieldNames = new EntityObjects.CLS_TipoRelacionCFDI_Info();
+        public override CLS_TipoRelacionCFDI_Info.FieldNames FieldName
+        {
+            get
+            {
+                return _FieldNames;
+            }
+        }
+                
+        public CLS_TipoRelacionCFDI_DAL(string ConnectionString = "")
+            : base(ConnectionString)
+        {
+           
+        }
+    }
+}

@@ -1,0 +1,14 @@
+#pragma warning disable 1591
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.ComercioExterior
+{
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
+	
+	public class CLS_EmisorSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Complementos.CLS_Emisor
+	{
+
+	}
+}
+
+#pragma warning restore 1591

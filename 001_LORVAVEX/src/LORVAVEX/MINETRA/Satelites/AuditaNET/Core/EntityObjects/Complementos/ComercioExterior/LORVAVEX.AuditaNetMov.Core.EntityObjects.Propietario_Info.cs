@@ -1,0 +1,13 @@
+#pragma warning disable 1591
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.ComercioExterior
+{
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
+	
+	public class CLS_PropietarioSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Complementos.CLS_Propietario
+	{
+	}
+}
+
+#pragma warning restore 1591

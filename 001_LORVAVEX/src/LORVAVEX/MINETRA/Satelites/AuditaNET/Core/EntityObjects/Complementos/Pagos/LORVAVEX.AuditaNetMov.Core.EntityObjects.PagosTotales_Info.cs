@@ -1,0 +1,13 @@
+#pragma warning disable 1591
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.Pagos
+{
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
+	
+	public class CLS_PagosTotalesSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_PagosTotales
+	{
+		
+	}
+}
+
+#pragma warning restore 1591

@@ -1,0 +1,12 @@
+#pragma warning disable 1591
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.Pagos
+{
+	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
+	
+	public class CLS_RetencionSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_Retencion
+	{
+	}
+}
+
+#pragma warning restore 1591

@@ -1,0 +1,104 @@
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Resources
+{
+    using System.ComponentModel;
+    using System.Windows.Forms;
+    using CrystalDecisions.CrystalReports.Engine;
+    using CrystalDecisions.Shared;
+
+    /// <summary>
+    /// Summary description for Compras_Proveedores_80_20_02.
+    /// </summary>
+    public class Compras_Proveedores_80_20_02 : ReportClass
+    {
+        public Compras_Proveedores_80_20_02()
+        {
+        }
+        public override string ResourceName
+        {
+            get { return "Compras_Proveedores_80_20_02.rpt"; }
+            set { }
+        }
+
+        public override bool NewGenerator
+        {
+            get { return true; }
+            set { }
+        }
+        
+        public override string FullResourceName
+        {
+            get { return "LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Resources.Compras_Proveedores_80_20_02.rpt"; }
+            set { }
+        }
+
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        [Browsable(false)]
+        public Section ReportHeaderSection1
+        {
+            get { return ReportDefinition.Sections[0]; }
+        }
+
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section PageHeaderSection1
+        {
+            get { return ReportDefinition.Sections[1]; }
+        }
+
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        [Browsable(false)]
+        public Section GroupHeaderSection2
+        {
+            get { return ReportDefinition.Sections[2]; }
+        }
+        
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section GroupHeaderSection1
+        {
+            get { return ReportDefinition.Sections[3]; }
+        }
+
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section DetailSection1
+        {
+            get { return ReportDefinition.Sections[4]; }
+        }
+
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section GroupFooterSection1
+        {
+            get { return ReportDefinition.Sections[5]; }
+        }
+
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section ReportFooterSection1
+        {
+            get { return ReportDefinition.Sections[6]; }
+        }
+
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public Section PageFooterSection1
+        {
+            get { return ReportDefinition.Sections[7]; }
+        }
+        
+        [Browsable(false)]
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public IParameterField Parameter_FechaInicial
+        {
+            get { return DataDefinition.ParameterFields[0]; }
+        }
+
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        [Browsable(false)]
+        public IParameterField Parameter_FechaFinal
+        {
+            get { return DataDefinition.ParameterFields[1]; }
+        }
+    }
+}

@@ -1,0 +1,59 @@
+Option Strict On
+Option Explicit On
+
+Imports System
+
+'''<summary>
+'''  A strongly-typed resource class, for looking up localized strings, etc.
+'''</summary>
+<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "15.0.0.0"),  _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+ Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+Friend Module ResourceLoader
+
+    Private resourceMan As Global.System.Resources.ResourceManager
+
+    Private resourceCulture As Global.System.Globalization.CultureInfo
+
+    '''<summary>
+    '''  Returns the cached ResourceManager instance used by this class.
+    '''</summary>
+    Friend Function GetResourceManager() As Global.System.Resources.ResourceManager
+        If Object.ReferenceEquals(resourceMan, Nothing) Then
+            Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LORVAVEX.MINETRA.Chk_Net.Resources", GetType(ResourceLoader).Assembly)
+            resourceMan = temp
+        End If
+        Return resourceMan
+    End Function
+
+    '''<summary>
+    '''  Returns the culture used for all resource lookups using this strongly typed resource class.
+    '''</summary>
+    Friend Function GetResourceCulture() As Global.System.Globalization.CultureInfo
+        Return resourceCulture
+    End Function
+
+    '''<summary>
+    '''  Overrides the current thread's CurrentUICulture property for all
+    '''  resource lookups using this strongly typed resource class.
+    '''</summary>
+    Friend Sub SetResourceCulture(ByVal value As Global.System.Globalization.CultureInfo)
+        resourceCulture = value
+    End Sub
+
+    '''<summary>
+    '''  Looks up a localized resource of type System.Drawing.Bitmap.
+    '''</summary>
+    Friend Function GetPlaceholderImage() As System.Drawing.Bitmap
+        Dim obj As Object = GetResourceManager().GetObject("ChkNet", resourceCulture)
+        Return CType(obj, System.Drawing.Bitmap)
+    End Function
+
+    '''<summary>
+    '''  Looks up a localized resource of type System.Drawing.Bitmap.
+    '''</summary>
+    Friend Function GetLogoImage() As System.Drawing.Bitmap
+        Dim obj As Object = GetResourceManager().GetObject("Splash", resourceCulture)
+        Return CType(obj, System.Drawing.Bitmap)
+    End Function
+End Module
