@@ -1,0 +1,55 @@
+// Host of the stand-in servers in stubs/Servers. It is no part of the product: each class here that
+// implements IStandInService replaces one outside server on this machine, bound to 127.0.0.1 only.
+// Usage: StandInServers.exe [ServiceClassName ...]   (no names: every service)
+using System;
+using System.Linq;
+using System.Net;
+using System.Threading;
+
+namespace StandInServers
+{
+    public interface IStandInService
+    {
+        /// <summary>The HttpListener prefix, always on http://127.0.0.1:PORT/...</summary>
+        string Prefix { get; }
+        void Handle(HttpListenerContext context);
+    }
+
+    public static class Program
+    {
+        public static int Main(string[] args)
+        {
+            var services = typeof(Program).Assembly.GetTypes()
+                .Where(t => typeof(IStandInService).IsAssignableFrom(t) && !t.IsInterface && !t.IsAbstract)
+                .Where(t => args.Length == 0 || args.Contains(t.Name))
+                .Select(t => (IStandInService)Activator.CreateInstance(t))
+                .ToList();
+            foreach (var service in services)
+            {
+                var listener = new HttpListener();
+                listener.Prefixes.Add(service.Prefix);
+                listener.Start();
+                Console.WriteLine("{0} listening on {1}", service.GetType().Name, service.Prefix);
+                var worker = new Thread(() => Serve(listener, service)) { IsBackground = true };
+                worker.Start();
+            }
+            Thread.Sleep(Timeout.Infinite);
+            return 0;
+        }
+
+        private static void Serve(HttpListener listener, IStandInService service)
+        {
+            while (listener.IsListening)
+            {
+                var context = listener.GetContext();
+                try { service.Handle(context); }
+                catch (Exception ex)
+                {
+                    Console.Error.WriteLine("{0}: {1}", service.GetType().Name, ex.Message);
+                    try { context.Response.StatusCode = 500; } catch { }
+                }
+                finally { try { context.Response.Close(); } catch { } }
+            }
+        }
+    }
+}
