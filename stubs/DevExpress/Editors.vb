@@ -124,7 +124,7 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
-    ''' <summary>A link editor: shows its value as a link and raises Click when it is followed.</summary>
+    ''' <summary>A link editor: shows its value as a link; a click raises Click.</summary>
     Public Class HyperLinkEdit
         Inherits LinkLabel
         Public Property EditValue As Object
@@ -135,10 +135,6 @@ Namespace DevExpress.XtraEditors
                 Text = If(value Is Nothing OrElse TypeOf value Is DBNull, "", value.ToString())
             End Set
         End Property
-        Protected Overrides Sub OnLinkClicked(e As LinkLabelLinkClickedEventArgs)
-            MyBase.OnLinkClicked(e)
-            OnClick(e)
-        End Sub
     End Class
 
     Public Class CheckEdit
