@@ -336,6 +336,8 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
     Public Class DXErrorProvider
         Inherits ErrorProvider
         Implements ISupportInitialize
+        Public Sub New()
+        End Sub
         Public Sub New(container As IContainer)
             MyBase.New(container)
         End Sub
@@ -382,10 +384,9 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Enum CheckStyles
         Standard
-        Radio
         UserDefined
-        Style1
-        Style
+        Style14
+        Style16
     End Enum
 
     Public Enum ProgressViewStyle

@@ -75,12 +75,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Property ActiveEditor As GridCellEditor
         Public Event ShownEditor As EventHandler
 
-        ''' <summary>No grouping: always 0.</summary>
-        Public ReadOnly Property GroupCount As Integer
-            Get
-                Return 0
-            End Get
-        End Property
+        ''' <summary>Kept; the stand-in shows no group rows.</summary>
+        Public Property GroupCount As Integer
 
         Public Function IsGroupRow(rowHandle As Integer) As Boolean
             Return rowHandle < 0
