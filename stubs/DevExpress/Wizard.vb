@@ -222,6 +222,7 @@ Namespace DevExpress.XtraWizard
             AddHandler _cancelButton.Click, Sub() OnCancel()
             AddHandler Pages.Changed, Sub()
                                           If _selectedPage Is Nothing AndAlso Pages.Count > 0 Then Show(Pages(0))
+                                          UpdateView()
                                       End Sub
             UpdateView()
         End Sub
