@@ -266,6 +266,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Sub New()
             MyBase.New(New ToolStripItem() {})
             GripStyle = ToolStripGripStyle.Hidden
+            LayoutStyle = ToolStripLayoutStyle.Flow
             Dock = DockStyle.Top
             AddHandler Pages.Changed, Sub() Rebuild()
         End Sub

@@ -193,18 +193,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property EditValue As Object
-            Get
-                Return If(_selectedIndex >= 0 AndAlso _selectedIndex < Properties.Items.Count, Properties.Items(_selectedIndex).Value, Nothing)
-            End Get
-            Set(value As Object)
-                Dim found = -1
-                For i = 0 To Properties.Items.Count - 1
-                    If Equals(Properties.Items(i).Value, value) Then found = i
-                Next
-                SelectedIndex = found
-            End Set
-        End Property
 
         ''' <summary>One radio button per item, laid out side by side.</summary>
         Public Sub ApplyProperties() Implements IPropertiesOwner.ApplyProperties

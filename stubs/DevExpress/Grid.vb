@@ -206,7 +206,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Property Name As String = ""
         Public Property GridControl As GridControl
-        Public ReadOnly Property Columns As New GridColumnCollection
+        Public ReadOnly Property Columns As New DXCollection(Of GridColumn)
         Public Event DoubleClick As EventHandler
 
         ''' <summary>The Windows Forms control that shows the view.</summary>
@@ -304,9 +304,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return If(r Is Nothing, Nothing, r.Row)
         End Function
 
-        Public Function GetFocusedDataRow() As DataRow
-            Return GetDataRow(_focused)
-        End Function
 
         Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
             Return If(rowHandle >= 0 AndAlso rowHandle < RowCount, _order(rowHandle), -1)
@@ -328,10 +325,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             FocusedRowHandle = RowCount - 1
         End Sub
 
-        Public Sub RefreshData()
-            Reorder()
-            Rebuild()
-        End Sub
 #End Region
 
 #Region "Cells"
@@ -348,9 +341,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return GetRowCellValue(_focused, column)
         End Function
 
-        Public Function GetFocusedRowCellValue(fieldName As String) As Object
-            Return GetRowCellValue(_focused, fieldName)
-        End Function
 
         Public Sub SetRowCellValue(rowHandle As Integer, column As GridColumn, value As Object)
             Dim row = GetRow(rowHandle)
@@ -374,17 +364,11 @@ Namespace DevExpress.XtraGrid.Views.Base
             ShowValues()
         End Sub
 
-        Public Sub SetRowCellValue(rowHandle As Integer, fieldName As String, value As Object)
-            SetRowCellValue(rowHandle, ColumnFor(fieldName), value)
-        End Sub
 
         Public Sub SetFocusedRowCellValue(column As GridColumn, value As Object)
             SetRowCellValue(_focused, column, value)
         End Sub
 
-        Public Sub SetFocusedRowCellValue(fieldName As String, value As Object)
-            SetRowCellValue(_focused, fieldName, value)
-        End Sub
 
         ''' <summary>The view's column for a field, or a free column for a field the view does not show.</summary>
         Private Function ColumnFor(fieldName As String) As GridColumn
@@ -478,16 +462,4 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
     End Class
 
-End Namespace
-
-Namespace DevExpress.XtraGrid.Columns
-    Public Class GridColumnCollection
-        Inherits DXCollection(Of GridColumn)
-
-        Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
-            Get
-                Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
-            End Get
-        End Property
-    End Class
 End Namespace

@@ -351,7 +351,7 @@ Namespace DevExpress.XtraGrid.Views.Layout
             ElseIf TypeOf item Is RepositoryItemHyperLinkEdit Then
                 editor = New HyperLinkEdit
             ElseIf TypeOf item Is RepositoryItemMemoEdit Then
-                editor = New MemoEdit With {.ReadOnly = True, .BorderStyle = BorderStyle.None, .Cursor = Cursors.Hand}
+                editor = New MemoEdit With {.ReadOnly = True, .BorderStyle = BorderStyle.None, .ScrollBars = ScrollBars.None, .Cursor = Cursors.Hand}
             Else
                 editor = New Label
             End If

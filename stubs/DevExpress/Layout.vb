@@ -152,18 +152,20 @@ Namespace DevExpress.XtraLayout
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 
-        ''' <summary>Adds each shown item's caption beside its control: left of it, or above it when TextLocation is Top.</summary>
+        ''' <summary>Adds each item's caption beside its control: left of it, or above or right of it as TextLocation says.</summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             If Root Is Nothing Then Return
             For Each item In Root.AllControlItems()
                 If item.Caption IsNot Nothing OrElse item.Control Is Nothing OrElse Not item.TextVisible OrElse String.IsNullOrEmpty(item.Text) Then Continue For
                 Dim c = item.Control
                 Dim w = If(item.TextSize.Width > 0, item.TextSize.Width, TextRenderer.MeasureText(item.Text, Font).Width)
-                item.Caption = New Label With {.Text = item.Text, .AutoSize = False, .Size = New Size(w, 16), .Visible = c.Visible}
+                item.Caption = New Label With {.Text = item.Text, .AutoSize = False, .Size = New Size(w, 16), .Visible = item.Visibility <> LayoutVisibility.Never}
                 If item.AppearanceItemCaption.Options.UseFont AndAlso item.AppearanceItemCaption.Font IsNot Nothing Then item.Caption.Font = item.AppearanceItemCaption.Font
                 If item.AppearanceItemCaption.Options.UseForeColor Then item.Caption.ForeColor = item.AppearanceItemCaption.ForeColor
                 If item.TextLocation = Locations.Top Then
                     item.Caption.Location = New Point(c.Left, Math.Max(c.Top - 16, 0))
+                ElseIf item.TextLocation = Locations.Right Then
+                    item.Caption.Location = New Point(c.Right + item.TextToControlDistance, c.Top + 3)
                 Else
                     item.Caption.Location = New Point(Math.Max(c.Left - w - item.TextToControlDistance, 0), c.Top + 3)
                 End If

@@ -50,7 +50,7 @@ Namespace DevExpressStandIn
 
                 view.FocusedRowHandle = 2
                 Assert.Equal("Third", view.GetFocusedRowCellValue(name))
-                Assert.Same(table.Rows(0), view.GetFocusedDataRow())
+                Assert.Same(table.Rows(0), view.GetDataRow(view.FocusedRowHandle))
                 Assert.Equal(0, view.GetFocusedDataSourceRowIndex())
 
                 shown.CurrentCell = shown.Rows(1).Cells(0)
