@@ -12,7 +12,7 @@ Namespace LORVAVEX.PROCNASA.Classes
         Public Shared Sub SaveRelationImport(ByVal Iniciales As String, ByVal IdUsuario As Integer, ByVal IdGroup As Integer,
                                              ByVal IdUsuarioDbMinetra As Integer, ByVal ProjectId As Integer, ByVal LicenseSerial As String)
             SqlHelper.RunNonQuery(
-                "INSERT INTO RELACION_IMPORT (Iniciales, IdUsuario, IdGroup, IdUsuarioDbMinetra, ProjectId, LicenseSerial) " &
+                "INSERT INTO BOTS.RELACION_IMPORT (Iniciales, IdUsuario, IdGroup, IdUsuarioDbMinetra, ProjectId, LicenseSerial) " &
                 "VALUES (@Iniciales, @IdUsuario, @IdGroup, @IdUsuarioDbMinetra, @ProjectId, @LicenseSerial)",
                 [GLOBAL].CONFIG_CORP.DbMinetraConnectionString,
                 New Hashtable From {{"@Iniciales", Iniciales}, {"@IdUsuario", IdUsuario}, {"@IdGroup", IdGroup},

@@ -2,7 +2,7 @@ Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace LORVAVEX.PROCNASA.Classes
 
-    ''' <summary>A group of users, kept in the table GRUPOS (see UsersSchema).</summary>
+    ''' <summary>A group of users, kept in the table BOTS.GRUPOS (see UsersSchema).</summary>
     Public Class CLS_GROUP
 
         Public Property IdGroup As Integer
@@ -11,13 +11,13 @@ Namespace LORVAVEX.PROCNASA.Classes
 
         ''' <summary>All groups of the database, each with the number of its users.</summary>
         Public Shared Function GetAllGroups(ByVal ConnectionString As String) As DataTable
-            Return SqlHelper.RunQuery("SELECT G.IdGroup, G.NombreGrupo, (SELECT COUNT(*) FROM USUARIOS U WHERE U.GroupId = G.IdGroup) AS NumeroUsuarios FROM GRUPOS G",
+            Return SqlHelper.RunQuery("SELECT G.IdGroup, G.NombreGrupo, (SELECT COUNT(*) FROM BOTS.USUARIOS U WHERE U.IDGRUPO = G.IdGroup) AS NumeroUsuarios FROM BOTS.GRUPOS G",
                                       Nothing, ConnectionString)
         End Function
 
         ''' <summary>The additional data of each user (documents, signature, key): CLS_RelationUserAdd rows.</summary>
         Public Shared Function GetAllRelations(ByVal ConnectionString As String) As DataTable
-            Return SqlHelper.RunQuery("SELECT A.IdUsuario, U.Iniciales, A.Documento, A.Firma, A.Clave FROM USUARIOS_ADD A INNER JOIN USUARIOS U ON U.ID = A.IdUsuario",
+            Return SqlHelper.RunQuery("SELECT A.IdUsuario, U.INICIALES AS Iniciales, A.Documento, A.Firma, A.Clave FROM BOTS.USUARIOS_ADD A INNER JOIN BOTS.USUARIOS U ON U.ID = A.IdUsuario",
                                       Nothing, ConnectionString)
         End Function
 
@@ -32,7 +32,7 @@ Namespace LORVAVEX.PROCNASA.Classes
         ''' <summary>Copies this group to the corporate database for the project and licence; returns its id there.</summary>
         Public Function SaveInDbMinetra(ByVal ProjectId As Integer, ByVal LicenseSerial As String) As Integer
             Return CInt(SqlHelper.RunScalar(
-                "INSERT INTO GRUPOS (NombreGrupo, ProjectId, LicenseSerial) VALUES (@NombreGrupo, @ProjectId, @LicenseSerial); SELECT CAST(SCOPE_IDENTITY() AS INT);",
+                "INSERT INTO BOTS.GRUPOS (NombreGrupo, ProjectId, LicenseSerial) VALUES (@NombreGrupo, @ProjectId, @LicenseSerial); SELECT CAST(SCOPE_IDENTITY() AS INT);",
                 [GLOBAL].CONFIG_CORP.DbMinetraConnectionString,
                 New Hashtable From {{"@NombreGrupo", NombreGrupo}, {"@ProjectId", ProjectId}, {"@LicenseSerial", LicenseSerial}}, Nothing))
         End Function

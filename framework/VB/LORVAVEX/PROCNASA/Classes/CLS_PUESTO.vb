@@ -2,7 +2,7 @@ Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace LORVAVEX.PROCNASA.Classes
 
-    ''' <summary>A job title (puesto) users hold, kept in the table PUESTOS (see UsersSchema).</summary>
+    ''' <summary>A job title (puesto) users hold, kept in the table BOTS.PUESTOS (see UsersSchema).</summary>
     Public Class CLS_PUESTO
 
         Public Property IdPuesto As Integer
@@ -11,7 +11,7 @@ Namespace LORVAVEX.PROCNASA.Classes
 
         ''' <summary>All puestos of the database.</summary>
         Public Shared Function GetAllPuestos(ByVal ConnectionString As String) As DataTable
-            Return SqlHelper.RunQuery("SELECT IdPuesto, NombrePuesto, Active FROM PUESTOS", Nothing, ConnectionString)
+            Return SqlHelper.RunQuery("SELECT IdPuesto, NombrePuesto, Active FROM BOTS.PUESTOS", Nothing, ConnectionString)
         End Function
 
         ''' <summary>A puesto from a row of GetAllPuestos.</summary>
@@ -25,7 +25,7 @@ Namespace LORVAVEX.PROCNASA.Classes
         ''' <summary>Copies this puesto to the corporate database for the licence; returns its id there.</summary>
         Public Function SaveInDbMinetra(ByVal LicenseSerial As String) As Integer
             Return CInt(SqlHelper.RunScalar(
-                "INSERT INTO PUESTOS (NombrePuesto, Active, LicenseSerial) VALUES (@NombrePuesto, @Active, @LicenseSerial); SELECT CAST(SCOPE_IDENTITY() AS INT);",
+                "INSERT INTO BOTS.PUESTOS (NombrePuesto, Active, LicenseSerial) VALUES (@NombrePuesto, @Active, @LicenseSerial); SELECT CAST(SCOPE_IDENTITY() AS INT);",
                 [GLOBAL].CONFIG_CORP.DbMinetraConnectionString,
                 New Hashtable From {{"@NombrePuesto", NombrePuesto}, {"@Active", Active}, {"@LicenseSerial", LicenseSerial}}, Nothing))
         End Function

@@ -1,9 +1,10 @@
+Imports LORVAVEX.PROCNASA.BusinessLayer
 Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace LORVAVEX.PROCNASA.Classes
 
     ''' <summary>
-    ''' A user of a project, kept in the table USUARIOS of the project's Pass database (see
+    ''' A user of a project, kept in the table BOTS.USUARIOS of the project's Pass database (see
     ''' UsersSchema); the same table in the corporate database (DbMinetra) carries the licence serial.
     ''' </summary>
     Public Class CLS_USUARIO
@@ -25,19 +26,20 @@ Namespace LORVAVEX.PROCNASA.Classes
 
 #Region "Consultas"
         Private Const SELECT_USUARIOS As String =
-            "SELECT U.ID, U.Login, U.Password, U.Iniciales, U.Nombre, U.Email, U.GroupId, G.NombreGrupo, U.Puesto, P.NombrePuesto, U.Active " &
-            "FROM USUARIOS U LEFT JOIN GRUPOS G ON G.IdGroup = U.GroupId LEFT JOIN PUESTOS P ON P.IdPuesto = U.Puesto"
+            "SELECT U.ID, U.LOGIN AS Login, U.[CONTRASEÑA] AS Password, U.INICIALES AS Iniciales, U.NOMBRE AS Nombre, U.EMAIL AS Email, " &
+            "U.IDGRUPO AS GroupId, G.NombreGrupo, U.IDPUESTO AS Puesto, P.NombrePuesto, U.ACTIVO AS Active " &
+            "FROM BOTS.USUARIOS U LEFT JOIN BOTS.GRUPOS G ON G.IdGroup = U.IDGRUPO LEFT JOIN BOTS.PUESTOS P ON P.IdPuesto = U.IDPUESTO"
 
         ''' <summary>The user with this login in the Pass database of the project in use, or Nothing.</summary>
         Public Shared Function GetUsuaurioByLogin_(ByVal Login As String) As CLS_USUARIO
-            Dim oTable As DataTable = SqlHelper.RunQuery(SELECT_USUARIOS & " WHERE U.Login = @Login",
+            Dim oTable As DataTable = SqlHelper.RunQuery(SELECT_USUARIOS & " WHERE U.LOGIN = @Login",
                                                          New Hashtable From {{"@Login", Login}}, [GLOBAL].CONFIG.PassConnectionString)
             Return If(oTable.Rows.Count > 0, GetEntityObject(oTable.Rows(0)), Nothing)
         End Function
 
         ''' <summary>The first user (lowest ID) of the project in use, or Nothing.</summary>
         Public Shared Function GetFirstUser() As CLS_USUARIO
-            Dim oTable As DataTable = SqlHelper.RunQuery(SELECT_USUARIOS & " WHERE U.ID = (SELECT MIN(ID) FROM USUARIOS)",
+            Dim oTable As DataTable = SqlHelper.RunQuery(SELECT_USUARIOS & " WHERE U.ID = (SELECT MIN(ID) FROM BOTS.USUARIOS)",
                                                          Nothing, [GLOBAL].CONFIG.PassConnectionString)
             Return If(oTable.Rows.Count > 0, GetEntityObject(oTable.Rows(0)), Nothing)
         End Function
@@ -58,7 +60,7 @@ Namespace LORVAVEX.PROCNASA.Classes
             With oUser
                 .ID = CInt(Value(Row, "ID", 0))
                 .Login = CStr(Value(Row, "Login", String.Empty))
-                .Password = CStr(Value(Row, "Password", String.Empty))
+                .Password = CLS_Encryption.Decrypt(CStr(Value(Row, "Password", String.Empty)))
                 .Iniciales = CStr(Value(Row, "Iniciales", String.Empty))
                 .Nombre = CStr(Value(Row, "Nombre", String.Empty))
                 .Email = CStr(Value(Row, "Email", String.Empty))
@@ -82,17 +84,17 @@ Namespace LORVAVEX.PROCNASA.Classes
         ''' </summary>
         Public Function ImportToDbMinetra(ByVal RelationRow As DataRow, ByVal LicenseSerial As String) As Integer
             Dim oParams As New Hashtable From {
-                {"@Login", Login}, {"@Password", Password}, {"@Iniciales", Iniciales}, {"@Nombre", Nombre},
+                {"@Login", Login}, {"@Password", Funciones.Codifica_(Password)}, {"@Iniciales", Iniciales}, {"@Nombre", Nombre},
                 {"@Email", Email}, {"@GroupId", GroupId}, {"@Puesto", Puesto}, {"@Active", Active},
                 {"@LicenseSerial", LicenseSerial},
                 {"@Documento", Value(RelationRow, "Documento", DBNull.Value)},
                 {"@Firma", Value(RelationRow, "Firma", DBNull.Value)},
                 {"@Clave", Value(RelationRow, "Clave", DBNull.Value)}}
             Return CInt(SqlHelper.RunScalar(
-                "INSERT INTO USUARIOS (Login, Password, Iniciales, Nombre, Email, GroupId, Puesto, Active, LicenseSerial) " &
+                "INSERT INTO BOTS.USUARIOS (LOGIN, [CONTRASEÑA], INICIALES, NOMBRE, EMAIL, IDGRUPO, IDPUESTO, ACTIVO, LicenseSerial) " &
                 "VALUES (@Login, @Password, @Iniciales, @Nombre, @Email, @GroupId, @Puesto, @Active, @LicenseSerial); " &
                 "DECLARE @Id INT = SCOPE_IDENTITY(); " &
-                "INSERT INTO USUARIOS_ADD (IdUsuario, Documento, Firma, Clave) VALUES (@Id, @Documento, @Firma, @Clave); " &
+                "INSERT INTO BOTS.USUARIOS_ADD (IdUsuario, Documento, Firma, Clave) VALUES (@Id, @Documento, @Firma, @Clave); " &
                 "SELECT @Id;", [GLOBAL].CONFIG_CORP.DbMinetraConnectionString, oParams, Nothing))
         End Function
 #End Region
