@@ -24,7 +24,7 @@ Namespace LORVAVEX.PROCNASA
 #Region "Constantes"
         Public Const PROJECT_NAME As String = "Chk_Net"
         Public Const cModulo As String = "Chk_Net"
-        Public Const EVENT_SOURCE As String = "Chk_Net"
+        Public Const EVENT_SOURCE As String = "Minetra"
         Public Const EVENT_LOGNAME As String = "Application"
 
         ''' <summary>The encrypted list of projects of this machine, relative to the program's folder.</summary>
