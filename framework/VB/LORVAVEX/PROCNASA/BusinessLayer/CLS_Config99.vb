@@ -11,7 +11,7 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
     Public Class CLS_Config99
 
 #Region "Constantes"
-        Public Const DEFAULT_FILE_NAME As String = "Config99.xml"
+        Public Const DEFAULT_FILE_NAME As String = "config99.ini"
         Private Const DATASET_NAME As String = "CONFIG99"
         Private Const TABLE_NAME As String = "Config"
         Private Shared ReadOnly FIELDS As String() = {
