@@ -1,0 +1,60 @@
+Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+
+    ''' <summary>
+    ''' The tables of a project's three databases that the framework's own classes read and write.
+    ''' Each script only adds what is missing, so it serves both to create a database and to
+    ''' verify an existing one. The books themselves are laid by the eBook book verification.
+    ''' </summary>
+    Friend NotInheritable Class CLS_ProjectSchema
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Pass database: the users and their groups and posts (CLS_USUARIO, CLS_GROUP, CLS_PUESTO).</summary>
+        Friend Const PassSchema As String =
+"IF OBJECT_ID(N'dbo.GRUPO', N'U') IS NULL
+    CREATE TABLE dbo.GRUPO (IdGroup INT IDENTITY(1,1) PRIMARY KEY, NombreGrupo NVARCHAR(100) NOT NULL);
+IF OBJECT_ID(N'dbo.PUESTO', N'U') IS NULL
+    CREATE TABLE dbo.PUESTO (IdPuesto INT IDENTITY(1,1) PRIMARY KEY, NombrePuesto NVARCHAR(100) NOT NULL, Active BIT NOT NULL DEFAULT 1);
+IF OBJECT_ID(N'dbo.USUARIO', N'U') IS NULL
+    CREATE TABLE dbo.USUARIO (ID INT IDENTITY(1,1) PRIMARY KEY, Login NVARCHAR(50) NOT NULL UNIQUE, Password NVARCHAR(256) NOT NULL,
+        Iniciales NVARCHAR(10) NULL, Nombre NVARCHAR(150) NULL, Email NVARCHAR(150) NULL, Telefono NVARCHAR(50) NULL,
+        GroupId INT NULL, Puesto INT NULL);"
+
+        ''' <summary>Estuder database: the client configuration (one row) and the product version.</summary>
+        Friend Const EstuderSchema As String =
+"IF OBJECT_ID(N'dbo.ClientConfiguration', N'U') IS NULL
+    CREATE TABLE dbo.ClientConfiguration (Id INT NOT NULL PRIMARY KEY DEFAULT 1, ClientName NVARCHAR(200) NULL,
+        AdministratorEmail NVARCHAR(500) NULL, SmtpServer NVARCHAR(200) NULL, SmtpPort INT NOT NULL DEFAULT 25,
+        SmtpLogin NVARCHAR(200) NULL, SmtpPass NVARCHAR(200) NULL, SmtpSSL BIT NOT NULL DEFAULT 0,
+        ProxyServer NVARCHAR(200) NULL, ProxyPort INT NOT NULL DEFAULT 0, ProxyLogin NVARCHAR(100) NULL,
+        ProxyPass NVARCHAR(100) NULL, ProxyDomain NVARCHAR(100) NULL, BackupNotification BIT NOT NULL DEFAULT 0,
+        BackupFrecuency INT NOT NULL DEFAULT 0, OptionTypeId INT NOT NULL DEFAULT 0);
+IF NOT EXISTS (SELECT 1 FROM dbo.ClientConfiguration)
+    INSERT INTO dbo.ClientConfiguration (Id) VALUES (1);
+IF OBJECT_ID(N'dbo.ProductInfo', N'U') IS NULL
+    CREATE TABLE dbo.ProductInfo (Id INT NOT NULL PRIMARY KEY DEFAULT 1, EstuderVersion NVARCHAR(50) NULL, UpdateDate DATETIME NOT NULL DEFAULT GETDATE());"
+
+        ''' <summary>eBook (System) database: the satellites installed and the licence of the project.</summary>
+        Friend Const EbookSchema As String =
+"IF OBJECT_ID(N'dbo.Satellite', N'U') IS NULL
+    CREATE TABLE dbo.Satellite (ProgramCode NVARCHAR(100) NOT NULL PRIMARY KEY, Version NVARCHAR(50) NULL,
+        SerialKey NVARCHAR(100) NULL, CreationDate DATETIME NOT NULL DEFAULT GETDATE(), ExpirationDate DATETIME NULL);
+IF OBJECT_ID(N'dbo.ProjectLicense', N'U') IS NULL
+    CREATE TABLE dbo.ProjectLicense (ProjectId INT NOT NULL PRIMARY KEY, ProjectKey NVARCHAR(50) NULL, ConfigurationName NVARCHAR(200) NULL,
+        LicenseId INT NOT NULL, ClientId INT NOT NULL, SerialKey NVARCHAR(50) NULL, LicenseKey NVARCHAR(200) NULL,
+        MaximumProjects INT NOT NULL, MaximumUsers INT NOT NULL, ExpirationDate DATETIME NULL, SavedDate DATETIME NOT NULL DEFAULT GETDATE());"
+
+        ''' <summary>DbMinetra (corporate) database: the projects of every licence of the company.</summary>
+        Friend Const MinetraSchema As String =
+"IF OBJECT_ID(N'dbo.Projects', N'U') IS NULL
+    CREATE TABLE dbo.Projects (Consecutivo INT IDENTITY(1,1) PRIMARY KEY, Id INT NOT NULL, ClientId INT NOT NULL,
+        ConfigurationName NVARCHAR(200) NULL, CreationDate DATETIME NULL, ProjectKey NVARCHAR(50) NULL,
+        EbookServer NVARCHAR(200) NULL, EbookUser NVARCHAR(100) NULL, EbookPassword NVARCHAR(100) NULL, EbookDatabase NVARCHAR(128) NULL,
+        EstuderServer NVARCHAR(200) NULL, EstuderUser NVARCHAR(100) NULL, EstuderPassword NVARCHAR(100) NULL, EstuderDatabase NVARCHAR(128) NULL,
+        PasswordServer NVARCHAR(200) NULL, PasswordUser NVARCHAR(100) NULL, PasswordPassword NVARCHAR(100) NULL, PasswordDatabase NVARCHAR(128) NULL,
+        Exe_Version NVARCHAR(50) NULL, IdSerial INT NOT NULL, LicenseObjectId NVARCHAR(200) NULL, LicenseSerial NVARCHAR(50) NULL);"
+
+    End Class
+
+End Namespace
