@@ -56,7 +56,7 @@ Public Class CLS_AppExtAssemblyInfo
     End Function
 
     Public Shared Function InstallAssembly(ByVal Project As CLS_ProjectInfo, ByVal ClassFullName As String, ByVal Progress As Object) As Boolean
-        Return InstallAssembly(New CLS_Project().GetConnectionStringsObject(Project), ClassFullName, Progress)
+        Return InstallAssembly(New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project().GetConnectionStringsObject(Project), ClassFullName, Progress)
     End Function
 
     Public Shared Function InstallAssembly(ByVal ProjectCfg As CLS_Config99, ByVal ClassFullName As String, ByVal Progress As Object) As Boolean
@@ -92,7 +92,7 @@ Public Class CLS_AppExtAssemblyInfo
         End If
     End Function
     Public Shared Function UninstallAssembly(ByVal Project As CLS_ProjectInfo, ByVal ClassFullName As String) As Boolean
-        Return UninstallAssembly(New CLS_Project().GetConnectionStringsObject(Project), ClassFullName)
+        Return UninstallAssembly(New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project().GetConnectionStringsObject(Project), ClassFullName)
     End Function
 
     Public Shared Function UninstallAssembly(ByVal ProjectCfg As CLS_Config99, ByVal ClassFullName As String) As Boolean

@@ -265,14 +265,14 @@ Public Class CLS_Project
 
             Try
                 n.CreateEstuderDatabase(nProject)
-                UpdtImportLibraryProgressTable(2, "Personas Creado completado", True)
+                UpdtImportLibraryProgressTable(2, "Estuder Creado completado", True)
             Catch ex As Exception
                 UpdtImportLibraryProgressTable(2, ex.Message, False)
             End Try
 
             Try
                 n.CreateEbookDatabase(nProject)
-                UpdtImportLibraryProgressTable(3, "Personas Creado completado", True)
+                UpdtImportLibraryProgressTable(3, "Ebook Creado completado", True)
             Catch ex As Exception
                 UpdtImportLibraryProgressTable(3, ex.Message, False)
             End Try
