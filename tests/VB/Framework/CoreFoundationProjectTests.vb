@@ -1,0 +1,93 @@
+Imports System.IO
+Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
+Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+
+Namespace Framework
+
+    ''' <summary>CoreFoundation's CLS_Project: the projects file of this machine and a project's connection settings.</summary>
+    <Collection("ProjectsFile")>
+    Public Class CoreFoundationProjectTests
+        Implements IDisposable
+
+        Private ReadOnly ProjectsFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, LORVAVEX.PROCNASA.[GLOBAL].PATH_USERS)
+
+        Public Sub New()
+            If File.Exists(ProjectsFile) Then File.Delete(ProjectsFile)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If File.Exists(ProjectsFile) Then File.Delete(ProjectsFile)
+        End Sub
+
+        Private Shared Function SampleProject(ByVal Id As Integer) As CLS_ProjectInfo
+            Return New CLS_ProjectInfo With {.Id = Id, .ProjectKey = "P" & Id, .ConfigurationName = "Proyecto " & Id,
+                .EbookServer = "srv", .EbookUser = "u", .EbookPassword = "p", .EbookDatabase = "Book" & Id,
+                .EstuderServer = "srv", .EstuderUser = "u", .EstuderPassword = "p", .EstuderDatabase = "Estuder" & Id,
+                .PasswordServer = "srv", .PasswordUser = "u", .PasswordPassword = "p", .PasswordDatabase = "Pass" & Id,
+                .LicenseObjectId = "obj", .LicenseSerial = "ABCDEFGHI-ABCDEFGHI"}
+        End Function
+
+        <Fact>
+        Public Sub ProjectsFileRoundTripsEncrypted()
+            Dim Projects As New List(Of CLS_ProjectInfo) From {SampleProject(7), SampleProject(9)}
+            Dim Bal As New CLS_Project()
+
+            Bal.SerializeProjects(Projects)
+
+            Assert.DoesNotContain("Estuder9", File.ReadAllText(ProjectsFile))
+            Dim Read As List(Of CLS_ProjectInfo) = Bal.DeserializeProjects()
+            Assert.Equal(2, Read.Count)
+            Dim Second As CLS_ProjectInfo = Bal.GetProjectFromSys(9)
+            Assert.Equal("Proyecto 9", Second.ConfigurationName)
+            Assert.Equal("Estuder9", Second.EstuderDatabase)
+            Assert.Equal("Pass9", Second.PasswordDatabase)
+            Assert.Equal("ABCDEFGHI-ABCDEFGHI", Second.LicenseSerial)
+            Assert.Null(Bal.GetProjectFromSys(8))
+        End Sub
+
+        <Fact>
+        Public Sub NoProjectsFileGivesNothing()
+            Assert.Null(New CLS_Project().DeserializeProjects())
+        End Sub
+
+        <Fact>
+        Public Sub EmptyUserConnectsWithTheWindowsAccount()
+            Dim Project As CLS_ProjectInfo = SampleProject(3)
+            Project.EbookUser = String.Empty
+
+            Dim Config = New CLS_Project().GetConnectionStringsObject(Project)
+
+            Assert.Contains("Integrated Security=True", Config.SystemConnectionString)
+            Assert.Contains("User ID=u", Config.PassConnectionString)
+            Assert.Equal("Book3", Config.DbSystem)
+            Assert.Equal("3", Config.ProjectCode)
+        End Sub
+
+        <Fact>
+        Public Sub ConfigurationWithoutLoginIsInvalidUnlessWindowsAuthentication()
+            Dim Project As CLS_ProjectInfo = SampleProject(4)
+            Project.EstuderUser = String.Empty
+            Project.EbookDatabase = "Book4"
+
+            Assert.False(New CLS_Project().ConfigurationIsValid(Project, False))
+            Project.EbookDatabase = String.Empty
+            Assert.False(New CLS_Project().ConfigurationIsValid(Project, True))
+        End Sub
+
+        <Fact>
+        Public Sub ProjectRowBecomesProject()
+            Dim Table As New DataTable()
+            Table.Columns.Add("Id", GetType(Integer))
+            Table.Columns.Add("ConfigurationName", GetType(String))
+            Table.Columns.Add("Migrate", GetType(Boolean))
+            Table.Rows.Add(12, "Norte", True)
+
+            Dim Project As CLS_ProjectInfo = New CLS_Project().GetEntityObject(Table.Rows(0))
+
+            Assert.Equal(12, Project.Id)
+            Assert.Equal("Norte", Project.ConfigurationName)
+        End Sub
+
+    End Class
+
+End Namespace
