@@ -100,8 +100,11 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             Return EbookDatabaseVerification(BuildConnectionString(Project.EbookServer, Project.EbookUser, Project.EbookPassword, Project.EbookDatabase))
         End Function
 
+        ''' <summary>Lays the users' tables (PROCNASA's UsersSchema) when the database lacks them.</summary>
         Public Function PassDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.PassSchema)
+            If IsDBNull(ExecuteScalar(ConnectionString, "SELECT OBJECT_ID(N'BOTS.USUARIOS', N'U')")) Then
+                ExecuteNonQuery(ConnectionString, PROCNASA.Classes.UsersSchema.PASS_DATABASE)
+            End If
             Return True
         End Function
 
@@ -282,10 +285,12 @@ VALUES (@ProjectId, @ProjectKey, @ConfigurationName, @LicenseId, @ClientId, @Ser
             "EbookServer", "EbookUser", "EbookPassword", "EbookDatabase", "EstuderServer", "EstuderUser", "EstuderPassword", "EstuderDatabase",
             "PasswordServer", "PasswordUser", "PasswordPassword", "PasswordDatabase", "Exe_Version", "IdSerial", "LicenseObjectId", "LicenseSerial"}
 
-        ''' <summary>Creates the DbMinetra database named by the project's Minetra settings.</summary>
+        ''' <summary>Creates the DbMinetra database named by the project's Minetra settings: users and projects.</summary>
         Public Function CreateDbMinetraDatabase(ByVal Project As CLS_ProjectInfo) As Boolean
             CreateDatabase(Project.MinetraServer, Project.MinetraUser, Project.MinetraPassword, Project.MinetraDatabase)
-            ExecuteNonQuery(BuildConnectionString(Project.MinetraServer, Project.MinetraUser, Project.MinetraPassword, Project.MinetraDatabase), CLS_ProjectSchema.MinetraSchema)
+            Dim ConnectionString As String = BuildConnectionString(Project.MinetraServer, Project.MinetraUser, Project.MinetraPassword, Project.MinetraDatabase)
+            ExecuteNonQuery(ConnectionString, PROCNASA.Classes.UsersSchema.DBMINETRA_DATABASE)
+            ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.MinetraSchema)
             Return True
         End Function
 
@@ -319,7 +324,8 @@ VALUES (@ProjectId, @ProjectKey, @ConfigurationName, @LicenseId, @ClientId, @Ser
             Dim Parameters As New List(Of Object)
             For Each Column As String In MinetraColumns
                 Parameters.Add("@" & Column)
-                Parameters.Add(If(Column = "LicenseSerial", LicenseSerial, GetType(CLS_ProjectInfo).GetProperty(Column).GetValue(Project)))
+                Dim Value As Object = If(Column = "LicenseSerial", LicenseSerial, GetType(CLS_ProjectInfo).GetProperty(Column).GetValue(Project))
+                Parameters.Add(If(TypeOf Value Is Date AndAlso CDate(Value) = Date.MinValue, Nothing, Value))
             Next
             Return CInt(ExecuteScalar(ConnectionString,
                 String.Format("INSERT INTO dbo.Projects ({0}) VALUES ({1}); SELECT CAST(SCOPE_IDENTITY() AS INT);",

@@ -1,25 +1,15 @@
 Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 
     ''' <summary>
-    ''' The tables of a project's three databases that the framework's own classes read and write.
-    ''' Each script only adds what is missing, so it serves both to create a database and to
-    ''' verify an existing one. The books themselves are laid by the eBook book verification.
+    ''' The tables of a project's Estuder and eBook databases and of DbMinetra that the framework's
+    ''' own classes read and write. Each script only adds what is missing, so it serves both to
+    ''' create a database and to verify an existing one. The users' tables are PROCNASA's
+    ''' (UsersSchema); the books are laid by the eBook book verification.
     ''' </summary>
     Friend NotInheritable Class CLS_ProjectSchema
 
         Private Sub New()
         End Sub
-
-        ''' <summary>Pass database: the users and their groups and posts (CLS_USUARIO, CLS_GROUP, CLS_PUESTO).</summary>
-        Friend Const PassSchema As String =
-"IF OBJECT_ID(N'dbo.GRUPO', N'U') IS NULL
-    CREATE TABLE dbo.GRUPO (IdGroup INT IDENTITY(1,1) PRIMARY KEY, NombreGrupo NVARCHAR(100) NOT NULL);
-IF OBJECT_ID(N'dbo.PUESTO', N'U') IS NULL
-    CREATE TABLE dbo.PUESTO (IdPuesto INT IDENTITY(1,1) PRIMARY KEY, NombrePuesto NVARCHAR(100) NOT NULL, Active BIT NOT NULL DEFAULT 1);
-IF OBJECT_ID(N'dbo.USUARIO', N'U') IS NULL
-    CREATE TABLE dbo.USUARIO (ID INT IDENTITY(1,1) PRIMARY KEY, Login NVARCHAR(50) NOT NULL UNIQUE, Password NVARCHAR(256) NOT NULL,
-        Iniciales NVARCHAR(10) NULL, Nombre NVARCHAR(150) NULL, Email NVARCHAR(150) NULL, Telefono NVARCHAR(50) NULL,
-        GroupId INT NULL, Puesto INT NULL);"
 
         ''' <summary>Estuder database: the client configuration (one row) and the product version.</summary>
         Friend Const EstuderSchema As String =
