@@ -3,12 +3,16 @@ Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 
     ''' <summary>
-    ''' Copies a database through a backup: the source is backed up to the source server's default
-    ''' backup folder and restored under the target name, its files beside the source's. Both
-    ''' servers must reach that backup file (the same server, or a shared folder).
+    ''' Copies and restores databases through backup files (T-SQL over System.Data.SqlClient). A
+    ''' backup file name without folder lives in the server's default backup folder; a restored
+    ''' database keeps its files beside those the backup names, under the new database's name.
     ''' </summary>
     Public Class CLS_SMO
 
+        ''' <summary>
+        ''' Backs the source up and restores it under the target name. Both servers must reach the
+        ''' backup file (the same server, or a shared folder).
+        ''' </summary>
         Public Function CopyDatabase(ByVal Source As CLS_SQLConnectionInfo, ByVal Target As CLS_SQLConnectionInfo) As Boolean
             Dim BackupFile As String = String.Format("{0}_{1}.bak", Source.Database, Now.ToString("yyyyMMdd_HHmmss"))
 
@@ -16,6 +20,11 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
                             "BACKUP DATABASE @Database TO DISK = @File WITH INIT, COPY_ONLY;",
                             "@Database", Source.Database, "@File", BackupFile)
 
+            Return RestoreDatabase(Target, BackupFile)
+        End Function
+
+        ''' <summary>Restores the backup file as the target database.</summary>
+        Public Function RestoreDatabase(ByVal Target As CLS_SQLConnectionInfo, ByVal BackupFile As String) As Boolean
             Dim TargetMaster As String = Target.GetConnectionString("master")
             Dim Files As DataTable = ExecuteDataTable(TargetMaster, "RESTORE FILELISTONLY FROM DISK = @File;", "@File", BackupFile)
 
