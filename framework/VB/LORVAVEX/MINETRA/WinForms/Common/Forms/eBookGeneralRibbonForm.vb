@@ -65,8 +65,13 @@ Namespace LORVAVEX.MINETRA.WinForms.Common.Forms
             Me.VersionLabel.Text = Me.VersionBarStaticItem.Caption
         End Sub
 
-        Private Sub eBookGeneralRibbonForm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-            Me.ClientPanel.BringToFront()
+        ''' <summary>Controls a window puts on itself, beside the client panel, stay in front of it.</summary>
+        Private Sub eBookGeneralRibbonForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+            For Each Child As Control In Me.Controls.Cast(Of Control)().ToList()
+                If Child IsNot Me.ClientPanel AndAlso Child IsNot Me.RibbonControl AndAlso Child IsNot Me.StatusLine Then
+                    Child.BringToFront()
+                End If
+            Next
             RefreshStatusLine()
         End Sub
 
