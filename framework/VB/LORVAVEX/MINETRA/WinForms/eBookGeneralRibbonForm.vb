@@ -1,4 +1,4 @@
-Namespace LORVAVEX.MINETRA.WinForms.Common.Forms
+Namespace LORVAVEX.MINETRA.WinForms
 
     ''' <summary>
     ''' The base of the program's ribbon windows: a ribbon at the top, the client panel the window
