@@ -90,7 +90,7 @@ Partial Class xCNC120011
         '
         'ValidateLicenseControl1
         '
-        Me.ValidateLicenseControl1.ErrorMessage = Global.Resources.LabelStrings.MsgValidatingLicense
+        Me.ValidateLicenseControl1.ErrorMessage = Global.LORVAVEX.MINETRA.WinForms.Chk_Net.Resources.LabelStrings.MsgValidatingLicense
         Me.ValidateLicenseControl1.IsValid = False
         Me.ValidateLicenseControl1.LicenseInfo = Nothing
         Dim CLS_LicenseServiceProxy1 As New LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy()

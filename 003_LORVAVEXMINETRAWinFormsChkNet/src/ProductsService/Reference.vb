@@ -316,7 +316,7 @@ Namespace ProductsService
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/")>  _
-    Public Class CLS_ReglaInfo
+    Partial Public Class CLS_ReglaInfo
         
         Private operadorField As String
         

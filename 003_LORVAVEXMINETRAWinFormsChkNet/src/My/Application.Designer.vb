@@ -1,0 +1,23 @@
+' The start of Chk_Net (My.Application, MyType WindowsForms): the licence activation dialog first; when it is accepted,
+' the administrator's security-code dialog if the licence has a security code; then the project manager window.
+Namespace My
+
+    Partial Friend Class MyApplication
+
+        Private Licencia As Forms.xCNC140010
+
+        Protected Overrides Function OnInitialize(ByVal commandLineArgs As System.Collections.ObjectModel.ReadOnlyCollection(Of String)) As Boolean
+            Licencia = New Forms.xCNC140010
+            Return MyBase.OnInitialize(commandLineArgs) AndAlso Licencia.ShowDialog() = DialogResult.OK
+        End Function
+
+        Protected Overrides Sub OnCreateMainForm()
+            Dim Admin As New Forms.xCNC160010 With {.LicenseInfo = Licencia.LicenseInfo, .LicenseServiceProxy = Licencia.LicenseServiceProxy}
+            If Not String.IsNullOrEmpty(Licencia.LicenseInfo.SecurityCode) Then Admin.ShowDialog()
+            Me.MainForm = New Forms.xCNC180010 With {.LicenseInfo = Licencia.LicenseInfo, .UserLogin = Licencia.UserLogin,
+                                                     .LicenseServiceProxy = Licencia.LicenseServiceProxy, .AdminMode = Admin.AdminHasBeenValidated}
+        End Sub
+
+    End Class
+
+End Namespace
