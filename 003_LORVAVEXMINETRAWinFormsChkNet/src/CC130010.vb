@@ -21,7 +21,7 @@ Public Class CC130010
     ''' index.
     ''' </summary>
     Private ProjectInfoList As List(Of LicenseService.CLS_LibraryInfo)
-    Private ProjectBusinessLayer As CLS_Project
+    Private ProjectBusinessLayer As LORVAVEX.MINETRA.Chk_Net.BusinessLayer.CLS_Project
 
     ''' <summary>
     ''' Must be set before the form loads. Load rejects Nothing or an Id of zero or less, and
@@ -212,7 +212,7 @@ Public Class CC130010
             Try
                 ' A new business object is made on each commit of this page. The Import button
                 ' uses it, so this commit must happen before the progress page is shown.
-                ProjectBusinessLayer = New CLS_Project
+                ProjectBusinessLayer = New LORVAVEX.MINETRA.Chk_Net.BusinessLayer.CLS_Project
                 Me.LibraryProgressGridControl.DataSource = ProjectBusinessLayer.ImportLibraryProgressTable
                 Me.LibraryProgressGridView.BestFitColumns()
             Catch ex As Exception

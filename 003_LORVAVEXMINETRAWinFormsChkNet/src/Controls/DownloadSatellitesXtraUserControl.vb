@@ -9,11 +9,11 @@ Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.DataLayer
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Classes
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
-Imports LORVAVEX.EVRERA
-Imports LORVAVEX.EVRERA.BackgroundTask
-Imports LORVAVEX.EVRERA.BusinessLayer
-Imports LORVAVEX.EVRERA.Controls
-Imports LORVAVEX.EVRERA.DataAccess
+Imports LORVAVEX.PROCNASA
+Imports LORVAVEX.PROCNASA.BackgroundTask
+Imports LORVAVEX.PROCNASA.BusinessLayer
+Imports LORVAVEX.PROCNASA.Controls
+Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace Controls
 Public Class DownloadSatellitesXtraUserControl

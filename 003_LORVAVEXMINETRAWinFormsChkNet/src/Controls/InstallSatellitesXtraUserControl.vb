@@ -242,7 +242,7 @@ Public Class InstallSatellitesXtraUserControl
     ''' Obtiene la lista de satélites instalables
     ''' </summary>
     Public Sub GetSearchSatelite()
-        Dim bal As New CLS_Project
+        Dim bal As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
         ' CONFIG is refreshed on every call, but the product list is bound only once. It is bound
         ' only when UpdateTableProducts succeeds.
         If Not Project Is Nothing Then CONFIG = bal.GetConnectionStringsObject(Project)
@@ -257,7 +257,7 @@ Public Class InstallSatellitesXtraUserControl
     ''' </summary>
     Public Sub GetActualAssemblies()
         Try
-            Dim bal As New CLS_Project
+            Dim bal As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
             If Not Project Is Nothing Then CONFIG = bal.GetConnectionStringsObject(Project)
             If CONFIG IsNot Nothing AndAlso Not String.IsNullOrEmpty(CONFIG.SystemConnectionString) AndAlso Not GCContent.DataSource Is Nothing AndAlso Not Project Is Nothing Then
                 Dim content As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites
@@ -289,7 +289,7 @@ Public Class InstallSatellitesXtraUserControl
     ''' obtiene y agrega las claves de los satélites
     ''' </summary>
     Public Sub GetActualSerialKeys()
-        Dim bal As New CLS_Project
+        Dim bal As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
         If Not Project Is Nothing Then CONFIG = bal.GetConnectionStringsObject(Project)
         If CONFIG IsNot Nothing AndAlso Not String.IsNullOrEmpty(CONFIG.SystemConnectionString) Then
             Dim listSatellites As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites

@@ -587,7 +587,7 @@ Public Class MigrateProjectsXtraUserControl
     Private Sub LoadingRelations(ByVal sender As CLS_BackgroundCallBack)
         Try
             Dim i As Integer = 0
-            Dim services As New LORVAVEX.MINETRA.CoreFoundation.DbMinetraWS.Service()
+            Dim services As New DbMinetraWS.Service()
             Dim bal As New CLS_Project
 
             Call sender.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = UpdateProgressStart})

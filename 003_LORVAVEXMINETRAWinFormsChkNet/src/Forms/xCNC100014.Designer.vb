@@ -1,7 +1,7 @@
 Namespace Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class xCNC100014
-    Inherits Common.eBookGeneralRibbonForm
+    Inherits LORVAVEX.MINETRA.WinForms.eBookGeneralRibbonForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -24,7 +24,7 @@ Imports DevExpress.XtraBars
 Namespace Forms
 
     Partial Public Class xCNC180010
-        Inherits LORVAVEX.MINETRA.WinForms.Chk_Net.Forms.eBookGeneralRibbonForm
+        Inherits LORVAVEX.MINETRA.WinForms.eBookGeneralRibbonForm
 
 #Region " Private Members "
 

@@ -232,10 +232,10 @@ Public Class xCNC230010
                 SetProgramMessage("Configure los privilegios del Super-Usuario del Sistema....")
 
                 'Reset EBOOK Config System
-                LORVAVEX.EVRERA.GLOBAL.CONFIG = New LORVAVEX.EVRERA.BusinessLayer.CLS_Config99(My.Resources.Resource.Password)
+                LORVAVEX.PROCNASA.GLOBAL.CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99(My.Resources.Resource.Password)
                 ' The config is rebuilt and read from the stored data each time this page
                 ' validates.
-                LORVAVEX.EVRERA.GLOBAL.CONFIG.Read()
+                LORVAVEX.PROCNASA.GLOBAL.CONFIG.Read()
 
 
                 'first we validate the information in the fields of this control

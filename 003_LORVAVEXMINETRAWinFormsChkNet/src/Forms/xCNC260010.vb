@@ -7,7 +7,7 @@ Namespace Forms
 ''' with the same database names.
 ''' </summary>
 Public Class xCNC260010
-    Inherits Common.Forms.eBookGeneralRibbonForm
+    Inherits LORVAVEX.MINETRA.WinForms.eBookGeneralRibbonForm
 
 
     Public Property LicenseServiceProxy As CLS_LicenseServiceProxy

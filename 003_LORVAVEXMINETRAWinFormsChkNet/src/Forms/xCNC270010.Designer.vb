@@ -1,7 +1,7 @@
 Namespace Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class xCNC270010
-    Inherits LORVAVEX.PROCNASA.Presentation.eBookGeneralRibbonForm
+    Inherits LORVAVEX.MINETRA.WinForms.eBookGeneralRibbonForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -20,7 +20,7 @@ Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace Forms
 Partial Public Class xCNC270010
-    Inherits Presentation.eBookGeneralRibbonForm
+    Inherits LORVAVEX.MINETRA.WinForms.eBookGeneralRibbonForm
 
 #Region "Declarations"
 
