@@ -31,9 +31,9 @@ Public Class CLS_AppExtAssemblyInfo
             dt.Columns.Add(CLS_AssemblyStructure.eFieldNames.AssemblyEngineDir.ToDescription, GetType(String))
 
             Dim myAssemblyStructureObject As CLS_AssemblyStructure
-            For Each _Type As Type In Assembly.GetExecutingAssembly().GetExportedTypes()
+            For Each _Type As Type In Assembly.Load("LORVAVEX.MINETRA.Satelites.AuditaNET.Core").GetExportedTypes()
                 If _Type IsNot Nothing AndAlso _Type.IsClass AndAlso GetType(CLS_AssemblyStructure).Equals(_Type.BaseType) Then
-                    myAssemblyStructureObject = CType(Assembly.GetExecutingAssembly().CreateInstance(_Type.FullName), CLS_AssemblyStructure)
+                    myAssemblyStructureObject = CType(Assembly.Load("LORVAVEX.MINETRA.Satelites.AuditaNET.Core").CreateInstance(_Type.FullName), CLS_AssemblyStructure)
                     If myAssemblyStructureObject IsNot Nothing Then
                         Dim dr As DataRow = dt.NewRow
                         dr(CLS_AssemblyStructure.eFieldNames.AssemblyName.ToDescription) = myAssemblyStructureObject.GetAssemblyName()
@@ -61,7 +61,7 @@ Public Class CLS_AppExtAssemblyInfo
 
     Public Shared Function InstallAssembly(ByVal ProjectCfg As CLS_Config99, ByVal ClassFullName As String, ByVal Progress As Object) As Boolean
         If ProjectCfg IsNot Nothing AndAlso ClassFullName IsNot Nothing Then
-            Dim myClassObject As CLS_AssemblyStructure = CType(Assembly.GetExecutingAssembly().CreateInstance(ClassFullName), CLS_AssemblyStructure)
+            Dim myClassObject As CLS_AssemblyStructure = CType(Assembly.Load("LORVAVEX.MINETRA.Satelites.AuditaNET.Core").CreateInstance(ClassFullName), CLS_AssemblyStructure)
 
             If myClassObject IsNot Nothing Then
                 [GLOBAL].CONFIG = ProjectCfg
@@ -97,7 +97,7 @@ Public Class CLS_AppExtAssemblyInfo
 
     Public Shared Function UninstallAssembly(ByVal ProjectCfg As CLS_Config99, ByVal ClassFullName As String) As Boolean
         If ProjectCfg IsNot Nothing AndAlso ClassFullName IsNot Nothing Then
-            Dim myClassObject As CLS_AssemblyStructure = CType(Assembly.GetExecutingAssembly().CreateInstance(ClassFullName), CLS_AssemblyStructure)
+            Dim myClassObject As CLS_AssemblyStructure = CType(Assembly.Load("LORVAVEX.MINETRA.Satelites.AuditaNET.Core").CreateInstance(ClassFullName), CLS_AssemblyStructure)
             If myClassObject IsNot Nothing Then
                 [GLOBAL].CONFIG = ProjectCfg
                 gUsuario = CLS_USUARIO.GetUsuaurioByLogin_(CLS_USUARIO.ADM_)
