@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Text
+Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 
 Namespace Classes
 Public Class CLS_Process
