@@ -1,0 +1,7 @@
+Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer
+
+    Public Class Variables
+
+    End Class
+
+End Namespace

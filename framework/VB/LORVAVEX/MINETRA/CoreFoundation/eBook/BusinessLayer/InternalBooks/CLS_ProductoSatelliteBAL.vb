@@ -1,0 +1,7 @@
+Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
+
+    Public Class CLS_ProductoSatelliteBAL
+
+    End Class
+
+End Namespace
