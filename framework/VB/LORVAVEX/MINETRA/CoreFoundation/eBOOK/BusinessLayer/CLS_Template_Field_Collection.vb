@@ -12,6 +12,11 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer
                                        Char.ToUpperInvariant(f.SectionType) = Char.ToUpperInvariant(SectionType))
         End Function
 
+        ''' <summary>Si hay un campo de ese nombre en alguna sección.</summary>
+        Public Overloads Function Contains(ByVal FieldName As String) As Boolean
+            Return Me.Exists(Function(f) String.Equals(f.FieldName, FieldName, StringComparison.OrdinalIgnoreCase))
+        End Function
+
     End Class
 
 End Namespace

@@ -3,7 +3,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
     ''' <summary>
     ''' Las tablas propias del motor de libros: el catálogo de libros y plantillas (Book_Template), sus campos
     ''' (Book_Template_Fields) y los libros internos (reportes, botones, subconjuntos, adjuntos, tableros,
-    ''' cubos, ayudas, plantillas de correo, filtros, ensamblados instalados, productos). Cada tabla se crea
+    ''' cubos, tablas de ayuda, plantillas de correo, filtros, ensamblados instalados, productos). Cada tabla se crea
     ''' sólo si no existe.
     ''' </summary>
     Public NotInheritable Class CLS_BookSchema
@@ -84,9 +84,6 @@ IF OBJECT_ID(N'dbo.ebk_TabEst', N'U') IS NULL
 CREATE TABLE dbo.ebk_TabEst (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, Code NVARCHAR(100) NULL, Description NVARCHAR(500) NULL,
     TableName NVARCHAR(128) NULL, Field1 NVARCHAR(128) NULL, Field2 NVARCHAR(128) NULL, Header1 NVARCHAR(255) NULL,
     Header2 NVARCHAR(255) NULL, DTUpdated DATETIME NULL);
-IF OBJECT_ID(N'dbo.ebk_Help', N'U') IS NULL
-CREATE TABLE dbo.ebk_Help (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, Code NVARCHAR(100) NULL, Description NVARCHAR(500) NULL,
-    SQLStatement NVARCHAR(MAX) NULL, DTUpdated DATETIME NULL);
 IF OBJECT_ID(N'dbo.ebk_SubConjuntosIntegrador', N'U') IS NULL
 CREATE TABLE dbo.ebk_SubConjuntosIntegrador (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, IntegradorId INT NULL,
     SubconjuntoId INT NULL, SubconjuntoName NVARCHAR(255) NULL, DTUpdated DATETIME NULL);

@@ -99,6 +99,19 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Return result
         End Function
 
+        ''' <summary>Los registros que coinciden con los textos no vacíos y los números distintos de cero del ejemplo.</summary>
+        Friend Function FindByExample(ByVal Example As T) As List(Of T)
+            Dim filter As New List(Of KeyValuePair(Of String, Object))
+            For Each c As PropertyInfo In Columns()
+                Dim v As Object = c.GetValue(Example)
+                If v Is Nothing OrElse TypeOf v Is Boolean OrElse TypeOf v Is DateTime OrElse TypeOf v Is Byte() OrElse v.GetType().IsEnum Then Continue For
+                If TypeOf v Is String AndAlso CStr(v).Length = 0 Then Continue For
+                If Not TypeOf v Is String AndAlso Not TypeOf v Is Char AndAlso Convert.ToDecimal(v) = 0D Then Continue For
+                filter.Add(New KeyValuePair(Of String, Object)(c.Name, v))
+            Next
+            Return FindBy(filter.ToArray())
+        End Function
+
         ''' <summary>El primer registro que cumple el filtro, o Nothing.</summary>
         Friend Function FindFirst(ByVal Column As String, ByVal Value As Object) As T
             Return FindBy(New KeyValuePair(Of String, Object)(Column, Value)).FirstOrDefault()
