@@ -25,7 +25,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
 
         Private Shared Function Columns() As List(Of PropertyInfo)
             Return GetType(T).GetProperties(BindingFlags.Public Or BindingFlags.Instance).Where(
-                Function(p) p.CanRead AndAlso p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso IsSimple(p.PropertyType)).ToList()
+                Function(p) p.CanRead AndAlso p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso p.Name <> "ConnectionString" AndAlso IsSimple(p.PropertyType)).ToList()
         End Function
 
         Private Shared Function IsSimple(ByVal t As Type) As Boolean

@@ -1,6 +1,18 @@
+Imports System.Data.SqlClient
+Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
+
 Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
 
+    ''' <summary>Los proyectos a los que tiene acceso cada usuario (ebk_ProjectPermit).</summary>
     Public Class CLS_ProjectPermit
+
+        Public Property ConnectionString As String
+
+        Public Function UserHasPermitionToProject(ByVal User As String, ByVal ProjectId As Integer) As Boolean
+            Return Convert.ToInt32(CLS_BookSql.ExecuteScalar("SELECT COUNT(*) FROM [ebk_ProjectPermit] WHERE Usuario = @user AND ProjectId = @id",
+                                                             New CLS_MAESTRA() With {.ConnectionString = ConnectionString}.ConnectionString,
+                                                             New SqlParameter("@user", If(CObj(User), DBNull.Value)), New SqlParameter("@id", ProjectId))) > 0
+        End Function
 
     End Class
 
