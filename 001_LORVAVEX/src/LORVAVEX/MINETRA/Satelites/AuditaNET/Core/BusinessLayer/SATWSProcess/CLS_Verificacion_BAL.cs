@@ -1,0 +1,18 @@
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
+
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess
+{
+    /// <summary>
+    /// Reglas de negocio de las verificaciones de solicitudes al SAT (book SATWSVerificacion).
+    /// </summary>
+    public class CLS_Verificacion_BAL
+    {
+        private CLS_Verificacion_DAL verificacionDAL = new CLS_Verificacion_DAL();
+
+        public CLS_VerificacionInfo GetEntityObjectByFilter(string Filter)
+        {
+            return verificacionDAL.GetEntityObjectByFilter(Filter);
+        }
+    }
+}
