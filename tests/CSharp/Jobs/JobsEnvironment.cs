@@ -1,0 +1,77 @@
+// Test support for the jobs of 001: finds the test data, starts the SAT and Article 69 stand-ins (stubs/Servers)
+// in this process, and runs code in an application domain configured like the host (Data/Jobs.config).
+using System;
+using System.IO;
+using System.Net;
+using System.Reflection;
+using System.Threading;
+
+namespace AuditaNET.Tests.Jobs
+{
+    internal static class JobsEnvironment
+    {
+        private static readonly object Gate = new object();
+        private static bool started;
+
+        public static string DataFolder
+        {
+            get
+            {
+                var dir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+                while (dir != null && !Directory.Exists(Path.Combine(dir.FullName, "Jobs", "Data")))
+                    dir = dir.Parent;
+                if (dir == null) throw new DirectoryNotFoundException("tests/CSharp/Jobs/Data");
+                return Path.Combine(dir.FullName, "Jobs", "Data");
+            }
+        }
+
+        /// <summary>Starts, once, the stand-in services of the SAT (8704-8707) and of the Article 69 list (8708).</summary>
+        public static void StartStandIns()
+        {
+            lock (Gate)
+            {
+                if (started) return;
+                var state = Path.Combine(Path.GetTempPath(), "sat-standin-tests-" + Guid.NewGuid().ToString("N"));
+                Environment.SetEnvironmentVariable("SAT_STANDIN_CFDI", Path.Combine(DataFolder, "Sat"));
+                Environment.SetEnvironmentVariable("SAT_STANDIN_STATE", state);
+                Environment.SetEnvironmentVariable("ARTICULO69_LIST", Path.Combine(DataFolder, "Articulo69.txt"));
+                var exe = Path.GetFullPath(Path.Combine(DataFolder, "..", "..", "..", "..", "stubs", "Servers", "bin", "Debug", "StandInServers.exe"));
+                var assembly = Assembly.LoadFrom(exe);
+                foreach (var name in new[] { "SatAutenticacion", "SatSolicitud", "SatVerificacion", "SatDescarga", "FacturakArticulo69" })
+                {
+                    Type type = null;
+                    foreach (var t in assembly.GetTypes()) if (t.Name == name) type = t;
+                    var service = Activator.CreateInstance(type);
+                    var handle = type.GetMethod("Handle");
+                    var listener = new HttpListener();
+                    listener.Prefixes.Add((string)type.GetProperty("Prefix").GetValue(service, null));
+                    listener.Start();
+                    new Thread(() =>
+                    {
+                        while (listener.IsListening)
+                        {
+                            var context = listener.GetContext();
+                            try { handle.Invoke(service, new object[] { context }); }
+                            catch (Exception) { context.Response.StatusCode = 500; }
+                            finally { context.Response.Close(); }
+                        }
+                    }) { IsBackground = true }.Start();
+                }
+                started = true;
+            }
+        }
+
+        /// <summary>Runs the callback in an application domain whose configuration file is Data/Jobs.config.</summary>
+        public static AppDomain CreateConfiguredDomain()
+        {
+            var setup = new AppDomainSetup
+            {
+                ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
+                ConfigurationFile = Path.Combine(DataFolder, "Jobs.config")
+            };
+            var domain = AppDomain.CreateDomain("AuditaNET.Jobs", null, setup);
+            domain.SetData("DataFolder", DataFolder);
+            return domain;
+        }
+    }
+}
