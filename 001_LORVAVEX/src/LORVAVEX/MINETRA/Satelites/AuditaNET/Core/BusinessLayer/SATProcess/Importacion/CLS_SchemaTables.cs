@@ -33,8 +33,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             public const string ACuentaTerceros = "ACuentaTerceros";
             public const string TipoRelacionCFDI = "TipoRelacionCFDI";
             public const string UUIDRelacionadoCFDI = "UUIDRelacionadoCFDI";
-            public const string FailImportXml = "FailImportXml";
-            public const string ResumeImport = "ResumeImport";
+            public const string FailImportXml = "FailImport";
+            public const string ResumeImport = "ResumenImport";
         }
 
         public class NameAditionals
