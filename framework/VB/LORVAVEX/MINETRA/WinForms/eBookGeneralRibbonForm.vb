@@ -33,7 +33,7 @@ Namespace LORVAVEX.MINETRA.WinForms
         Public Property FechaModificacionFormulario As Date
 
         Public Sub New()
-            Me.GeneralSmallImageCollection = New DevExpress.Utils.ImageCollection()
+            Me.GeneralSmallImageCollection = New DevExpress.Utils.ImageCollection(New System.ComponentModel.Container())
             Me.RepositoryItemProgressBar1 = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
             Me.FormNameBarStaticItem = New DevExpress.XtraBars.BarStaticItem()
             Me.UserNameBarStaticItem = New DevExpress.XtraBars.BarStaticItem()

@@ -9,12 +9,12 @@ Namespace LORVAVEX.MINETRA.WinForms
     Public Class xFrmProgress
         Inherits DevExpress.XtraEditors.XtraForm
 
-        Public WithEvents ProgressBarControl1 As DevExpress.XtraEditors.ProgressBarControl
+        Public ReadOnly ProgressBarControl1 As ProgressBarControl
         Private ReadOnly MessageLabel As DevExpress.XtraEditors.LabelControl
         Private WithEvents ProgressTable As ProgressTableDataTable
 
         Public Sub New(ByVal ProgressTable As ProgressTableDataTable)
-            Me.ProgressBarControl1 = New DevExpress.XtraEditors.ProgressBarControl()
+            Me.ProgressBarControl1 = New ProgressBarControl()
             Me.MessageLabel = New DevExpress.XtraEditors.LabelControl()
             Me.SuspendLayout()
             Me.MessageLabel.Location = New Point(12, 12)
@@ -40,10 +40,20 @@ Namespace LORVAVEX.MINETRA.WinForms
         Private Sub ShowProgress()
             If ProgressTable Is Nothing OrElse ProgressTable.Rows.Count = 0 Then Return
             Dim Row As ProgressTableRow = CType(ProgressTable.Rows(0), ProgressTableRow)
-            Dim Maximum As Integer = Me.ProgressBarControl1.Properties.Maximum
-            Me.ProgressBarControl1.Position = Math.Max(0, Math.Min(Row.Value, Maximum))
+            Me.ProgressBarControl1.Value = Math.Max(0, Math.Min(Row.Value, Me.ProgressBarControl1.Maximum))
             Me.MessageLabel.Text = Row.Message
         End Sub
+
+        ''' <summary>The bar; its scale is set through Properties, as the windows that open this one do.</summary>
+        Public Class ProgressBarControl
+            Inherits ProgressBar
+
+            Public ReadOnly Property Properties As ProgressBar
+                Get
+                    Return Me
+                End Get
+            End Property
+        End Class
 
     End Class
 
