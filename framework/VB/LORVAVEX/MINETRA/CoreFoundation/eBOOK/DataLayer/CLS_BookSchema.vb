@@ -3,7 +3,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
     ''' <summary>
     ''' Las tablas propias del motor de libros: el catálogo de libros y plantillas (Book_Template), sus campos
     ''' (Book_Template_Fields) y los libros internos (reportes, botones, subconjuntos, adjuntos, tableros,
-    ''' cubos, tablas de ayuda, plantillas de correo, filtros, ensamblados instalados, productos). Cada tabla se crea
+    ''' cubos, tablas de ayuda, plantillas de correo, filtros, ensamblados instalados, productos) y el menú de los satélites (NIVMEN00). Cada tabla se crea
     ''' sólo si no existe.
     ''' </summary>
     Public NotInheritable Class CLS_BookSchema
@@ -106,7 +106,13 @@ CREATE TABLE dbo.ebk_AppExtAssembly (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, 
     InstallDate DATETIME NOT NULL DEFAULT GETDATE(), DTUpdated DATETIME NULL);
 IF OBJECT_ID(N'dbo.ebk_ProductoSatellite', N'U') IS NULL
 CREATE TABLE dbo.ebk_ProductoSatellite (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, Name NVARCHAR(255) NULL,
-    Version NVARCHAR(50) NULL, DTUpdated DATETIME NULL);
+    FullName NVARCHAR(500) NULL, Description NVARCHAR(500) NULL, Version NVARCHAR(50) NULL, Status INT NULL,
+    URL NVARCHAR(500) NULL, ExeFile NVARCHAR(500) NULL, Icon NVARCHAR(MAX) NULL, SerialNumber NVARCHAR(100) NULL,
+    SerialKey NVARCHAR(255) NULL, NumberUsers INT NULL, ProductDate DATETIME NULL, CreationDate DATETIME NULL,
+    InstallationDate DATETIME NULL, ExpirationDate DATETIME NULL, DaysToExpiration INT NULL, ClientId INT NULL, DTUpdated DATETIME NULL);
+IF OBJECT_ID(N'dbo.NIVMEN00', N'U') IS NULL
+CREATE TABLE dbo.NIVMEN00 (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, OptionTypeId INT NULL, ProgramCode NVARCHAR(100) NULL,
+    Description NVARCHAR(255) NULL, DTUpdated DATETIME NULL);
 IF OBJECT_ID(N'dbo.ebk_ProjectPermit', N'U') IS NULL
 CREATE TABLE dbo.ebk_ProjectPermit (Id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, Usuario NVARCHAR(50) NOT NULL,
     ProjectId INT NOT NULL, DTUpdated DATETIME NULL);
