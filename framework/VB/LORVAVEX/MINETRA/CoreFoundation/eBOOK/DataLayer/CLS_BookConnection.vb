@@ -8,7 +8,8 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
 
         Friend Shared ReadOnly Property Current As String
             Get
-                Return String.Empty
+                If LORVAVEX.PROCNASA.[GLOBAL].CONFIG Is Nothing Then Return String.Empty
+                Return LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString
             End Get
         End Property
 

@@ -9,8 +9,8 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
         Public Property ConnectionString As String
 
         ''' <summary>Los nombres de los ensamblados instalados en el proyecto de Config (su base de libros).</summary>
-        Public Shared Function GetInstalledAssemblies(ByVal Config As Object) As List(Of String)
-            Dim conn As String = If(Config Is Nothing, Nothing, CStr(Config.SystemConnectionString))
+        Public Shared Function GetInstalledAssemblies(ByVal Config As LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99) As List(Of String)
+            Dim conn As String = If(Config Is Nothing, Nothing, Config.SystemConnectionString)
             CLS_BookSchema.Verify(New CLS_MAESTRA() With {.ConnectionString = conn}.ConnectionString)
             Dim names As New List(Of String)
             For Each r As DataRow In CLS_BookSql.ExecuteDatatable("SELECT AssemblyName FROM [ebk_AppExtAssembly] ORDER BY Id",
