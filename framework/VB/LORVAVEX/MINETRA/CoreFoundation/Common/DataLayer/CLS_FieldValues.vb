@@ -22,6 +22,26 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer
             Me.Value = Value
             Me.FieldType = FieldType
         End Sub
+
+        ''' <summary>El tipo se toma del valor: número, fecha, booleano o texto.</summary>
+        Public Sub New(ByVal FieldName As String, ByVal Value As Object)
+            Me.New(FieldName, Value, KindOf(Value))
+        End Sub
+
+        Private Shared Function KindOf(ByVal Value As Object) As ModEnums.FieldType
+            If Value Is Nothing Then Return ModEnums.FieldType.Text
+            Select Case Type.GetTypeCode(Value.GetType())
+                Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32, TypeCode.Int64, TypeCode.UInt64
+                    Return ModEnums.FieldType.Integer
+                Case TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                    Return ModEnums.FieldType.Decimal
+                Case TypeCode.DateTime
+                    Return ModEnums.FieldType.DateTime
+                Case TypeCode.Boolean
+                    Return ModEnums.FieldType.TrueFalse
+            End Select
+            Return ModEnums.FieldType.Text
+        End Function
 #End Region
 
     End Class
