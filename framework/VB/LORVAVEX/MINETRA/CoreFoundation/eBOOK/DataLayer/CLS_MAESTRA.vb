@@ -32,12 +32,12 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
 #End Region
 
 #Region "Métodos"
-        ''' <summary>Tabla física del encabezado del libro.</summary>
+        ''' <summary>Tabla física del encabezado del libro; vacío si el libro no existe.</summary>
         Public Overridable Function GetHeaderTableName(ByVal BookName As String) As String
             Return GetTableName(BookName, "HEADER_TABLE")
         End Function
 
-        ''' <summary>Tabla física del detalle del libro.</summary>
+        ''' <summary>Tabla física del detalle del libro; vacío si el libro no existe o no tiene detalle.</summary>
         Public Overridable Function GetDetailTableName(ByVal BookName As String) As String
             Return GetTableName(BookName, "DETAIL_TABLE")
         End Function
@@ -55,9 +55,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Dim r As Object = CLS_BookSql.ExecuteScalar(
                 "SELECT TOP (1) " & Column & " FROM [Book_Template] WHERE BOOK_NAME = @book",
                 ConnectionString, New SqlParameter("@book", SqlDbType.NVarChar, 255) With {.Value = BookName})
-            If r Is Nothing OrElse TypeOf r Is DBNull Then
-                Throw New Exception(String.Format("El libro '{0}' no existe en el catálogo de libros.", BookName))
-            End If
+            If r Is Nothing OrElse TypeOf r Is DBNull Then Return String.Empty
             Return CStr(r)
         End Function
 #End Region

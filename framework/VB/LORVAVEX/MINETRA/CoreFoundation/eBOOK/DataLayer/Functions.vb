@@ -24,6 +24,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Dim maestra As New CLS_MAESTRA() With {.ConnectionString = _ConnectionString}
             Dim header As String = maestra.GetHeaderTableName(BookName)
             Dim detail As String = If(DetailValues Is Nothing, Nothing, maestra.GetDetailTableName(BookName))
+            RequireTables(BookName, header, detail)
             Using cn As New SqlConnection(maestra.ConnectionString)
                 cn.Open()
                 Using tr As SqlTransaction = cn.BeginTransaction()
@@ -46,6 +47,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Dim maestra As New CLS_MAESTRA() With {.ConnectionString = _ConnectionString}
             Dim header As String = maestra.GetHeaderTableName(BookName)
             Dim detail As String = If(DetailValues Is Nothing, Nothing, maestra.GetDetailTableName(BookName))
+            RequireTables(BookName, header, detail)
             Using cn As New SqlConnection(maestra.ConnectionString)
                 cn.Open()
                 Using tr As SqlTransaction = cn.BeginTransaction()
@@ -66,6 +68,11 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
                 End Using
             End Using
         End Function
+
+        Private Shared Sub RequireTables(ByVal BookName As String, ByVal Header As String, ByVal Detail As String)
+            If String.IsNullOrEmpty(Header) Then Throw New Exception(String.Format("El libro '{0}' no existe en el catálogo de libros.", BookName))
+            If Detail IsNot Nothing AndAlso Detail.Length = 0 Then Throw New Exception(String.Format("El libro '{0}' no tiene detalle.", BookName))
+        End Sub
 
         Private Shared Sub InsertDetail(ByVal cn As SqlConnection, ByVal tr As SqlTransaction, ByVal DetailTable As String,
                                         ByVal DetailValues As List(Of List(Of CLS_FieldValues)), ByVal Id As Long)
