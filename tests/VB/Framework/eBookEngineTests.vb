@@ -18,11 +18,12 @@ Namespace Framework
         End Sub
 
         <Fact>
-        Public Sub InsertTakesEveryValueAsATypedParameter()
+        Public Sub InsertTakesEveryValueAsATypedParameterAndLeavesTheKeyToTheDatabase()
             Dim values As New List(Of CLS_FieldValues) From {
                 New CLS_FieldValues("Nombre", "O'Brien; DROP TABLE x", ModEnums.FieldType.TEXT),
                 New CLS_FieldValues("Total", "1234.5", ModEnums.FieldType.numerico),
-                New CLS_FieldValues("Activo", "1", ModEnums.FieldType.TrueFalse)}
+                New CLS_FieldValues("Activo", "1", ModEnums.FieldType.TrueFalse),
+                New CLS_FieldValues("NUM_DOC", "5", ModEnums.FieldType.PrimaryKey)}
             Using cmd As SqlCommand = CLS_BookSql.BuildInsert("bok_Series", values, FieldNames.ID, True)
                 Assert.Equal("INSERT INTO [bok_Series] ([Nombre], [Total], [Activo]) OUTPUT INSERTED.[NUM_DOC] VALUES (@p0, @p1, @p2)", cmd.CommandText)
                 Assert.Equal("O'Brien; DROP TABLE x", cmd.Parameters("@p0").Value)

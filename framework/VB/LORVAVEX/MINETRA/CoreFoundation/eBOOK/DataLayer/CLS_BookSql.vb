@@ -48,7 +48,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Return p
         End Function
 
-        ''' <summary>INSERT INTO [tabla] ([c1],...) VALUES (@p0,...) con sus parámetros.</summary>
+        ''' <summary>INSERT INTO [tabla] ([c1],...) VALUES (@p0,...) con sus parámetros; la llave la pone la base (o @key en el detalle).</summary>
         Public Shared Function BuildInsert(ByVal TableName As String, ByVal Fields As List(Of CLS_FieldValues), ByVal KeyField As String, ByVal OutputKey As Boolean) As SqlCommand
             Dim cmd As New SqlCommand()
             Dim cols As New List(Of String)
@@ -59,6 +59,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             End If
             Dim i As Integer = 0
             For Each f As CLS_FieldValues In If(Fields, New List(Of CLS_FieldValues))
+                If String.Equals(f.FieldName, KeyField, StringComparison.OrdinalIgnoreCase) Then Continue For
                 cols.Add(QuoteName(f.FieldName))
                 vals.Add("@p" & i)
                 cmd.Parameters.Add(ToParameter("@p" & i, f))
