@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
@@ -72,6 +73,13 @@ Namespace Framework
             Assert.Equal("NVARCHAR(255)", CLS_BookCatalog.ColumnType(New CLS_Template_Fields() With {.FieldType = "NVARCHAR(255)"}))
             Assert.Equal("NVARCHAR(4000)", CLS_BookCatalog.ColumnType(New CLS_Template_Fields() With {.FieldType = "TYPE_ATTACHEDFILE", .Length = 4000}))
             Assert.Equal("NVARCHAR(MAX)", CLS_BookCatalog.ColumnType(New CLS_Template_Fields() With {.FieldType = "INT); DROP TABLE x"}))
+        End Sub
+
+        <Fact>
+        Public Sub SchemaScriptsRunBatchByBatchSplitAtGo()
+            Dim batches = SQLDisconectedSchema.Batches("CREATE TABLE a (x INT)" & vbCrLf & "go" & vbCrLf & "CREATE PROCEDURE p AS SELECT 'GO'" & vbCrLf & "  GO  " & vbCrLf)
+            Assert.Equal(2, batches.Count)
+            Assert.Contains("SELECT 'GO'", batches(1))
         End Sub
 
     End Class
