@@ -12,7 +12,7 @@ using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
-    public class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
+    public partial class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
     {
         public Int32 Save(CLS_gMaestraInfo MaestraInfo, CLS_gComprobanteInfo ComprobanteInfo, List<CLS_ImpuestosTrasladosInfo> ImpuestosTrasladados, List<CLS_ImpuestosRetencionesInfo> ImpuestosRetenidos, List<CLS_PagoSATInfo> Pagos = null)
         {
@@ -381,11 +381,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 
 
             return Convert.ToInt32(SqlHelper.ExecuteScalar(s.ToString(), ConnectionString, 999));
-        }
-
-        private static string SqlText(object value)
-        {
-            return Funciones.sqlEscape(Convert.ToString(value));
         }
     }
 }

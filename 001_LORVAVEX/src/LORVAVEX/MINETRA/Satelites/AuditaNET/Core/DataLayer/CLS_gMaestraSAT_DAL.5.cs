@@ -10,7 +10,7 @@ using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
-    public class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
+    public partial class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
     {
         #region Agregar apartir de AW
 

@@ -11,7 +11,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
     using CFDLib.Entities.Complementos.Nomina12;
 
-    public class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
+    public partial class CLS_gMaestraSAT_DAL : CLS_gMaestraDAL
     {
         public string Save5(CLS_gMaestraInfo MaestraInfo, CLS_gComprobanteInfo ComprobanteInfo, List<CLS_ImpuestosTrasladosInfo> ImpuestosTrasladados, List<CLS_ImpuestosRetencionesInfo> ImpuestosRetenidos, string ImpuestosTrasladadosTableName, string ImpuestosRetenidosTableName, string ComprobanteHeaderTableName, string ComprobanteDetailTableName, List<NominaEntity> Nomina12 = null, string gReciboSATTablename = "", Comprobante ComprobanteNomina = null, string VersionNomina = null)
         {

@@ -7,7 +7,7 @@ using CFDLib.Entities.Complementos.Nomina12;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion
 {
-    public class CLS_LoaderDataSet
+    public partial class CLS_LoaderDataSet
     {
         #region 4.0
 
