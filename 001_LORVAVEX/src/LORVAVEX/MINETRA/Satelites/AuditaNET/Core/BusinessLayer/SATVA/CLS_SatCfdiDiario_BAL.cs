@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
 
-namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATVA
 {
     /// <summary>
     /// Reglas de negocio del registro diario de CFDI del SAT (book SAT_CFDI_Diario).
