@@ -137,7 +137,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         public List<CLS_SupplierInfo> GetSuppliers()
         {
             int id = 0;
-            return Query(string.Format("SELECT RFCEmisor AS RFC, MAX(RazonSocialEmisor) AS RazonSocial FROM {0} WHERE RFCReceptor = @rfc GROUP BY RFCEmisor ORDER BY RFCEmisor", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
+            return Query(string.Format("SELECT RFCEmisorSAT AS RFC, MAX(RazonSocialEmisorSAT) AS RazonSocial FROM {0} WHERE RFCReceptorSAT = @rfc GROUP BY RFCEmisorSAT ORDER BY RFCEmisorSAT", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
                 .AsEnumerable().Select(r => new CLS_SupplierInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
         }
 
@@ -147,7 +147,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         public List<ClientInfo> GetClients()
         {
             int id = 0;
-            return Query(string.Format("SELECT RFCReceptor AS RFC, MAX(RazonSocialReceptor) AS RazonSocial FROM {0} WHERE RFCEmisor = @rfc GROUP BY RFCReceptor ORDER BY RFCReceptor", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
+            return Query(string.Format("SELECT RFCReceptorSAT AS RFC, MAX(RazonSocialReceptorSAT) AS RazonSocial FROM {0} WHERE RFCEmisorSAT = @rfc GROUP BY RFCReceptorSAT ORDER BY RFCReceptorSAT", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
                 .AsEnumerable().Select(r => new ClientInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
         }
 
@@ -157,7 +157,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         public string ValidarOrigenRFC(string RFC)
         {
             string rfcEmpresa = GetCompanyRFC();
-            DataTable dt = Query(string.Format("SELECT SUM(CASE WHEN RFCEmisor = @rfc AND RFCReceptor = @empresa THEN 1 ELSE 0 END) AS Proveedor, SUM(CASE WHEN RFCReceptor = @rfc AND RFCEmisor = @empresa THEN 1 ELSE 0 END) AS Cliente FROM {0}", TableMaestra),
+            DataTable dt = Query(string.Format("SELECT SUM(CASE WHEN RFCEmisorSAT = @rfc AND RFCReceptorSAT = @empresa THEN 1 ELSE 0 END) AS Proveedor, SUM(CASE WHEN RFCReceptorSAT = @rfc AND RFCEmisorSAT = @empresa THEN 1 ELSE 0 END) AS Cliente FROM {0}", TableMaestra),
                 new SqlParameter("@rfc", RFC ?? string.Empty), new SqlParameter("@empresa", rfcEmpresa));
             bool proveedor = dt.Rows.Count > 0 && ToInt(dt.Rows[0], "Proveedor") > 0;
             bool cliente = dt.Rows.Count > 0 && ToInt(dt.Rows[0], "Cliente") > 0;
@@ -170,12 +170,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
         public DataTable GetRelatedInvoices()
         {
-            return Query(string.Format("SELECT M.* FROM {0} M INNER JOIN {1} A ON A.RFC IN (M.RFCEmisor, M.RFCReceptor) WHERE A.{2} = 1", TableMaestra, TableName, CLS_Articulo69Info.FielNames.IsArticulo69));
+            return Query(string.Format("SELECT M.* FROM {0} M INNER JOIN {1} A ON A.RFC IN (M.RFCEmisorSAT, M.RFCReceptorSAT) WHERE A.{2} = 1", TableMaestra, TableName, CLS_Articulo69Info.FielNames.IsArticulo69));
         }
 
         public DataTable GetRelatedInvoicesByRFC(string RFC)
         {
-            return Query(string.Format("SELECT M.* FROM {0} M WHERE @rfc IN (M.RFCEmisor, M.RFCReceptor)", TableMaestra), new SqlParameter("@rfc", RFC ?? string.Empty));
+            return Query(string.Format("SELECT M.* FROM {0} M WHERE @rfc IN (M.RFCEmisorSAT, M.RFCReceptorSAT)", TableMaestra), new SqlParameter("@rfc", RFC ?? string.Empty));
         }
 
         /// <summary>
@@ -185,7 +185,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         public DataTable GetRelatedInvoicesCallBack(int CurrentArticle, int Origin, bool JustNew)
         {
             string rfcEmpresa = GetCompanyRFC();
-            string join = Origin == 1 ? "A.RFC = M.RFCEmisor AND M.RFCReceptor = @empresa" : Origin == 2 ? "A.RFC = M.RFCReceptor AND M.RFCEmisor = @empresa" : "A.RFC IN (M.RFCEmisor, M.RFCReceptor)";
+            string join = Origin == 1 ? "A.RFC = M.RFCEmisorSAT AND M.RFCReceptorSAT = @empresa" : Origin == 2 ? "A.RFC = M.RFCReceptorSAT AND M.RFCEmisorSAT = @empresa" : "A.RFC IN (M.RFCEmisorSAT, M.RFCReceptorSAT)";
             return Query(string.Format("SELECT A.{2} AS IdRFC, A.RFC AS RFCLista, A.{3}, M.* FROM {0} M INNER JOIN {1} A ON {4} WHERE A.{5} = 1 AND (@id = 0 OR A.{2} = @id) AND (@nuevos = 0 OR CAST(A.{6} AS DATE) = CAST(GETDATE() AS DATE))",
                 TableMaestra, TableName, CLS_Articulo69Info.FielNames.Id, CLS_Articulo69Info.FielNames.Tipo, join, CLS_Articulo69Info.FielNames.IsArticulo69, CLS_Articulo69Info.FielNames.FechaValidacionRFC),
                 new SqlParameter("@empresa", rfcEmpresa), new SqlParameter("@id", CurrentArticle), new SqlParameter("@nuevos", JustNew ? 1 : 0));
@@ -277,7 +277,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
             foreach (DataRow rfc in lista.Rows)
             {
-                foreach (DataRow cfdi in Query(string.Format("SELECT UUID, Fecha, Total FROM {0} WHERE @rfc IN (RFCEmisor, RFCReceptor)", maestra), ConexionSucursales, new SqlParameter("@rfc", rfc["RFC"].ToString())).Rows)
+                foreach (DataRow cfdi in Query(string.Format("SELECT UUIDSAT AS UUID, FechaFacturacionSAT AS Fecha, TotalSAT AS Total FROM {0} WHERE @rfc IN (RFCEmisorSAT, RFCReceptorSAT)", maestra), ConexionSucursales, new SqlParameter("@rfc", rfc["RFC"].ToString())).Rows)
                 {
                     result.Rows.Add(Empresa, Division, rfc["RFC"], rfc[CLS_Articulo69Info.FielNames.RazonSocial], rfc[CLS_Articulo69Info.FielNames.Tipo], cfdi["UUID"], cfdi["Fecha"], cfdi["Total"]);
                 }
