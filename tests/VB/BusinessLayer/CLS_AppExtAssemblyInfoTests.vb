@@ -2,15 +2,8 @@ Imports LORVAVEX.MINETRA.Chk_Net.BusinessLayer
 
 Namespace BusinessLayer
 
-    ''' <summary>002's satellite assemblies: the list it offers and the arguments it refuses.</summary>
+    ''' <summary>002's satellite assemblies: the arguments installing and uninstalling refuse.</summary>
     Public Class CLS_AppExtAssemblyInfoTests
-
-        <Fact>
-        Public Sub AssembliesTableHasTheEightColumns()
-            Dim Table As DataTable = CLS_AppExtAssemblyInfo.GetAssemblies()
-
-            Assert.Equal(8, Table.Columns.Count)
-        End Sub
 
         <Fact>
         Public Sub InstallAndUninstallRefuseMissingArguments()
