@@ -11,6 +11,8 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects
         #region Propiedades
         public int Id { get; set; }
         public string Descripcion { get; set; }
+        public string ClaveAgrupacionSAT { get; set; }
+        public string TipoAgrupacion { get; set; }
         #endregion
 
         #region Subclasses

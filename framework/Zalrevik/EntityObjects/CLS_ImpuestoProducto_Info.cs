@@ -9,6 +9,7 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects
     public class CLS_ImpuestoProducto_Info
     {
         #region Propiedades
+        public int Id { get; set; }
         public int IdDetalle { get; set; }
         public string Tipo { get; set; }
         public decimal Base { get; set; }
