@@ -17,11 +17,11 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer
         public List<CLS_CompConInfo> GetEntityObjects()
         {
             List<CLS_CompConInfo> companias = new List<CLS_CompConInfo>();
-            string connectionString = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString;
-            string tabla = new CLS_MAESTRA { ConnectionString = connectionString }.GetHeaderTableName(BOOK_NAME);
+            CLS_MAESTRA maestra = new CLS_MAESTRA();
+            string tabla = maestra.GetHeaderTableName(BOOK_NAME);
             if (string.IsNullOrWhiteSpace(tabla)) return companias;
             DataTable table = new DataTable();
-            using (SqlConnection cn = new SqlConnection(connectionString))
+            using (SqlConnection cn = new SqlConnection(maestra.ConnectionString))
             using (SqlDataAdapter da = new SqlDataAdapter(string.Format("SELECT Rfc FROM [{0}]", tabla.Replace("]", "]]")), cn))
             {
                 da.Fill(table);
