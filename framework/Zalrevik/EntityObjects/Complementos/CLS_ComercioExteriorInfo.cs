@@ -13,11 +13,11 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Complementos
         public string MotivoTraslado { get; set; }
         public string TipoOperacion { get; set; }
         public string ClaveDePedimento { get; set; }
-        public int CertificadoOrigen { get; set; }
+        public int? CertificadoOrigen { get; set; }
         public string NumCertificadoOrigen { get; set; }
         public string NumeroExportadorConfiable { get; set; }
         public string Incoterm { get; set; }
-        public int Subdivision { get; set; }
+        public int? Subdivision { get; set; }
         public string Observaciones { get; set; }
         public decimal TipoCambioUSD { get; set; }
         public decimal TotalUSD { get; set; }
