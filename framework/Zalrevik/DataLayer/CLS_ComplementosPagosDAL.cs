@@ -8,6 +8,11 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer
     /// </summary>
     public class CLS_ComplementosPagosDAL
     {
+        #region Constantes
+        /// <summary>Campo del maestro con el número de parcialidad de un pago que ampara varios documentos.</summary>
+        protected const string ParcialFisical = "ParcialFiscal";
+        #endregion
+
         #region Propiedades
         public string ConnectionString { get; set; }
 
