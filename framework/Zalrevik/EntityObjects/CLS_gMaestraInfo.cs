@@ -68,7 +68,9 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects
             public virtual string Cancelado { get { return "Cancelado"; } }
             public virtual string CanceladoContabilizado { get { return "CanceladoContabilizado"; } }
             public virtual string ClaveNomina { get { return "ClaveNomina"; } }
+            public virtual string Descripcion { get { return "Descripcion"; } }
             public virtual string Descuento { get { return "Descuento"; } }
+            public virtual string EmisorCalle { get { return "EmisorCalle"; } }
             public virtual string EstatusSAT { get { return "EstatusSAT"; } }
             public virtual string FechaCambioEstatus { get { return "FechaCambioEstatus"; } }
             public virtual string FechaCancelacion { get { return "FechaCancelacion"; } }
@@ -84,6 +86,7 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects
             public virtual string ISHImporte { get { return "ISHImporte"; } }
             public virtual string ISHPorcentaje { get { return "ISHPorcentaje"; } }
             public virtual string IdPDF { get { return "IdPDF"; } }
+            public virtual string IdgMaestra { get { return "IdgMaestra"; } }
             public virtual string Informacion { get { return "Informacion"; } }
             public virtual string IsValid { get { return "IsValid"; } }
             public virtual string Iva { get { return "Iva"; } }
@@ -104,6 +107,7 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects
             public virtual string RFCReceptor { get { return "RFCReceptor"; } }
             public virtual string RazonSocialEmisor { get { return "RazonSocialEmisor"; } }
             public virtual string RazonSocialReceptor { get { return "RazonSocialReceptor"; } }
+            public virtual string ReceptorCalle { get { return "ReceptorCalle"; } }
             public virtual string Serie { get { return "Serie"; } }
             public virtual string Subtotal { get { return "Subtotal"; } }
             public virtual string TipoComprobante { get { return "TipoComprobante"; } }
