@@ -14,9 +14,15 @@ namespace AuditaNET.Tests.Zalrevik
     /// </summary>
     public class CfdiReaderTests
     {
+        /// <summary>Archivo de datos junto a esta fuente (o, si la ruta de compilación no existe, bajo la carpeta de las pruebas).</summary>
         private static string Data(string name, [CallerFilePath] string source = "")
         {
-            return Path.Combine(Path.GetDirectoryName(source), "Data", name);
+            string dir = Path.Combine(Path.GetDirectoryName(source), "Data");
+            for (string up = System.AppDomain.CurrentDomain.BaseDirectory; !Directory.Exists(dir) && up != null; up = Path.GetDirectoryName(up))
+            {
+                dir = Path.Combine(up, "Zalrevik", "Data");
+            }
+            return Path.Combine(dir, name);
         }
 
         [Fact]
