@@ -109,7 +109,6 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3
     {
         [XmlAttribute] public string Rfc { get; set; }
         [XmlAttribute] public string Nombre { get; set; }
-        [XmlAttribute] public string RegimenFiscal { get; set; }
     }
 
     [Serializable]
