@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.PROCNASA.DataAccess;
-using LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.PROCNASA;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 {
@@ -15,9 +15,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
         public CLS_Articulo69BDAL()
         {
-            if (!string.IsNullOrEmpty(CONFIG.SystemConnectionString))
+            if (!string.IsNullOrEmpty(GLOBAL.CONFIG.SystemConnectionString))
             {
-                ConnectionString = CONFIG.SystemConnectionString;
+                ConnectionString = GLOBAL.CONFIG.SystemConnectionString;
             }
         }
 

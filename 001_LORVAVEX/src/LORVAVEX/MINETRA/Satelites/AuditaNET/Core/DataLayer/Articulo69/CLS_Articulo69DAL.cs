@@ -9,7 +9,7 @@ using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Articulo69;
 using LORVAVEX.PROCNASA.BackgroundTask;
-using LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.PROCNASA;
 using ClientInfo = LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects.DefaultBooks.CLS_ClientInfo;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
@@ -29,9 +29,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
         public CLS_Articulo69DAL()
         {
-            if (!string.IsNullOrEmpty(CONFIG.SystemConnectionString))
+            if (!string.IsNullOrEmpty(GLOBAL.CONFIG.SystemConnectionString))
             {
-                ConnectionString = CONFIG.SystemConnectionString;
+                ConnectionString = GLOBAL.CONFIG.SystemConnectionString;
             }
         }
 

@@ -5,7 +5,7 @@ using System.Data.SqlClient;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.ERP;
-using LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.PROCNASA;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
 {
@@ -19,9 +19,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
 
         public CLS_ConciliacionManualREP_DAL()
         {
-            if (!string.IsNullOrEmpty(CONFIG.SystemConnectionString))
+            if (!string.IsNullOrEmpty(GLOBAL.CONFIG.SystemConnectionString))
             {
-                ConnectionString = CONFIG.SystemConnectionString;
+                ConnectionString = GLOBAL.CONFIG.SystemConnectionString;
             }
         }
 

@@ -9,7 +9,6 @@ using System.Linq;
 using System.Text;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
 
@@ -144,37 +143,37 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         {
             return new List<CLS_FieldValues>
             {
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.DocumentCode, Info.DocumentCode, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.ReceptionDate, Info.ReceptionDate.ToString("yyyy-MM-dd"), FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.BatchNumber, Info.BatchNumber.ToString(), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyCode, Info.CompanyCode, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyName, Info.CompanyName, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyRFC, Info.CompanyRFC, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerNumber, Info.CustomerNumber, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerName, Info.CustomerName, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerRFC, Info.CustomerRFC, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorNumber, Info.VendorNumber, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorName, Info.VendorName, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorRFC, Info.VendorRFC, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiDocumentType, Info.CfdiDocumentType, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiUUID, Info.CfdiUUID, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMontoTotal, Info.CfdiMontoTotal.ToString(CultureInfo.InvariantCulture), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMoneda, Info.CfdiMoneda, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTipodeCambio, Info.CfdiTipodeCambio.ToString(CultureInfo.InvariantCulture), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTaxCode, Info.CfdiTaxCode.ToString(), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiPaymentTerms, Info.CfdiPaymentTerms, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiNumRegistroSAP, Info.CfdiNumRegistroSAP, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiFechaRegistroSAP, Info.CfdiFechaRegistroSAP.ToString("yyyy-MM-dd"), FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentBanckName, Info.PaymentBanckName, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentUUID, Info.PaymentUUID, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMontoTotal, Info.PaymentMontoTotal.ToString(CultureInfo.InvariantCulture), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMoneda, Info.PaymentMoneda, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentTipodeCambio, Info.PaymentTipodeCambio.ToString(CultureInfo.InvariantCulture), FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentNumRegistroSAP, Info.PaymentNumRegistroSAP, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentFechaRegistroSAP, Info.PaymentFechaRegistroSAP.ToString("yyyy-MM-dd"), FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.ProfitCenter, Info.ProfitCenter, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.InvoiceDocNum, Info.InvoiceDocNum, FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.MotivoCambio, Info.MotivoCambio, FieldType.Text)
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.DocumentCode, Info.DocumentCode, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.ReceptionDate, Info.ReceptionDate.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.BatchNumber, Info.BatchNumber.ToString(), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyCode, Info.CompanyCode, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyName, Info.CompanyName, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyRFC, Info.CompanyRFC, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerNumber, Info.CustomerNumber, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerName, Info.CustomerName, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerRFC, Info.CustomerRFC, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorNumber, Info.VendorNumber, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorName, Info.VendorName, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorRFC, Info.VendorRFC, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiDocumentType, Info.CfdiDocumentType, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiUUID, Info.CfdiUUID, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMontoTotal, Info.CfdiMontoTotal.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMoneda, Info.CfdiMoneda, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTipodeCambio, Info.CfdiTipodeCambio.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTaxCode, Info.CfdiTaxCode.ToString(), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiPaymentTerms, Info.CfdiPaymentTerms, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiNumRegistroSAP, Info.CfdiNumRegistroSAP, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiFechaRegistroSAP, Info.CfdiFechaRegistroSAP.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentBanckName, Info.PaymentBanckName, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentUUID, Info.PaymentUUID, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMontoTotal, Info.PaymentMontoTotal.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMoneda, Info.PaymentMoneda, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentTipodeCambio, Info.PaymentTipodeCambio.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentNumRegistroSAP, Info.PaymentNumRegistroSAP, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentFechaRegistroSAP, Info.PaymentFechaRegistroSAP.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.ProfitCenter, Info.ProfitCenter, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.InvoiceDocNum, Info.InvoiceDocNum, ModEnums.FieldType.Text),
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.MotivoCambio, Info.MotivoCambio, ModEnums.FieldType.Text)
             };
         }
 
