@@ -15,6 +15,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
         public enum CFDIType
         {
             Emitted = 0,
+            Issued = 0,
             Invoice = 0,
             Emitidos = 0,
             Received = 1,

@@ -51,6 +51,29 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 
         #endregion
 
+        #region Tablas y columnas del DataSet
+
+        private const string strCAddDateDoc = "AddDateDoc";
+        private const string strLDTotalTax = "TotalTax";
+        private const string strLPTipoDoc = "TipoDoc";
+        private const string strSALineaDOC = "LineaDOC";
+        private const string strSAelemNomina = "nomina12:Nomina";
+        private const string strSAfactura = "Factura";
+        private const string strSBelemNomina = "nomina:Nomina";
+        private const string strSDTotalImpRetenido = "TotalImpRetenido";
+        private const string strSDTotalOtrasDed = "TotalOtrasDed";
+        private const string strSEDdate = "date";
+        private const string strSEIimporte = "importe";
+        private const string strSEIimporteb = "importeb";
+        private const string strTANomDed = "NomDed";
+        private const string strTAdetailDOC = "detailDOC";
+        private const string strTAnomDeduc = "nomDeduc";
+        private const string strTAnomPer = "nomPer";
+        private const string strTDmaster = "master";
+        private const string strTDnomina = "nomina";
+
+        #endregion
+
         #region Constructores
 
         public CLS_LoaderDataSet(CLS_LoaderSettings Settings)

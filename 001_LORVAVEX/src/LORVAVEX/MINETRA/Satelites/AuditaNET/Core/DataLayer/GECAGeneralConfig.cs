@@ -1,4 +1,4 @@
-namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
     /// <summary>
     /// Renglón de la configuración general de Audita (book de configuración); CLS_GeneralConfig_DAL toma de aquí los nombres de sus columnas.
