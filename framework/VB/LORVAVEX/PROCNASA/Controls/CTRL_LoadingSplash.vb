@@ -24,10 +24,10 @@ Namespace LORVAVEX.PROCNASA.Controls
         Private ReadOnly m_Description As Label
         Private ReadOnly m_Bar As ProgressBar
 
-        Public Sub New(ByVal Host As Control, ByVal LoadingType As eLoadingType, ByVal Alignment As Object)
+        Public Sub New(ByVal Host As Control, ByVal LoadingType As eLoadingType, ByVal Alignment As DevExpress.Utils.HorzAlignment)
             m_Host = Host
             m_Type = LoadingType
-            Dim oAlign As ContentAlignment = If(Alignment IsNot Nothing AndAlso Alignment.ToString() = "Center", ContentAlignment.MiddleCenter, ContentAlignment.MiddleLeft)
+            Dim oAlign As ContentAlignment = If(Alignment = DevExpress.Utils.HorzAlignment.Center, ContentAlignment.MiddleCenter, ContentAlignment.MiddleLeft)
             m_Caption = New Label With {.Dock = DockStyle.Top, .Height = 24, .TextAlign = oAlign, .Font = New Font(Control.DefaultFont, FontStyle.Bold), .Text = "Cargando..."}
             m_Description = New Label With {.Dock = DockStyle.Top, .Height = 36, .TextAlign = oAlign, .Text = "Espere por favor"}
             m_Bar = New ProgressBar With {.Dock = DockStyle.Bottom, .Height = 16, .Minimum = 0, .Maximum = 100,
