@@ -29,8 +29,15 @@ Namespace LORVAVEX.MINETRA.WinForms
         ''' <summary>The help page of the window.</summary>
         Public Property UrlDocumentation As String
 
+        ''' <summary>What the window is for, who wrote it and who changed it last, and when.</summary>
+        Public Property DescripcionFormulario As String
+        Public Property ProgramadorAutor As String
+        Public Property ProgramadorUltimaModificación As String
         Public Property FechaCreacionFormulario As Date
         Public Property FechaModificacionFormulario As Date
+
+        ''' <summary>Set by the windows' designers, beside UrlDocumentation.</summary>
+        Public Property AllowGenericDocumentation As Boolean
 
         Public Sub New()
             Me.GeneralSmallImageCollection = New DevExpress.Utils.ImageCollection(New System.ComponentModel.Container())
