@@ -7,7 +7,7 @@ Namespace LORVAVEX.MINETRA.WinForms
     ''' re-entrancy flag its handlers clear while they work and restore afterwards.
     ''' </summary>
     Public Class eBookGeneralRibbonForm
-        Inherits DevExpress.XtraEditors.XtraForm
+        Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
         Public bStart As Boolean = True
         Public bEnableEvents As Boolean = True
