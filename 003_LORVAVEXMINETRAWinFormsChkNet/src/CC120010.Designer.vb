@@ -736,6 +736,7 @@ Partial Class CC120010
     Friend WithEvents slkUserName As DevExpress.XtraEditors.TextEdit
     Friend WithEvents LayoutControl2 As DevExpress.XtraLayout.LayoutControl
     Friend WithEvents LayoutControlGroup4 As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents LayoutControlGroup5 As DevExpress.XtraLayout.LayoutControlGroup
     Friend WithEvents slkField1 As DevExpress.XtraEditors.TextEdit
     Friend WithEvents LayoutControlItem2 As DevExpress.XtraLayout.LayoutControlItem
     Friend WithEvents slkField2 As DevExpress.XtraEditors.TextEdit

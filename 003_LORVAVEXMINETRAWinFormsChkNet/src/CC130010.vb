@@ -250,7 +250,7 @@ Public Class CC130010
             Me.Cursor = Cursors.WaitCursor
             Try
                 If ProjectBusinessLayer.ImportLibrary(Me.CreateProjectXtraUserControl.GetProjectConfigurationObject,
-                                                      Me.CreateProjectXtraUserControl.LoadSampleMoMFileCheckEdit.Checked) = True Then
+                                                      Me.CreateProjectXtraUserControl.CreeteThisProjectOnServicesLockSerialLayoutControlItem.Checked) = True Then
                     ' The import fills the progress table bound at commit, so the grid is
                     ' refreshed to show the new rows.
                     Me.LibraryProgressGridControl.RefreshDataSource()

@@ -5,7 +5,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.ProductsService
 Imports LORVAVEX.PROCNASA.BusinessLayer
 Imports LORVAVEX.PROCNASA.DataAccess.SqlHelper
-Imports LORVAVEX.PROCNASA.GLOBAL.CONFIG
+Imports LORVAVEX.PROCNASA.GLOBAL
 Imports System.Text
 Imports System.Text.RegularExpressions
 
@@ -37,7 +37,7 @@ Public Class CLS_ProductsProcess
     Public Shared Function HasBackupPermission() As Boolean
         Try
             Dim Data As DataTable = ExecuteDatatable("USP_HasBackupPermission",
-                                                     SystemConnectionString)
+                                                     CONFIG.SystemConnectionString)
             If Data IsNot Nothing AndAlso Data.Rows.Count > 0 Then
                 Return True
             End If
@@ -53,7 +53,7 @@ Public Class CLS_ProductsProcess
     Public Shared Function IsLocalDB() As Boolean
         Try
             Dim DataResul As Object = ExecuteScalar("USP_Is_Local_DB",
-                                                     SystemConnectionString)
+                                                     CONFIG.SystemConnectionString)
             If DataResul Is Nothing Then Return False
 
             Return Convert.ToBoolean(Convert.ToInt16(DataResul.ToString))
@@ -75,9 +75,9 @@ Public Class CLS_ProductsProcess
 
             ' This takes the first run of word characters that sits directly before a semicolon.
             ' The connection string must be laid out so that this run is the catalog name.
-            Dim DB As String = Regex.Match(SystemConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
-            Dim DB_Pass As String = Regex.Match(PassConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
-            Dim DB_Estuder As String = Regex.Match(EstuderConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
+            Dim DB As String = Regex.Match(CONFIG.SystemConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
+            Dim DB_Pass As String = Regex.Match(CONFIG.PassConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
+            Dim DB_Estuder As String = Regex.Match(CONFIG.EstuderConnectionString, "(\w+){1}(?=;)").Value.Replace("database=", String.Empty)
             strQuery.AppendLine("SELECT  ")
             ' sys.database_files.size counts 8 KB pages. For example, 12800 pages * 8.0 / 1024 =
             ' 100 MB.
@@ -88,7 +88,7 @@ Public Class CLS_ProductsProcess
             strQuery.AppendLine(String.Empty)
             ' Convert.ToInt32 rounds the decimal MB to a whole number, so the total is a sum of
             ' rounded values.
-            Data = Convert.ToInt32(ExecuteScalar(strQuery.ToString, SystemConnectionString))
+            Data = Convert.ToInt32(ExecuteScalar(strQuery.ToString, CONFIG.SystemConnectionString))
 
             ' Define a StringBuilder for Pass
             Dim strQueryPass As New StringBuilder("SELECT  ")
@@ -100,7 +100,7 @@ Public Class CLS_ProductsProcess
             strQueryPass.AppendLine(String.Empty)
             ' All three queries run on the system connection and use three-part names. The Pass
             ' and Estuder databases must be on the same server and readable by that login.
-            DataPass = Convert.ToInt32(ExecuteScalar(strQueryPass.ToString, SystemConnectionString))
+            DataPass = Convert.ToInt32(ExecuteScalar(strQueryPass.ToString, CONFIG.SystemConnectionString))
 
             'Define a StringBuilder for Estuder
             Dim strQueryEstuder As New StringBuilder("SELECT  ")
@@ -110,7 +110,7 @@ Public Class CLS_ProductsProcess
             strQueryEstuder.AppendFormat("[{0}].sys.database_files ", DB_Estuder)
             strQueryEstuder.AppendLine(";")
             strQueryEstuder.AppendLine(String.Empty)
-            DataEstuder = Convert.ToInt32(ExecuteScalar(strQueryEstuder.ToString, SystemConnectionString))
+            DataEstuder = Convert.ToInt32(ExecuteScalar(strQueryEstuder.ToString, CONFIG.SystemConnectionString))
 
             Return Data + DataEstuder + DataPass
 
@@ -157,11 +157,11 @@ Public Class CLS_ProductsProcess
             Dim htable As New Hashtable
             ' The same parameter table is passed to all three calls.
             htable.Add("@BackupType", "1")
-            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, SystemConnectionString, 90)
+            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, CONFIG.SystemConnectionString, 90)
             Sys_BD = Convert.ToDouble(Regex.Match(Data.Tables(1)(0)("LastBackupSize"), "[\d,\.]+").Value)
-            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, EstuderConnectionString, 90)
+            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, CONFIG.EstuderConnectionString, 90)
             Estuder_BD = Convert.ToDouble(Regex.Match(Data.Tables(1)(0)("LastBackupSize").ToString, "[\d,\.]+").Value)
-            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, PassConnectionString, 90)
+            Data = GetDataSetFromStoredProcedure("USP_CheckSizeBackup", htable, CONFIG.PassConnectionString, 90)
             Pass_BD = Convert.ToDouble(Regex.Match(Data.Tables(1)(0)("LastBackupSize").ToString, "[\d,\.]+").Value)
             ' The three values are summed before dividing. For example, 1024 + 2048 + 0 gives 3.0.
             Return Math.Round(((Sys_BD + Estuder_BD + Pass_BD) / 1024), 2)
@@ -197,7 +197,7 @@ Public Class CLS_ProductsProcess
             dt.Columns.Add("vCurrent", GetType(String))
             dt.Columns.Add("vAvailable", GetType(String))
 
-            Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = SystemConnectionString}
+            Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = CONFIG.SystemConnectionString}
 
             Dim pListaProductos As List(Of CLS_ProductoSatelliteInfo) = daoProductos.GetProductos
 
@@ -307,7 +307,7 @@ Public Class CLS_ProductsProcess
             ' turns that into False, the same as a service or save failure. Rows saved before a
             ' failure are not rolled back.
             If Products.Count > 0 Then
-                Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = SystemConnectionString}
+                Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = CONFIG.SystemConnectionString}
 
                 For Each prod As CLS_ProductoSatelliteInfo In Products
                     daoProductos.SaveByName(prod)
@@ -332,7 +332,7 @@ Public Class CLS_ProductsProcess
             ' Nothing from GetLastProducts, a service error and a save error all end as False.
             ' Earlier saves stay.
             If Products.Count > 0 Then
-                Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = SystemConnectionString}
+                Dim daoProductos As New CLS_ProductoSatelliteBAL With {.ConnectionString = CONFIG.SystemConnectionString}
 
                 For Each prod As CLS_ProductoSatelliteInfo In Products
                     daoProductos.SaveVersionByName(prod)

@@ -412,7 +412,7 @@ Public Class DownloadSatellitesXtraUserControl
             If response.ResponseExceptionInfo IsNot Nothing Then
                 Throw New Exception(String.Format("Error en el servicio web ({0}): {1}", response.ResponseExceptionInfo.Status, response.ResponseExceptionInfo.Message))
             End If
-            Using XmlCopy As New Data.DataSet()
+            Using XmlCopy As New System.Data.DataSet()
                 Using reader As New StringReader(response.ResponseString)
                     Using xmlReader As XmlReader = XmlReader.Create(reader, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing})
                         XmlCopy.ReadXml(xmlReader)

@@ -10,7 +10,6 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports LORVAVEX.PROCNASA.Controls
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.GLOBAL
-Imports CONFIG = LORVAVEX.PROCNASA.GLOBAL.CONFIG
 Imports Funciones = LORVAVEX.MINETRA.WinForms.Chk_Net.Classes.Funciones
 
 Namespace Controls

@@ -281,21 +281,21 @@ Partial Public Class UpdateProductsXtraUserControl
                             If _projectSatellites.Find(Function(x) x.Name.Equals(lic(grccLicVersionInstalada.FieldName).ToString(), StringComparison.OrdinalIgnoreCase)).Version = lic(grccSatellite.FieldName) Then
                                 ' The product status goes into the StartDateProduct column, which
                                 ' LoadData adds as Integer when the fetched table lacks it.
-                                lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.Available
+                                lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.Updated
                             Else
-                                lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.Expire
+                                lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.UpdateAvailable
                             End If
                         Next
 
                         Dim expireProduct As Boolean = False
                         For Each lic As DataRow In licenseProjects
-                            If Not IsDBNull(lic(grccLicVersionRequired.FieldName)) AndAlso lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.Expire Then
+                            If Not IsDBNull(lic(grccLicVersionRequired.FieldName)) AndAlso lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.UpdateAvailable Then
                                 expireProduct = True
                             End If
                         Next
 
                         ' A project counts as Expire if even one of its products does.
-                        row(grccProductStatus.FieldName) = If(expireProduct, Funciones.StatusProduct.Expire, Funciones.StatusProduct.Available)
+                        row(grccProductStatus.FieldName) = If(expireProduct, Funciones.StatusProduct.UpdateAvailable, Funciones.StatusProduct.Updated)
 
                     End If
 

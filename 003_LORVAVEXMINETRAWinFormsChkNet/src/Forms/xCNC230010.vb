@@ -303,7 +303,7 @@ Public Class xCNC230010
         Try
 
             ' Index 0 downloads SQL Express. Other versions only show a message.
-            If CreateProjectXtraUserControl1.SqlServerVersionRadioGroup.SelectedIndex = 0 Then
+            If CreateProjectXtraUserControl1.selectiveDatabaseCreation.SelectedIndex = 0 Then
                 Dim servername As String = CreateProjectXtraUserControl1.DownLoadSqlExpress()
 
                 If Not String.IsNullOrWhiteSpace(servername) Then
