@@ -12,7 +12,6 @@ using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.ExceptionService.DataLayer;
 using System.Windows.Forms;
-using OCFdLib.Serialize;
 using Oracle.ManagedDataAccess.Client;
 using LORVAVEX.MINETRA.CoreFoundation.ConnectionService.DataLayer;
 

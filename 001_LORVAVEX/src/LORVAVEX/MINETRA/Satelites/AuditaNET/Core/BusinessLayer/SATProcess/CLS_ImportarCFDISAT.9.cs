@@ -25,7 +25,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
     using LORVAVEX.PROCNASA.GLOBAL;
     using LORVAVEX.MINETRA.CoreFoundation.Log;
     using LORVAVEX.PROCNASA.BackgroundTask;
-    using CFDLib.Entities.Complementos.Recibos;
     using System.Data.OleDb;
     using CFDLib.Entities.Complementos.Nomina12;
     using CFDLib.Entities;

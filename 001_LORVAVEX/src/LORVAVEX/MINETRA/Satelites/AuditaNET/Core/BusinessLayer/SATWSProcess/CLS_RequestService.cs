@@ -8,7 +8,6 @@ using System.Xml;
 using System.Xml.Linq;
 using System.Net;
 using LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer;
-using CFDLib.v4.BusinessLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
 using LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer.SAT_WS;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataSource.SAT_WS.Process;

@@ -7,7 +7,6 @@ using LORVAVEX.PROCNASA.GLOBAL.Constants;
 using System.Linq;
 //DOCUMENTOS XML DE IMPORTACIÓN
 using CFDlibSerializer.Entities.Cfd32;
-using CFDlibSerializer.Functions;
 
 using System.Data.OleDb;
 using LORVAVEX.PROCNASA.GLOBAL.Satelites;

@@ -6,8 +6,6 @@ using System.Linq;
 using System.Windows.Forms;
 using System.Xml;
 using CFDlibSerializer.Entities;
-using CFDlibSerializer.Validation;
-using CFDLibPrint;
 using DevExpress.Utils;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.FirebirdLogic;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.PP_PROCESS.DataSets;
