@@ -1,0 +1,35 @@
+Namespace LORVAVEX.PROCNASA.Classes
+
+    ''' <summary>
+    ''' The tables of users (schema BOTS) that CLS_USUARIO, CLS_GROUP, CLS_PUESTO and CLS_DBMINETRA read
+    ''' and write: PASS_DATABASE for a project's Pass database, DBMINETRA_DATABASE for the corporate
+    ''' database; each runs as one batch. Passwords (CONTRASEÑA) are stored as Funciones.Codifica_ gives them.
+    ''' </summary>
+    Public NotInheritable Class UsersSchema
+
+        Private Sub New()
+        End Sub
+
+        Private Const TABLES As String =
+"CREATE TABLE BOTS.PUESTOS (IdPuesto INT IDENTITY(1,1) PRIMARY KEY, NombrePuesto NVARCHAR(100) NOT NULL, Active BIT NOT NULL DEFAULT 1{0});
+CREATE TABLE BOTS.USUARIOS (ID INT IDENTITY(1,1) PRIMARY KEY, LOGIN NVARCHAR(50) NOT NULL, [CONTRASEÑA] NVARCHAR(256) NOT NULL,
+    INICIALES NVARCHAR(20) NOT NULL, NOMBRE NVARCHAR(200) NULL, EMAIL NVARCHAR(200) NULL, IDGRUPO INT NULL, IDPUESTO INT NULL,
+    ACTIVO BIT NOT NULL DEFAULT 1{0});
+CREATE TABLE BOTS.USUARIOS_ADD (IdUsuario INT NOT NULL PRIMARY KEY REFERENCES BOTS.USUARIOS(ID), Documento NVARCHAR(400) NULL,
+    Firma NVARCHAR(400) NULL, Clave NVARCHAR(400) NULL);"
+
+        Public Shared ReadOnly PASS_DATABASE As String =
+"IF SCHEMA_ID('BOTS') IS NULL EXEC('CREATE SCHEMA BOTS');" & vbCrLf &
+"CREATE TABLE BOTS.GRUPOS (IdGroup INT IDENTITY(1,1) PRIMARY KEY, NombreGrupo NVARCHAR(100) NOT NULL);" & vbCrLf &
+String.Format(TABLES, String.Empty)
+
+        Public Shared ReadOnly DBMINETRA_DATABASE As String =
+"IF SCHEMA_ID('BOTS') IS NULL EXEC('CREATE SCHEMA BOTS');" & vbCrLf &
+"CREATE TABLE BOTS.GRUPOS (IdGroup INT IDENTITY(1,1) PRIMARY KEY, NombreGrupo NVARCHAR(100) NOT NULL, ProjectId INT NULL, LicenseSerial NVARCHAR(100) NULL);" & vbCrLf &
+String.Format(TABLES, ", LicenseSerial NVARCHAR(100) NULL") & vbCrLf &
+"CREATE TABLE BOTS.RELACION_IMPORT (Id INT IDENTITY(1,1) PRIMARY KEY, Iniciales NVARCHAR(20) NOT NULL, IdUsuario INT NOT NULL, IdGroup INT NOT NULL,
+    IdUsuarioDbMinetra INT NOT NULL, ProjectId INT NOT NULL, LicenseSerial NVARCHAR(100) NULL);"
+
+    End Class
+
+End Namespace
