@@ -85,7 +85,10 @@ namespace CFDlibSerializer.Entities.Cfd32
     {
         [XmlAttribute] public string calle { get; set; }
         [XmlAttribute] public string noExterior { get; set; }
+        [XmlAttribute] public string noInterior { get; set; }
         [XmlAttribute] public string colonia { get; set; }
+        [XmlAttribute] public string localidad { get; set; }
+        [XmlAttribute] public string referencia { get; set; }
         [XmlAttribute] public string municipio { get; set; }
         [XmlAttribute] public string estado { get; set; }
         [XmlAttribute] public string pais { get; set; }

@@ -173,6 +173,6 @@ namespace CFDlibSerializer.Entities.Cfd40
     public class ComprobanteComplemento
     {
         [XmlAnyElement]
-        public List<XmlElement> Any { get; set; }
+        public XmlElement[] Any { get; set; }
     }
 }

@@ -8,7 +8,7 @@ using LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects;
 using System.Data;
 using System.Collections.Generic;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
 using System.IO;
 using System;

@@ -9,7 +9,7 @@ using LORVAVEX.PROCNASA.DataAccess;
 using CFDLib.Entities.Complementos.Nomina12;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
 using static LORVAVEX.PROCNASA.Funciones;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {

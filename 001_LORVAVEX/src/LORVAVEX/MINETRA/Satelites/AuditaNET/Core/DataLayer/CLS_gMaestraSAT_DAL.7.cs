@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 
 using LORVAVEX.PROCNASA;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
 

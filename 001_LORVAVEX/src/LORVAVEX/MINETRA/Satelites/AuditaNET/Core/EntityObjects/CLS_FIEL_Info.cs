@@ -1,5 +1,5 @@
 using LORVAVEX.IO;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.SECURITY.Cryptography;
 using Org.BouncyCastle.Crypto;
 using Org.BouncyCastle.Pkcs;

@@ -1,4 +1,4 @@
-namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Resources
+namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Reports
 {
     using System.ComponentModel;
     using System.Windows.Forms;

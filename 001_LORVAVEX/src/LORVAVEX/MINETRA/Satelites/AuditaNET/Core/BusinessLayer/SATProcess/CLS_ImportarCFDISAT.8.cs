@@ -6,7 +6,7 @@ using System.Web;
 using System.Web.Services.Protocols;
 using System.Collections.Generic;
 using System.ServiceModel;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using DevExpress.XtraEditors;
 using LORVAVEX.MINETRA.ClientLayer;
 using LORVAVEX.MINETRA.ClientLayer.SATProcess;

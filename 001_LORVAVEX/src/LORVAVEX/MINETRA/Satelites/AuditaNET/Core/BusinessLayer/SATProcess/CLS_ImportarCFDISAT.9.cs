@@ -22,7 +22,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer;
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
-    using LORVAVEX.PROCNASA.GLOBAL;
+    using static LORVAVEX.PROCNASA.GLOBAL;
     using LORVAVEX.MINETRA.CoreFoundation.Log;
     using LORVAVEX.PROCNASA.BackgroundTask;
     using System.Data.OleDb;

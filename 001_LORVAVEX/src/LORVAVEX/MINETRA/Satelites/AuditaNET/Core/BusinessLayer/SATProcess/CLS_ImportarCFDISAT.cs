@@ -16,7 +16,7 @@ using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.QuerysSales;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Utils;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.PROCNASA.GLOBAL.BusinessLayer;
 using LORVAVEX.PROCNASA.GLOBAL.DataLayer.Updates;
 using LORVAVEX.PROCNASA.GLOBAL.EntityObjects;

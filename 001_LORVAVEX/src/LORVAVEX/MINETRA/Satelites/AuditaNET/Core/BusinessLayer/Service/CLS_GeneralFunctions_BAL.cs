@@ -1,6 +1,6 @@
 using System.Diagnostics;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using System.ServiceProcess;
 
 using System;

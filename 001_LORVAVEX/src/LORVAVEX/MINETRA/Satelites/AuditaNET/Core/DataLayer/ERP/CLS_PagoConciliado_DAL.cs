@@ -15,7 +15,7 @@ using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
 using LORVAVEX.PROCNASA.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.PROCNASA.DataAccess;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects;
 using LORVAVEX.CFDI.BusinessLayer;
 using LORVAVEX.CFDI.DataLayer;

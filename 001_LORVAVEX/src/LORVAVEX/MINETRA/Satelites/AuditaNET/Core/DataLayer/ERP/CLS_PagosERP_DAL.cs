@@ -14,7 +14,7 @@ using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.ERP;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.PROCNASA.BackgroundTask;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP

@@ -5,7 +5,7 @@ using System.Data;
 using System;
 using System.Windows.Forms;
 using System.Linq;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion
 {

@@ -1,7 +1,7 @@
 using CFDlibSerializer.Entities.Cfd33;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.SatCatalogos;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Data.GenericDataSets;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using System;
 using System.Data;
 using System.Linq;

@@ -4,7 +4,7 @@ using System.Data;
 using System.Windows.Forms;
 
 using LORVAVEX.PROCNASA.DTO;
-using LORVAVEX.PROCNASA.GLOBAL;
+using static LORVAVEX.PROCNASA.GLOBAL;
 using CFDlibSerializer.Entities.Cfd40;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion
