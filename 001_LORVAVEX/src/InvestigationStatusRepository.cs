@@ -14,7 +14,6 @@ using LORVAVEX.PROCNASA.BusinessLayer;
 using static LORVAVEX.PROCNASA.GLOBAL;
 
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using static LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
 

@@ -1,9 +1,6 @@
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLogic;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
 using System.Data.SqlClient;
-using LORVAVEX.MINETRA.Arquitectura.Data;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessObjects;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer

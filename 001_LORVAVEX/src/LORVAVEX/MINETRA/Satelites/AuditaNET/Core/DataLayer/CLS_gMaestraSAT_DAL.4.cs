@@ -4,8 +4,6 @@ using System.Linq;
 using System.Text;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.Common;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.Query;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.Common;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
 using CFDLib.Entities.Complementos.Nomina12;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;

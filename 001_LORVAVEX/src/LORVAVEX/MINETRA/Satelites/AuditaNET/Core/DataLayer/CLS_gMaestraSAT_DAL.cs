@@ -5,7 +5,6 @@ using System.Data;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
-using LORVAVEX.MINETRA.CoreFoundation.Common.Logic;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.PROCNASA;
 

@@ -1,6 +1,4 @@
-using LORVAVEX.IO;
 using static LORVAVEX.PROCNASA.GLOBAL;
-using LORVAVEX.SECURITY.Cryptography;
 using Org.BouncyCastle.Crypto;
 using Org.BouncyCastle.Pkcs;
 using Org.BouncyCastle.Security;

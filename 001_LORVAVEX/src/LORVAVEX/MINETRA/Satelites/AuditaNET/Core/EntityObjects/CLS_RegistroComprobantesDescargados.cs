@@ -1,6 +1,4 @@
 using System;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.Base;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Clases;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects
 {

@@ -1,5 +1,3 @@
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.Base;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Clases;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects
 {

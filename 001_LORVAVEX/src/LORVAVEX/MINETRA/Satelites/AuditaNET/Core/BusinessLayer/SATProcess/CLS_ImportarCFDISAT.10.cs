@@ -4,24 +4,9 @@ using System;
 using System.Collections.Generic;
 using System.Xml;
 using System.Xml.Schema;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Cryptography;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Generic;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess.Queries;
-using MINETRABusinessEngine.ValesDespensa;
-using MINETRAInfrastructure;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SAT.SecurityServiceSAT;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATLoad.Informative;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer.Generic;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer.Security;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer.Generic;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer.Generic.Queries;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.AccountInformation.Demographic;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.AccountInformation.Fiscal;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATLoad.Informative.Tareas;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATLoad.Informative.Comun;
 using System.Windows.Forms;
 #endregion
 

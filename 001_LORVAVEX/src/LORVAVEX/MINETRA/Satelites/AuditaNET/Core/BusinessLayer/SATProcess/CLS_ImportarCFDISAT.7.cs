@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
-using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer.gWSOLHDESCARGASLectura;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess {

@@ -1,4 +1,3 @@
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Utils;
 using System;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Articulo69

@@ -1,5 +1,3 @@
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Utils;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Configuracion;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Articulo69
 {

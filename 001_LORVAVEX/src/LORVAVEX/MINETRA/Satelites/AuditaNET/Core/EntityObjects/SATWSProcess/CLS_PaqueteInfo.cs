@@ -1,4 +1,3 @@
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Utils;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess
 {

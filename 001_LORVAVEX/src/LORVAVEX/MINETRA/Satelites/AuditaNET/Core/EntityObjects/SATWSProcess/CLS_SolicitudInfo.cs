@@ -1,5 +1,4 @@
 using System;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Utils;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess
 {

@@ -1,6 +1,4 @@
 using CFDlibSerializer.Entities.Cfd33;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.SatCatalogos;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Data.GenericDataSets;
 using static LORVAVEX.PROCNASA.GLOBAL;
 using System;
 using System.Data;

@@ -7,16 +7,10 @@ using System.Windows.Forms;
 using System.Xml;
 using CFDlibSerializer.Entities;
 using DevExpress.Utils;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.FirebirdLogic;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.PP_PROCESS.DataSets;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.SYSTEM_CORE;
 using DevExpress.XtraEditors;
 using LORVAVEX.PROCNASA;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SYSTEM_PROCESS.SystemCore;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.RH_PROCESS.DataSets;
 using System.Xml.Serialization;
 using CFDLib;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SYSTEM_PROCESS.SystemSettings;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion

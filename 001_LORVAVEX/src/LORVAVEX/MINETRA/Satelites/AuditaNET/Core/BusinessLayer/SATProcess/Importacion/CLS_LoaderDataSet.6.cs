@@ -3,7 +3,6 @@ using System.Xml;
 using System.Data;
 using System.Windows.Forms;
 
-using LORVAVEX.PROCNASA.DTO;
 using static LORVAVEX.PROCNASA.GLOBAL;
 using CFDlibSerializer.Entities.Cfd40;
 

@@ -3,7 +3,6 @@
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.ComercioExterior
 {
 	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
-	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
 	
 	public class CLS_DomicilioReceptorSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Complementos.CLS_DomicilioReceptor
 	{

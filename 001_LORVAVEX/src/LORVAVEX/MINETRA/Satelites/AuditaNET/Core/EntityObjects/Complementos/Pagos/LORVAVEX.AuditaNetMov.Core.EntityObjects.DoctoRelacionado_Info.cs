@@ -2,7 +2,6 @@
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.Pagos
 {
-	using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.Json;
 	
 	public class CLS_DoctoRelacionadoSATInfo : LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_DoctoRelacionado
 	{
