@@ -648,7 +648,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                             if (item == null) { continue; }
 
                             sqlBulkCopy.DestinationTableName = item.BookDestinoInterno;
-                            item.Detalle?.ForEach(field => sqlBulkCopy.ColumnMappings.Add(field.FieldDestino, field.FieldDestino));
+                            item.Detalle?.ForEach(field => sqlBulkCopy.ColumnMappings.Add(field.CampoDestino, field.CampoDestino));
                             sqlBulkCopy.BulkCopyTimeout = 9999;
                             sqlBulkCopy.WriteToServer(dt);
                             if (!item.BookOrigen.Contains(StringLookup.wk(996495573)))
@@ -696,7 +696,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                             if (item == null) { continue; }
                             sqlBulkCopy.DestinationTableName = item.BookDestinoInterno;
                             
-                            item.Detalle?.ForEach(field => sqlBulkCopy.ColumnMappings.Add(field.FieldDestino, field.FieldDestino));                          
+                            item.Detalle?.ForEach(field => sqlBulkCopy.ColumnMappings.Add(field.CampoDestino, field.CampoDestino));                          
                             sqlBulkCopy.BulkCopyTimeout = 9999;
                             
                             sqlBulkCopy.WriteToServer(dt);
