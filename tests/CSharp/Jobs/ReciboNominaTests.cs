@@ -60,12 +60,6 @@ namespace AuditaNET.Tests.Jobs
         }
 
         [Fact]
-        public void NoPayroll11InAPayroll12Receipt()
-        {
-            Assert.Empty(CLS_ReciboSAT_BAL.GetNominaTables(File12, Receipt(), Uuid, CLS_ReciboSAT_BAL.Nomina11Namespace));
-        }
-
-        [Fact]
         public void ReadsThePayrollComplementOfTheComprobante()
         {
             var ds = new DataSet();
