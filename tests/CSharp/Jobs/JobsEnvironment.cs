@@ -25,7 +25,10 @@ namespace AuditaNET.Tests.Jobs
             }
         }
 
-        /// <summary>Starts, once, the stand-in services of the SAT (8704-8707) and of the Article 69 list (8708).</summary>
+        /// <summary>
+        /// Starts, once, the stand-in services of the SAT (8704-8707) and of the Article 69 list (8708), on ports 18704-18708
+        /// (Data/Jobs.config) so that a stand-in server already running on their own ports does not answer the tests.
+        /// </summary>
         public static void StartStandIns()
         {
             lock (Gate)
@@ -44,7 +47,7 @@ namespace AuditaNET.Tests.Jobs
                     var service = Activator.CreateInstance(type);
                     var handle = type.GetMethod("Handle");
                     var listener = new HttpListener();
-                    listener.Prefixes.Add((string)type.GetProperty("Prefix").GetValue(service, null));
+                    listener.Prefixes.Add(((string)type.GetProperty("Prefix").GetValue(service, null)).Replace(":87", ":187"));
                     listener.Start();
                     new Thread(() =>
                     {
