@@ -4,11 +4,13 @@ Imports LORVAVEX.PROCNASA.DataAccess
 Namespace LORVAVEX.PROCNASA.BusinessLayer
 
     ''' <summary>
-    ''' The connection to the corporate database (DbMinetra), kept in the program's folder in the
-    ''' XML file named after the configuration (for example My_MINETRA.xml), each value encrypted.
+    ''' A connection to the corporate database (DbMinetra), kept under its name (for example CORP or
+    ''' My_MINETRA) as one row of ConfigCorp.xml in the program's folder or the folder given, each
+    ''' value encrypted.
     ''' </summary>
     Public Class CLS_ConfigCorp
 
+        Public Const FILE_NAME As String = "ConfigCorp.xml"
         Private Const TABLE_NAME As String = "ConfigCorp"
 
         Public Sub New()
@@ -16,10 +18,16 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
         End Sub
 
         Public Sub New(ByVal ConfigName As String)
+            Me.New(ConfigName, AppDomain.CurrentDomain.BaseDirectory)
+        End Sub
+
+        Public Sub New(ByVal ConfigName As String, ByVal Path As String)
             Me.ConfigName = ConfigName
+            Me.Path = Path
         End Sub
 
         Public Property ConfigName As String
+        Public Property Path As String
         Public Property DbMinetraServer As String = String.Empty
         Public Property DbMinetraUser As String = String.Empty
         Public Property DbMinetraPassword As String = String.Empty
@@ -28,7 +36,7 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
         ''' <summary>The full name of the configuration file.</summary>
         Public ReadOnly Property FileName As String
             Get
-                Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ConfigName & ".xml")
+                Return IO.Path.Combine(Me.Path, FILE_NAME)
             End Get
         End Property
 
@@ -38,7 +46,7 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
             End Get
         End Property
 
-        ''' <summary>Reads the connection from the configuration file.</summary>
+        ''' <summary>Reads the connection kept under ConfigName; the values stay empty when the file has none.</summary>
         Public Sub Read()
             If Not File.Exists(FileName) Then
                 Throw New FileNotFoundException(String.Format("No se encontró el archivo de configuración {0}", FileName), FileName)
@@ -46,12 +54,16 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
             Using oData As New DataSet()
                 oData.ReadXml(FileName)
                 Dim oTable As DataTable = oData.Tables(TABLE_NAME)
-                If oTable Is Nothing OrElse oTable.Rows.Count = 0 Then Exit Sub
-                Dim oRow As DataRow = oTable.Rows(0)
-                DbMinetraServer = CLS_Encryption.Decrypt(oRow("DbMinetraServer").ToString())
-                DbMinetraUser = CLS_Encryption.Decrypt(oRow("DbMinetraUser").ToString())
-                DbMinetraPassword = CLS_Encryption.Decrypt(oRow("DbMinetraPassword").ToString())
-                DbMinetraDataBase = CLS_Encryption.Decrypt(oRow("DbMinetraDataBase").ToString())
+                If oTable Is Nothing OrElse Not oTable.Columns.Contains("Name") Then Exit Sub
+                For Each oRow As DataRow In oTable.Rows
+                    If String.Equals(oRow("Name").ToString(), ConfigName, StringComparison.OrdinalIgnoreCase) Then
+                        DbMinetraServer = CLS_Encryption.Decrypt(oRow("DbMinetraServer").ToString())
+                        DbMinetraUser = CLS_Encryption.Decrypt(oRow("DbMinetraUser").ToString())
+                        DbMinetraPassword = CLS_Encryption.Decrypt(oRow("DbMinetraPassword").ToString())
+                        DbMinetraDataBase = CLS_Encryption.Decrypt(oRow("DbMinetraDataBase").ToString())
+                        Exit For
+                    End If
+                Next
             End Using
         End Sub
 
