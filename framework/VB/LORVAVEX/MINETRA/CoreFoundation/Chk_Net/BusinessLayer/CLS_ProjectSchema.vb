@@ -35,7 +35,7 @@ IF OBJECT_ID(N'dbo.ProjectLicense', N'U') IS NULL
         LicenseId INT NOT NULL, ClientId INT NOT NULL, SerialKey NVARCHAR(50) NULL, LicenseKey NVARCHAR(200) NULL,
         MaximumProjects INT NOT NULL, MaximumUsers INT NOT NULL, ExpirationDate DATETIME NULL, SavedDate DATETIME NOT NULL DEFAULT GETDATE());"
 
-        ''' <summary>DbMinetra (corporate) database: the projects of every licence of the company.</summary>
+        ''' <summary>DbMinetra (corporate) database: the projects and the licences of the company.</summary>
         Friend Const MinetraSchema As String =
 "IF OBJECT_ID(N'dbo.Projects', N'U') IS NULL
     CREATE TABLE dbo.Projects (Consecutivo INT IDENTITY(1,1) PRIMARY KEY, Id INT NOT NULL, ClientId INT NOT NULL,
@@ -43,7 +43,11 @@ IF OBJECT_ID(N'dbo.ProjectLicense', N'U') IS NULL
         EbookServer NVARCHAR(200) NULL, EbookUser NVARCHAR(100) NULL, EbookPassword NVARCHAR(100) NULL, EbookDatabase NVARCHAR(128) NULL,
         EstuderServer NVARCHAR(200) NULL, EstuderUser NVARCHAR(100) NULL, EstuderPassword NVARCHAR(100) NULL, EstuderDatabase NVARCHAR(128) NULL,
         PasswordServer NVARCHAR(200) NULL, PasswordUser NVARCHAR(100) NULL, PasswordPassword NVARCHAR(100) NULL, PasswordDatabase NVARCHAR(128) NULL,
-        Exe_Version NVARCHAR(50) NULL, IdSerial INT NOT NULL, LicenseObjectId NVARCHAR(200) NULL, LicenseSerial NVARCHAR(50) NULL);"
+        Exe_Version NVARCHAR(50) NULL, IdSerial INT NOT NULL, LicenseObjectId NVARCHAR(200) NULL, LicenseSerial NVARCHAR(50) NULL);
+IF OBJECT_ID(N'dbo.Licenses', N'U') IS NULL
+    CREATE TABLE dbo.Licenses (SerialKey NVARCHAR(50) NOT NULL PRIMARY KEY, LicenseId INT NOT NULL, ClientId INT NOT NULL,
+        LicenseKey NVARCHAR(200) NULL, Email NVARCHAR(200) NULL, MaximumProjects INT NOT NULL, MaximumUsers INT NOT NULL,
+        ExpirationDate DATETIME NULL, SavedDate DATETIME NOT NULL DEFAULT GETDATE());"
 
     End Class
 
