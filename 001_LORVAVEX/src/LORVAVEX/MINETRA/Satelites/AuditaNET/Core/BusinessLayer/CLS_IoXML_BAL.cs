@@ -13,6 +13,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
     using CLS_gComprobanteInfo = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_gComprobanteInfo;
     using CLS_gComprobanteDetalleInfo = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_gComprobanteDetalleInfo;
     using CLS_ImpuestoProducto_Info = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_ImpuestoProducto_Info;
+    using EVRERA = LORVAVEX.PROCNASA;
 
     public class CLS_IoXML_BAL : CLS_IoXMLBAL
     {

@@ -263,7 +263,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         {
                             ComprobanteNomina.total = entity.TotalPercepciones - entity.TotalDeducciones;
                             ComprobanteNomina.subTotal = entity.TotalPercepciones;
-                            string query = base.BuildNomina12String(MaestraInfo, ComprobanteHeaderTableName, entity, gReciboSATTablename, ComprobanteNomina);
+                            string query = BuildNomina12String(MaestraInfo, ComprobanteHeaderTableName, entity, gReciboSATTablename, ComprobanteNomina);
                             sQuery.AppendLine(query);
                         }
                     }

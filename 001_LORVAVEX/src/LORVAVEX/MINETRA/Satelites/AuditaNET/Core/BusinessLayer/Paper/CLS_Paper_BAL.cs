@@ -12,6 +12,7 @@ using LORVAVEX.MINETRA.Zalrevik.Core.EntityObjects;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
+using EVRERA = LORVAVEX.PROCNASA;
 
 
 

@@ -3,13 +3,11 @@ using System.Collections.Generic;
 using System.Data;
 using static LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion;
-using LORVAVEX.PROCNASA.GLOBAL.Constants;
 using System.Linq;
 //DOCUMENTOS XML DE IMPORTACIÓN
 using CFDlibSerializer.Entities.Cfd32;
 
 using System.Data.OleDb;
-using LORVAVEX.PROCNASA.GLOBAL.Satelites;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion
 {
