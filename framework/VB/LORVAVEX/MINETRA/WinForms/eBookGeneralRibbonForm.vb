@@ -7,7 +7,7 @@ Namespace LORVAVEX.MINETRA.WinForms
     ''' re-entrancy flag its handlers clear while they work and restore afterwards.
     ''' </summary>
     Public Class eBookGeneralRibbonForm
-        Inherits DevExpress.XtraEditors.XtraForm
+        Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
         Public bStart As Boolean = True
         Public bEnableEvents As Boolean = True
@@ -29,8 +29,15 @@ Namespace LORVAVEX.MINETRA.WinForms
         ''' <summary>The help page of the window.</summary>
         Public Property UrlDocumentation As String
 
+        ''' <summary>What the window is for, who wrote it and who changed it last, and when.</summary>
+        Public Property DescripcionFormulario As String
+        Public Property ProgramadorAutor As String
+        Public Property ProgramadorUltimaModificación As String
         Public Property FechaCreacionFormulario As Date
         Public Property FechaModificacionFormulario As Date
+
+        ''' <summary>Set by the windows' designers, beside UrlDocumentation.</summary>
+        Public Property AllowGenericDocumentation As Boolean
 
         Public Sub New()
             Me.GeneralSmallImageCollection = New DevExpress.Utils.ImageCollection(New System.ComponentModel.Container())
