@@ -22,7 +22,7 @@ using ComprobanteInfo = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.C
 using DAL = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess.CLS_SATProcess_DAL;
 using DBTools = LORVAVEX.PROCNASA.Funciones;
 using FuelStatementInfo = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.CLS_EstadoDeCuentaCombustibleInfo;
-using Global = LORVAVEX.PROCNASA.GLOBAL.CONFIG;
+using Global = LORVAVEX.PROCNASA.GLOBAL;
 using gMasterInfo = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_gMaestraInfo;
 using gMasterSATBAL = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.CLS_gMaestraSAT_BAL;
 using gMasterSATDAL = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.CLS_gMaestraSAT_DAL;
@@ -48,7 +48,7 @@ internal sealed partial class CfdiImporter
     {
         try
         {
-            bool isMisatix = Global.LicenseSerial.Contains(StringLookup.wk(996496283));
+            bool isMisatix = Global.CONFIG.LicenseSerial.Contains(StringLookup.wk(996496283));
             DAL dal = new DAL { IsMISATIX = isMisatix };
 
             DataTable BookTable(Predicate<SATBooks> match)

@@ -611,51 +611,51 @@ internal sealed partial class CfdiImporter
 
                                         if (i > 0)
                                         {
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows.Add(CloneRow(sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent, sATProcess_DAL.IdMaestra - 1));
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows.Add(CloneRow(sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent, sATProcess_DAL.IdMaestra - 1));
                                             ++sATProcess_DAL.IdMaestra;
 
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows.Add(CloneRow(sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent, sATProcess_DAL.IdComprobante - 1));
-                                            foreach (DataRow compdt in sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Select(string.Format("cve_Comprobante = '{0}' ", (sATProcess_DAL.IdComprobante - 1))))
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows.Add(CloneRow(sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent, sATProcess_DAL.IdComprobante - 1));
+                                            foreach (DataRow compdt in sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Select(string.Format("cve_Comprobante = '{0}' ", (sATProcess_DAL.IdComprobante - 1))))
                                             {
-                                                DataRow ComprobanteDET_DataRow_temp = sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.NewRow();
+                                                DataRow ComprobanteDET_DataRow_temp = sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.NewRow();
 
-                                                foreach (DataColumn dt_column in sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Columns)
+                                                foreach (DataColumn dt_column in sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Columns)
                                                 {
                                                     ComprobanteDET_DataRow_temp[dt_column.ColumnName] = compdt[dt_column.ColumnName];
                                                 }
 
-                                                sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows.Add(ComprobanteDET_DataRow_temp);
-                                                sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1].BeginEdit();
-                                                sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1][StringLookup.wk(996442011)] = sATProcess_DAL.IdComprobante;
-                                                sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1].EndEdit();
+                                                sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows.Add(ComprobanteDET_DataRow_temp);
+                                                sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1].BeginEdit();
+                                                sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1][StringLookup.wk(996442011)] = sATProcess_DAL.IdComprobante;
+                                                sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows[sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Rows.Count - 1].EndEdit();
                                             }
                                             ++sATProcess_DAL.IdComprobante;
 
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].BeginEdit();
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996426572)] = sATProcess_DAL.IdMaestra - 1;
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996441955)] = string.Format("{0}_{1}", gMaestraInfo_temp.uuid, i.ToString());
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].EndEdit();
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].BeginEdit();
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996426572)] = sATProcess_DAL.IdMaestra - 1;
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996441955)] = string.Format("{0}_{1}", gMaestraInfo_temp.uuid, i.ToString());
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].EndEdit();
                                         }
 
                                         //Update Maestra y Comprobante
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1].BeginEdit();
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["Concepto"] = Concepto;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996471647)] = cfdv3_2ComprobanteRecibosXML_temp.Conceptos[0].descripcion;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["fechaPago"] = dateTemp;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["numOperacion"] = numOperacionTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1].BeginEdit();
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["Concepto"] = Concepto;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996471647)] = cfdv3_2ComprobanteRecibosXML_temp.Conceptos[0].descripcion;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["fechaPago"] = dateTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["numOperacion"] = numOperacionTemp;
 
                                         if (i > 0)
-                                            sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996441955)] = string.Format("{0}_{1}", gMaestraInfo_temp.uuid, i.ToString());
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["subTotal"] = subtotalTemp;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["total"] = totalTemp;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996441877)] = Retenciones;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1].EndEdit();
+                                            sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996441955)] = string.Format("{0}_{1}", gMaestraInfo_temp.uuid, i.ToString());
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["subTotal"] = subtotalTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1]["total"] = totalTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1][StringLookup.wk(996441877)] = Retenciones;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Maestra).DataContent.Rows[sATProcess_DAL.IdMaestra - 1].EndEdit();
 
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].BeginEdit();
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1]["subTotal"] = subtotalTemp;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1]["total"] = totalTemp;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996441877)] = Retenciones;
-                                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].EndEdit();
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].BeginEdit();
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1]["subTotal"] = subtotalTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1]["total"] = totalTemp;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1][StringLookup.wk(996441877)] = Retenciones;
+                                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Rows[sATProcess_DAL.IdComprobante - 1].EndEdit();
 
                                         ++i;
                                     }
@@ -717,7 +717,7 @@ internal sealed partial class CfdiImporter
                             UpsertRow(currentUuid, sMessageError, false);
                         }
 
-                        DataRow BitacoraDataRow_temp = sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Bitacora).DataContent.NewRow();
+                        DataRow BitacoraDataRow_temp = sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Bitacora).DataContent.NewRow();
 
                         BitacoraDataRow_temp[StringLookup.wk(996442011)] = sATProcess_DAL.IdBitacora;
                         BitacoraDataRow_temp[StringLookup.wk(996426572)] = (string.IsNullOrEmpty(sMessageError)) ? sATProcess_DAL.IdMaestra - 1 : IdMaestra_Temp > 0 ? (-1 * IdMaestra_Temp) : 0;
@@ -747,7 +747,7 @@ internal sealed partial class CfdiImporter
                         BitacoraDataRow_temp[StringLookup.wk(996429040)] = GetRequestInfo().Id;
                         BitacoraDataRow_temp[StringLookup.wk(996426600)] = sMessageError;
 
-                        sATProcess_DAL.BooksList.Find(x => x.TableName == BooksNames.Bitacora).DataContent.Rows.Add(BitacoraDataRow_temp);
+                        sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Bitacora).DataContent.Rows.Add(BitacoraDataRow_temp);
                         ++sATProcess_DAL.IdBitacora;
                     }
                 }

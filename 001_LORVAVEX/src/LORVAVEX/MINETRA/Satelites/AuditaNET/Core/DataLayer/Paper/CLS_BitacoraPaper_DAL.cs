@@ -11,6 +11,7 @@ using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 {
     using m_FielBitacoraPaper = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper.CLS_BitacoraPaper_Info.FielNames;
+    using m_FielBitacoraPaperDET = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper.CLS_BitacoraPaperDet_Info.FielNames;
     public class CLS_BitacoraPaper_DAL
     {
         #region "Attributes"
@@ -24,7 +25,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 
         private string connectionString;
         private string HeaderTableName = string.Empty;
-        public CLS_BitacoraPaperDet_Info.FielNames m_FielBitacoraPaperDET = new CLS_BitacoraPaperDet_Info.FielNames();
 
         #endregion
 
