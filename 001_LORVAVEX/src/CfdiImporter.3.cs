@@ -424,7 +424,7 @@ internal sealed partial class CfdiImporter {
         }
     }
     private void RenameDuplicateRelation(object e, EventArgs f) {
-        DataRelation dataRelation = (DataRelation)((CollectionChangeEventArgs)f).Element;
+        DataRelation dataRelation = (DataRelation)((System.ComponentModel.CollectionChangeEventArgs)f).Element;
         dataRelation.ChildTable.TableName += this.pageIndex;
         dataRelation.RelationName += this.pageIndex;
         this.pageIndex++;
