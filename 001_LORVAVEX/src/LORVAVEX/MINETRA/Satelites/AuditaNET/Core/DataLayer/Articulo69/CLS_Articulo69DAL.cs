@@ -138,7 +138,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         {
             int id = 0;
             return Query(string.Format("SELECT RFCEmisorSAT AS RFC, MAX(RazonSocialEmisorSAT) AS RazonSocial FROM {0} WHERE RFCReceptorSAT = @rfc GROUP BY RFCEmisorSAT ORDER BY RFCEmisorSAT", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
-                .AsEnumerable().Select(r => new CLS_SupplierInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
+                .Rows.Cast<DataRow>().Select(r => new CLS_SupplierInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
         }
 
         /// <summary>
@@ -148,7 +148,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
         {
             int id = 0;
             return Query(string.Format("SELECT RFCReceptorSAT AS RFC, MAX(RazonSocialReceptorSAT) AS RazonSocial FROM {0} WHERE RFCEmisorSAT = @rfc GROUP BY RFCReceptorSAT ORDER BY RFCReceptorSAT", TableMaestra), new SqlParameter("@rfc", GetCompanyRFC()))
-                .AsEnumerable().Select(r => new ClientInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
+                .Rows.Cast<DataRow>().Select(r => new ClientInfo { Id = ++id, RFC = r["RFC"].ToString(), RazonSocial = r["RazonSocial"].ToString() }).ToList();
         }
 
         /// <summary>
