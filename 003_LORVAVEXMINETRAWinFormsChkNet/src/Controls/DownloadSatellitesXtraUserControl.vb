@@ -9,11 +9,11 @@ Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.DataLayer
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Classes
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
-Imports LORVAVEX.EVRERA
-Imports LORVAVEX.EVRERA.BackgroundTask
-Imports LORVAVEX.EVRERA.BusinessLayer
-Imports LORVAVEX.EVRERA.Controls
-Imports LORVAVEX.EVRERA.DataAccess
+Imports LORVAVEX.PROCNASA
+Imports LORVAVEX.PROCNASA.BackgroundTask
+Imports LORVAVEX.PROCNASA.BusinessLayer
+Imports LORVAVEX.PROCNASA.Controls
+Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace Controls
 Public Class DownloadSatellitesXtraUserControl
@@ -412,7 +412,7 @@ Public Class DownloadSatellitesXtraUserControl
             If response.ResponseExceptionInfo IsNot Nothing Then
                 Throw New Exception(String.Format("Error en el servicio web ({0}): {1}", response.ResponseExceptionInfo.Status, response.ResponseExceptionInfo.Message))
             End If
-            Using XmlCopy As New Data.DataSet()
+            Using XmlCopy As New System.Data.DataSet()
                 Using reader As New StringReader(response.ResponseString)
                     Using xmlReader As XmlReader = XmlReader.Create(reader, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing})
                         XmlCopy.ReadXml(xmlReader)

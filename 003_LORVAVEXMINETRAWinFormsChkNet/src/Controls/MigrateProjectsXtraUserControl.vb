@@ -10,7 +10,6 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports LORVAVEX.PROCNASA.Controls
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.GLOBAL
-Imports CONFIG = LORVAVEX.PROCNASA.GLOBAL.CONFIG
 Imports Funciones = LORVAVEX.MINETRA.WinForms.Chk_Net.Classes.Funciones
 
 Namespace Controls
@@ -587,7 +586,7 @@ Public Class MigrateProjectsXtraUserControl
     Private Sub LoadingRelations(ByVal sender As CLS_BackgroundCallBack)
         Try
             Dim i As Integer = 0
-            Dim services As New LORVAVEX.MINETRA.CoreFoundation.DbMinetraWS.Service()
+            Dim services As New DbMinetraWS.Service()
             Dim bal As New CLS_Project
 
             Call sender.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = UpdateProgressStart})

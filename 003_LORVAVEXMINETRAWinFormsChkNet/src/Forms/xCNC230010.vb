@@ -232,10 +232,10 @@ Public Class xCNC230010
                 SetProgramMessage("Configure los privilegios del Super-Usuario del Sistema....")
 
                 'Reset EBOOK Config System
-                LORVAVEX.EVRERA.GLOBAL.CONFIG = New LORVAVEX.EVRERA.BusinessLayer.CLS_Config99(My.Resources.Resource.Password)
+                LORVAVEX.PROCNASA.GLOBAL.CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99(My.Resources.Resource.Password)
                 ' The config is rebuilt and read from the stored data each time this page
                 ' validates.
-                LORVAVEX.EVRERA.GLOBAL.CONFIG.Read()
+                LORVAVEX.PROCNASA.GLOBAL.CONFIG.Read()
 
 
                 'first we validate the information in the fields of this control
@@ -303,7 +303,7 @@ Public Class xCNC230010
         Try
 
             ' Index 0 downloads SQL Express. Other versions only show a message.
-            If CreateProjectXtraUserControl1.SqlServerVersionRadioGroup.SelectedIndex = 0 Then
+            If CreateProjectXtraUserControl1.selectiveDatabaseCreation.SelectedIndex = 0 Then
                 Dim servername As String = CreateProjectXtraUserControl1.DownLoadSqlExpress()
 
                 If Not String.IsNullOrWhiteSpace(servername) Then
