@@ -265,9 +265,22 @@ Namespace DevExpress.XtraEditors
             Set(value As LabelAutoSizeMode)
                 _autoSizeMode = value
                 AutoSize = (value = LabelAutoSizeMode.Default OrElse value = LabelAutoSizeMode.Horizontal)
+                FitHeight()
             End Set
         End Property
         Private _autoSizeMode As LabelAutoSizeMode
+
+        ''' <summary>Vertical: the label keeps its width and grows or shrinks to the height of its wrapped text.</summary>
+        Private Sub FitHeight()
+            If _autoSizeMode = LabelAutoSizeMode.Vertical AndAlso Width > 0 Then
+                Height = TextRenderer.MeasureText(Text, Font, New Size(Width, Integer.MaxValue), TextFormatFlags.WordBreak).Height
+            End If
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            FitHeight()
+        End Sub
 
         ''' <summary>With AllowHtmlString, an &lt;href=...&gt; tag in the text is a link; a click on the label follows the first one.</summary>
         Protected Overrides Sub OnClick(e As EventArgs)

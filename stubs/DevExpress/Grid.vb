@@ -202,6 +202,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _focused As Integer = -1
         Private ReadOnly _unbound As New Dictionary(Of Tuple(Of Object, GridColumn), Object)
         Private _bindingList As IBindingList
+        Private _fields As PropertyDescriptorCollection = PropertyDescriptorCollection.Empty
         Friend _initializing As Boolean
 
         Public Property Name As String = ""
@@ -227,6 +228,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             _list = If(dataSource Is Nothing, New ArrayList, TryCast(ListBindingHelper.GetList(dataSource, ""), IList))
             If _list Is Nothing Then _list = New ArrayList
             _bindingList = TryCast(_list, IBindingList)
+            _fields = ListBindingHelper.GetListItemProperties(_list)
             If _bindingList IsNot Nothing Then AddHandler _bindingList.ListChanged, AddressOf OnListChanged
             Reorder()
             _focused = If(RowCount > 0, 0, -1)
@@ -243,6 +245,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If e.ListChangedType = ListChangedType.ItemChanged Then
                 ShowValues()
             Else
+                _fields = ListBindingHelper.GetListItemProperties(_list)
                 Reorder()
                 If _focused >= RowCount Then _focused = RowCount - 1
                 If _focused < 0 AndAlso RowCount > 0 Then _focused = 0
@@ -378,7 +381,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         ''' <summary>Unbound: an unbound type on a field the data source does not have.</summary>
         Private Function IsUnbound(column As GridColumn) As Boolean
             If column.UnboundType = UnboundColumnType.Bound Then Return False
-            Return ListBindingHelper.GetListItemProperties(_list).Find(column.FieldName.Split("."c)(0), True) Is Nothing
+            Return _fields.Find(column.FieldName.Split("."c)(0), True) Is Nothing
         End Function
 
         Friend Function ValueOf(row As Object, column As GridColumn) As Object

@@ -343,7 +343,7 @@ Namespace DevExpress.XtraWizard
 
         Private Sub CloseModalForm()
             Dim f = FindForm()
-            If f IsNot Nothing AndAlso f.Modal Then f.Close()
+            If f IsNot Nothing AndAlso f.Modal AndAlso f.DialogResult = DialogResult.None Then f.Close()
         End Sub
 
         Private Sub MoveTo(page As BaseWizardPage, direction As Direction)
