@@ -287,7 +287,7 @@ Namespace DevExpress.XtraEditors
             MyBase.OnClick(e)
             If Not AllowHtmlString Then Return
             Dim found = System.Text.RegularExpressions.Regex.Match(Text, "<href\s*=\s*""?([^"">]+)""?\s*>(.*?)</href>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            If found.Success Then RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs With {.Link = found.Groups(1).Value, .Text = found.Groups(2).Value})
+            If found.Success Then RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs With {.Link = found.Groups(1).Value})
         End Sub
     End Class
 

@@ -293,7 +293,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If rowHandle >= 0 AndAlso rowHandle < RowCount Then _focused = rowHandle
         End Sub
 
-        Public Function GetRow(rowHandle As Integer) As Object
+        Friend Function GetRow(rowHandle As Integer) As Object
             If rowHandle < 0 OrElse rowHandle >= RowCount Then Return Nothing
             Return _list(_order(rowHandle))
         End Function

@@ -188,8 +188,6 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItem
         Public Property ProgressViewStyle As ProgressViewStyle
         Public Property ShowTitle As Boolean
-        Public Property Minimum As Integer
-        Public Property Maximum As Integer = 100
     End Class
 
     Public Class RepositoryItemImageComboBox

@@ -87,7 +87,6 @@ Namespace DevExpress.Utils
     Public Class HyperlinkClickEventArgs
         Inherits EventArgs
         Public Property Link As String
-        Public Property Text As String
     End Class
 
     Public Delegate Sub HyperlinkClickEventHandler(sender As Object, e As HyperlinkClickEventArgs)

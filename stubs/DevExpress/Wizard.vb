@@ -32,14 +32,10 @@ Namespace DevExpress.XtraWizard
 
     Public Class WizardPageChangingEventArgs
         Inherits CancelEventArgs
-        Public Sub New(prevPage As BaseWizardPage, page As BaseWizardPage, direction As Direction)
-            Me.PrevPage = prevPage
+        Public Sub New(page As BaseWizardPage)
             Me.Page = page
-            Me.Direction = direction
         End Sub
-        Public ReadOnly Property PrevPage As BaseWizardPage
         Public ReadOnly Property Page As BaseWizardPage
-        Public ReadOnly Property Direction As Direction
     End Class
 
     Public Delegate Sub WizardPageChangingEventHandler(sender As Object, e As WizardPageChangingEventArgs)
@@ -284,7 +280,7 @@ Namespace DevExpress.XtraWizard
                 Return _selectedPage
             End Get
             Set(value As BaseWizardPage)
-                MoveTo(value, If(Pages.IndexOf(value) < SelectedPageIndex, Direction.Backward, Direction.Forward))
+                MoveTo(value)
             End Set
         End Property
 
@@ -300,7 +296,7 @@ Namespace DevExpress.XtraWizard
         ''' <summary>Moves to the next page without validating the current one.</summary>
         Public Sub SetNextPage()
             Dim i = SelectedPageIndex
-            If i + 1 < Pages.Count Then MoveTo(Pages(i + 1), Direction.Forward)
+            If i + 1 < Pages.Count Then MoveTo(Pages(i + 1))
         End Sub
 
         ''' <summary>Clicks Next (Finish on the last page).</summary>
@@ -311,7 +307,7 @@ Namespace DevExpress.XtraWizard
             page.RaisePageCommit()
             Dim i = Pages.IndexOf(page)
             If i + 1 < Pages.Count Then
-                MoveTo(Pages(i + 1), Direction.Forward)
+                MoveTo(Pages(i + 1))
             Else
                 Dim e As New CancelEventArgs
                 RaiseEvent FinishClick(Me, e)
@@ -323,7 +319,7 @@ Namespace DevExpress.XtraWizard
         Friend Sub OnBack()
             Dim i = SelectedPageIndex
             If i <= 0 OrElse Not _selectedPage.AllowBack Then Return
-            If Validated(_selectedPage, Direction.Backward) Then MoveTo(Pages(i - 1), Direction.Backward)
+            If Validated(_selectedPage, Direction.Backward) Then MoveTo(Pages(i - 1))
         End Sub
 
         ''' <summary>Clicks Cancel.</summary>
@@ -346,9 +342,9 @@ Namespace DevExpress.XtraWizard
             If f IsNot Nothing AndAlso f.Modal AndAlso f.DialogResult = DialogResult.None Then f.Close()
         End Sub
 
-        Private Sub MoveTo(page As BaseWizardPage, direction As Direction)
+        Private Sub MoveTo(page As BaseWizardPage)
             If page Is Nothing OrElse page Is _selectedPage Then Return
-            Dim e As New WizardPageChangingEventArgs(_selectedPage, page, direction)
+            Dim e As New WizardPageChangingEventArgs(page)
             RaiseEvent SelectedPageChanging(Me, e)
             If e.Cancel Then Return
             Show(page)
