@@ -166,6 +166,7 @@ Namespace DevExpress.XtraLayout
                     item.Caption.Location = New Point(c.Left, Math.Max(c.Top - 16, 0))
                 ElseIf item.TextLocation = Locations.Right Then
                     item.Caption.Location = New Point(c.Right + item.TextToControlDistance, c.Top + 3)
+                    item.Caption.AutoSize = True
                 Else
                     item.Caption.Location = New Point(Math.Max(c.Left - w - item.TextToControlDistance, 0), c.Top + 3)
                 End If
