@@ -27,8 +27,8 @@ Namespace Framework
             Listener.Prefixes.Add(CStr(CallByName(Service, "Prefix", CallType.Get)))
             Try
                 Listener.Start()
-            Catch ex As HttpListenerException
-                Listener = Nothing ' the stand-in already runs on its port
+            Catch ' the port is taken: the stand-in already runs there
+                Listener = Nothing
                 Return
             End Try
             Dim Worker As New Threading.Thread(
