@@ -15,9 +15,9 @@ Namespace App
 
         Friend Shared Function Project() As CLS_ProjectInfo
             Return New CLS_ProjectInfo With {.Id = 11, .ClientId = 3, .ConfigurationName = "Demo", .ProjectKey = "DEMO", .Exe_Version = "5.2.2.6", .LicenseSerial = Licence.SerialKey,
-                                             .PasswordServer = "127.0.0.1", .PasswordUser = "sa", .PasswordDatabase = "DemoPass",
-                                             .EstuderServer = "127.0.0.1", .EstuderUser = "sa", .EstuderDatabase = "DemoEstuder",
-                                             .EbookServer = "127.0.0.1", .EbookUser = "sa", .EbookDatabase = "DemoEbook"}
+                                             .PasswordServer = "127.0.0.1", .PasswordUser = "sa", .PasswordPassword = "clave", .PasswordDatabase = "DemoPass",
+                                             .EstuderServer = "127.0.0.1", .EstuderUser = "sa", .EstuderPassword = "clave", .EstuderDatabase = "DemoEstuder",
+                                             .EbookServer = "127.0.0.1", .EbookUser = "sa", .EbookPassword = "clave", .EbookDatabase = "DemoEbook"}
         End Function
 
         Private Shared Function OpenProjectManager() As xCNC180010

@@ -77,6 +77,12 @@ Namespace App
             Throw New InvalidOperationException("The wizard has no Next button.")
         End Sub
 
+        ''' <summary>Raises Activated, which Xvfb without a window manager never sends.</summary>
+        Friend Sub Activate(ByVal form As Form)
+            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {EventArgs.Empty})
+            Pump()
+        End Sub
+
         Friend Function SawText(ByVal part As String) As Boolean
             Return Seen.Any(Function(s) s IsNot Nothing AndAlso s.Contains(part))
         End Function

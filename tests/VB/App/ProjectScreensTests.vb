@@ -1,0 +1,60 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
+
+Namespace App
+
+    ''' <summary>The project screens the project manager opens, each opened as it opens them.</summary>
+    <Collection("003 screens")>
+    Public Class ProjectScreensTests
+
+        <Fact>
+        Public Sub NewProjectWizardTakesNameAndCodeAndMovesToTheDatabases()
+            Dim pageAfter As Object = Nothing, wanted As Object = Nothing
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC230010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            Screens.ClickNext(wizard.WizardControl)
+                            wizard.ProjectNameTextEdit.Text = "Nuevo"
+                            wizard.ProjectCodeTextEdit.Text = "NUEVO"
+                            Screens.ClickNext(wizard.WizardControl)
+                            pageAfter = wizard.WizardControl.SelectedPage
+                            wanted = wizard.WizardPage2
+                        End Sub)
+            Assert.Same(wanted, pageAfter)
+        End Sub
+
+        <Fact>
+        Public Sub CopyProjectReportsThatTheSourceDatabasesCannotBeReached()
+            Screens.Run(Sub()
+                            Dim dialog As New xCNC210010 With {.LicenseInfo = ProjectManagerTests.Licence, .SourceProjectInfo = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}
+                            dialog.GetNewProjectDefaultDatabase()
+                            dialog.SuggestDatabaseNames()
+                            Screens.Show(dialog)
+                            dialog.ctrlCreateProject.ProjectNameTextEdit.Text = "Copia"
+                            dialog.ctrlCreateProject.ProjectCodeTextEdit.Text = "COPIA"
+                            dialog.ctrlCreateProject.ServerTextEdit.Text = "127.0.0.1"
+                            dialog.ctrlCreateProject.PasswordTextEdit.Text = "clave"
+                            Screens.Reply = DialogResult.Yes
+                            dialog.btnCopy.PerformClick()
+                            Screens.Pump()
+                        End Sub)
+            Assert.Contains("xFrmProgress", Screens.Seen)
+            Assert.True(Screens.SawText("No se puede conectar a la base de datos [DemoPass]"), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
+        Public Sub RestoreWizardStaysOnTheDatabasesPageWhenTheyCannotBeRestored()
+            Dim pageAfter As Object = Nothing, wanted As Object = Nothing
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC260010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            Screens.ClickNext(wizard.RestoreDatabaseWizardControl)
+                            Screens.ClickNext(wizard.RestoreDatabaseWizardControl)
+                            pageAfter = wizard.RestoreDatabaseWizardControl.SelectedPage
+                            wanted = wizard.SelectDatabasesWizardPage
+                        End Sub)
+            Assert.Same(wanted, pageAfter)
+            Assert.True(Screens.SawText("Indique el servidor"), String.Join(" | ", Screens.Seen))
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports LORVAVEX.MINETRA.Chk_Net.BusinessLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
+
+Namespace App
+
+    ''' <summary>Products and satellites: the window, installing a satellite into a project, its key and the security code.</summary>
+    <Collection("003 screens")>
+    Public Class SatelliteScreensTests
+
+        Private Shared Sub RaiseClick(ByVal item As DevExpress.XtraEditors.Repository.RepositoryItem)
+            GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, New Object() {Nothing, EventArgs.Empty})
+            Screens.Pump()
+        End Sub
+
+        <Fact>
+        Public Sub ProductsWindowReportsThatItCannotReachTheProductsServer()
+            Screens.Run(Sub()
+                            ' The project manager reads the project's configuration before it opens the window.
+                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = New LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer.CLS_Project().GetConnectionStringsObject(ProjectManagerTests.Project())
+                            Screens.OnOpen(Of xCNC100014)(Sub(window)
+                                                              Screens.Activate(window)
+                                                              Screens.Pump(300)
+                                                          End Sub)
+                            Call New xCNC100014 With {.Project = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}.ShowDialog()
+                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = Nothing
+                        End Sub)
+            Assert.True(Screens.SawText("No se detectó una conexión a Internet."), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
+        Public Sub InstallListsTheAuditaNETSatelliteAndInstallsItIntoTheProject()
+            Dim listed As Object = Nothing
+            Screens.Run(Sub()
+                            Screens.OnOpen(Of xCNC250010)(Sub(dialog)
+                                                              dialog.RadioGroup1.SelectedIndex = 0
+                                                              dialog.AcceptSimpleButton.PerformClick()
+                                                          End Sub)
+                            Dim window = Screens.Show(New xCNC100013 With {.Project = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            Dim satellites = window.InstallSatellitesXtraUserControl1
+                            satellites.GCContent.DataSource = CLS_AppExtAssemblyInfo.GetAssemblies()
+                            Screens.Pump()
+                            listed = satellites.LdContent.GetFocusedRowCellValue(satellites.LcFileName)
+                            RaiseClick(satellites.RepositoryItemMemoEdit2)
+                        End Sub)
+            Assert.Equal("LORVAVEX.MINETRA.Satelites.AuditaNET.Core.CLS_AuditaNETAssemblyStructure", listed)
+            Assert.Contains("xCNC250010", Screens.Seen)
+            Assert.False(Screens.SawText("It was not possible to load the Assembly Object Istance."), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
+        Public Sub SerialKeyDialogRefusesAKeyTheLicenceServerDoesNotAccept()
+            Dim closedWith As DialogResult = DialogResult.None
+            Screens.Run(Sub()
+                            Dim dialog = Screens.Show(New xCNC240010 With {.ProgramCode = "AuditaNET", .ProjectId = 11, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            dialog.ValidateSatelliteSerialKeyXtraUserControl.txtSerialKey.Text = "1234 5678 9012 3456"
+                            Screens.Pump()
+                            dialog.btnRegisterKey.PerformClick()
+                            closedWith = dialog.DialogResult
+                        End Sub)
+            Assert.True(Screens.SawText("Número de serie no es válido"), String.Join(" | ", Screens.Seen))
+            Assert.NotEqual(DialogResult.OK, closedWith)
+        End Sub
+
+        <Fact>
+        Public Sub SecurityCodeIsSentToTheLicenceServerWhichRefusesIt()
+            Dim closedWith As DialogResult = DialogResult.None
+            Screens.Run(Sub()
+                            Dim dialog = Screens.Show(New xCNC200010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            dialog.SecurityCodeXtraUserControl1.txtroña2.Text = ProjectManagerTests.Licence.SecurityCode
+                            dialog.btnAccept.PerformClick()
+                            closedWith = dialog.DialogResult
+                        End Sub)
+            Assert.NotEqual(DialogResult.OK, closedWith)
+            Assert.True(Screens.SawText("rechaza la solicitud"), String.Join(" | ", Screens.Seen))
+        End Sub
+
+    End Class
+
+End Namespace
