@@ -211,6 +211,13 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer
 
         #region Utilerías
 
+        /// <summary>Formatos con los que el DAL escribe los datos que van a SQL Server.</summary>
+        protected static class Info_Data
+        {
+            /// <summary>Fecha y hora ISO 8601, que SQL Server lee igual con cualquier idioma o DATEFORMAT.</summary>
+            public const string SQL_fechaHora = "yyyy-MM-ddTHH:mm:ss";
+        }
+
         /// <summary>Corta el texto al largo de la columna.</summary>
         protected static string Truncate(string Value, int MaxLength)
         {
