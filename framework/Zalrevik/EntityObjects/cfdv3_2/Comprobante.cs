@@ -129,7 +129,10 @@ namespace LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2
     {
         [XmlAttribute] public string calle { get; set; }
         [XmlAttribute] public string noExterior { get; set; }
+        [XmlAttribute] public string noInterior { get; set; }
         [XmlAttribute] public string colonia { get; set; }
+        [XmlAttribute] public string localidad { get; set; }
+        [XmlAttribute] public string referencia { get; set; }
         [XmlAttribute] public string municipio { get; set; }
         [XmlAttribute] public string estado { get; set; }
         [XmlAttribute] public string pais { get; set; }
