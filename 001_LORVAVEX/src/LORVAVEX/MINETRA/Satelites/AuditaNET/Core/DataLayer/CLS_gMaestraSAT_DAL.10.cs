@@ -56,9 +56,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 
         /// <summary>
         /// Guarda un CFDI en los libros del SAT en una sola transacción: la maestra (por UUID, se cambia si ya está),
-        /// el encabezado y los conceptos del comprobante, sus impuestos, los del concepto, el complemento de pagos y,
+        /// el encabezado y los conceptos del comprobante, sus impuestos, el complemento de pagos y,
         /// con los scripts de sus piezas, la nómina (1.2 o 1.1), el comercio exterior, la addenda de número de orden,
         /// los vales de despensa y el estado de cuenta de combustible. IdgMaestra recibe el registro de la maestra.
+        /// Los impuestos por concepto (ImpuestoProductoTableName) los lleva a su libro CLS_ImpuestoProductoDAL desde los UUID importados.
         /// Devuelve el mensaje de error, o vacío si se guardó.
         /// </summary>
         public string Save2(CLS_gMaestraInfo MaestraInfo, CLS_gComprobanteInfo ComprobanteInfo,
@@ -98,7 +99,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 
                 IdgMaestra = SaveComprobante(maestra, MaestraInfo, ComprobanteInfo, ImpuestosTrasladados, ImpuestosRetenidos,
                     maestra.GetHeaderTableName(ImpuestosTrasladadosBookName), maestra.GetHeaderTableName(ImpuestosRetenidosBookName),
-                    ComprobanteHeaderTableName, ComprobanteDetailTableName, ImpuestoProductoTableName,
+                    ComprobanteHeaderTableName, ComprobanteDetailTableName,
                     PagoTableName, DoctoRelacionadoTableName, ImpuestosPagoTableName, RetencionTableName, TrasladoTableName, Pagos, scripts);
                 return string.Empty;
             }
@@ -120,7 +121,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
             {
                 CLS_MAESTRA maestra = new CLS_MAESTRA { ConnectionString = ConnectionString };
                 IdgMaestra = SaveComprobante(maestra, MaestraInfo, ComprobanteInfo, null, null, null, null,
-                    maestra.GetHeaderTableName(CLS_gComprobanteSAT_BookName), maestra.GetDetailTableName(CLS_gComprobanteSAT_BookName), null,
+                    maestra.GetHeaderTableName(CLS_gComprobanteSAT_BookName), maestra.GetDetailTableName(CLS_gComprobanteSAT_BookName),
                     PagoTableName, DoctoRelacionadoTableName, ImpuestosPagoTableName, RetencionTableName, TrasladoTableName, Pagos, null);
                 return string.Empty;
             }
@@ -136,7 +137,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         private int SaveComprobante(CLS_MAESTRA Maestra, CLS_gMaestraInfo MaestraInfo, CLS_gComprobanteInfo ComprobanteInfo,
             List<CLS_ImpuestosTrasladosInfo> ImpuestosTrasladados, List<CLS_ImpuestosRetencionesInfo> ImpuestosRetenidos,
             string ImpuestosTrasladadosTableName, string ImpuestosRetenidosTableName,
-            string ComprobanteHeaderTableName, string ComprobanteDetailTableName, string ImpuestoProductoTableName,
+            string ComprobanteHeaderTableName, string ComprobanteDetailTableName,
             string PagoTableName, string DoctoRelacionadoTableName, string ImpuestosPagoTableName, string RetencionTableName, string TrasladoTableName,
             List<CLS_PagoSATInfo> Pagos, List<string> Scripts)
         {
@@ -187,25 +188,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         if (ComprobanteInfo.Detalle != null && !string.IsNullOrEmpty(ComprobanteDetailTableName))
                         {
                             CLS_gComprobanteDetalleInfo.FieldNames dNames = new CLS_gComprobanteDetalleInfo.FieldNames();
-                            if (!string.IsNullOrEmpty(ImpuestoProductoTableName))
-                                DeleteBy(cn, tran, ImpuestoProductoTableName, FieldNames.ID, idComprobante);
                             foreach (CLS_gComprobanteDetalleInfo detalle in ComprobanteInfo.Detalle)
                             {
                                 InsertChild(cn, tran, ComprobanteDetailTableName, idComprobante, DetalleValues(detalle, dNames));
-                                if (detalle.Impuesto == null || string.IsNullOrEmpty(ImpuestoProductoTableName)) continue;
-                                foreach (CLS_ImpuestoProducto_Info impuesto in detalle.Impuesto)
-                                {
-                                    InsertChild(cn, tran, ImpuestoProductoTableName, idComprobante, new List<CLS_FieldValues>
-                                    {
-                                        new CLS_FieldValues("ClaveProdServ", detalle.ClaveProdServ),
-                                        new CLS_FieldValues("Tipo", impuesto.Tipo),
-                                        new CLS_FieldValues("Base", impuesto.Base, ModEnums.FieldType.Decimal),
-                                        new CLS_FieldValues("Impuesto", impuesto.Impuesto),
-                                        new CLS_FieldValues("TipoFactor", impuesto.TipoFactor),
-                                        new CLS_FieldValues("TasaOCuota", impuesto.TasaOCuota, ModEnums.FieldType.Decimal),
-                                        new CLS_FieldValues("Importe", impuesto.Importe, ModEnums.FieldType.Decimal)
-                                    });
-                                }
                             }
                         }
                     }
