@@ -8,8 +8,6 @@ using System.Collections.Generic;
 using System.ServiceModel;
 using static LORVAVEX.PROCNASA.GLOBAL;
 using DevExpress.XtraEditors;
-using LORVAVEX.MINETRA.ClientLayer;
-using LORVAVEX.MINETRA.ClientLayer.SATProcess;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;

@@ -10,22 +10,14 @@ using System.Security.Cryptography;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.REPORT;
 using System.ServiceModel.Channels;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.ReferenceData;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.ReferenceData.ENUM_GridLayoutColumns;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.ReferenceData.SQLSentences;
 using System.Web;
-using LORVAVEX.MINETRA.Common;
 using DevExpress.XtraEditors.Repository;
-using LORVAVEX.MINETRA.Comunes;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.FIEL;
 using System.Security;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.REPORT;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.ReferenceData.ENUMERACIONES;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess
 {
