@@ -236,7 +236,7 @@ internal sealed partial class CfdiImporter
 			comprobante2.subTotal = comprobante.SubTotal;
 			comprobante2.total = comprobante.Total;
 			comprobante2.Conceptos = new List<LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2.ComprobanteConcepto>();
-			LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.ComprobanteConcepto[] conceptos = comprobante.Conceptos;
+			var conceptos = comprobante.Conceptos;
 			foreach (LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.ComprobanteConcepto comprobanteConcepto in conceptos)
 			{
 				LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2.ComprobanteConcepto item = new LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2.ComprobanteConcepto
