@@ -1,5 +1,4 @@
 using LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects;
-using LORVAVEX.MINETRA.CoreFoundation.Estuder.DataSource;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -9,13 +8,12 @@ using System.Xml.Linq;
 using System.Net;
 using LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
-using LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer.SAT_WS;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataSource.SAT_WS.Process;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.RequestService;
 using LORVAVEX.PROCNASA.BusinessLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess
 {
+	using Service = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.RequestService.Service;
 	/// <summary>
 	/// Clase encargada de consumir los servicios web de la aplicación SAT Estuder
 	/// </summary>
