@@ -3,13 +3,10 @@ using System.IO;
 using System.Linq;
 using System.Xml;
 using LORVAVEX.PROCNASA;
-using LORVAVEX.MINETRA.Framework;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
-using LORVAVEX.MINETRA.TierDataAccess;
 using System.Data;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer;
-using ESAT.Cryptography;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
 using CFDlibSerializer;
 
