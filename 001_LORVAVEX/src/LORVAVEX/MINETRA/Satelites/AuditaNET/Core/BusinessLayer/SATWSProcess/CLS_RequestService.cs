@@ -17,7 +17,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess
 	/// <summary>
 	/// Clase encargada de consumir los servicios web de la aplicación SAT Estuder
 	/// </summary>
-	public class CLS_RequestService
+	public partial class CLS_RequestService
 	{
 		private WebProxy proxy;
 

@@ -400,8 +400,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         private void LoadProcesosVerificacion()
         {
             // Define los estatus de las solicitudes que se tomarán en cuenta
-            int[] aEstatus = new int[] { (int)CLS_SolicitudInfo.Estatus.Creada,
-                                         (int)CLS_SolicitudInfo.Estatus.Verificando,
+            int[] aEstatus = new int[] { (int)CLS_SolicitudInfo.Estatus.Nueva,
+                                         (int)CLS_SolicitudInfo.Estatus.EnProceso,
                                          (int)CLS_SolicitudInfo.Estatus.Aceptada,
                                          (int)CLS_SolicitudInfo.Estatus.Descargando };
 
@@ -590,7 +590,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                         int[] aEstatus = new int[] { (int)CLS_SolicitudInfo.Estatus.Terminada,
                                                      (int)CLS_SolicitudInfo.Estatus.Descargada,
                                                      (int)CLS_SolicitudInfo.Estatus.Descargando,
-                                                     (int)CLS_SolicitudInfo.Estatus.Extraida};
+                                                     (int)CLS_SolicitudInfo.Estatus.Extrayendo};
 
                         SolicitudESB oSolicitud = new SolicitudESB();
                         List<CLS_SolicitudInfo> lSolicitud = oSolicitud.GetEntityObjectByEstatus(aEstatus);

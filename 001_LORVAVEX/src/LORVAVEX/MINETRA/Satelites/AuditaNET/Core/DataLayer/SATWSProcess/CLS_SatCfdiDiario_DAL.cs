@@ -4,7 +4,6 @@ using System.Linq;
 using System.Data;
 using System.Data.SqlClient;
 using LORVAVEX.PROCNASA.DataAccess;
-using LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using Source.CORE.AuditaNET.Core.DataAccess.Properties;
@@ -55,12 +54,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
 
                 List<CLS_FieldValues> _FieldValues = new List<CLS_FieldValues>();
 
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Cantidad, CFDIDiarioInfo.Cantidad.ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.MasQuinientos, (CFDIDiarioInfo.MasQuinientos ? 1 : 0).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Cantidad, CFDIDiarioInfo.Cantidad.ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.MasQuinientos, (CFDIDiarioInfo.MasQuinientos ? 1 : 0).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));
 
                 return Functions.InsertinBook(BookName, _FieldValues, null, this.ConnectionString);
             }
@@ -83,10 +82,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
 
                 List<CLS_FieldValues> _FieldValues = new List<CLS_FieldValues>();
 
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Cantidad, CFDIDiarioInfo.Cantidad.ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.MasQuinientos, (CFDIDiarioInfo.MasQuinientos ? 1 : 0).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Cantidad, CFDIDiarioInfo.Cantidad.ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.MasQuinientos, (CFDIDiarioInfo.MasQuinientos ? 1 : 0).ToString(), ModEnums.FieldType.Int));
 
                 return Functions.UpdateinBook(BookName, _FieldValues, null, Convert.ToInt64(CFDIDiarioInfo.Id), this.ConnectionString);
 
@@ -106,8 +105,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
 
                 List<CLS_FieldValues> _FieldValues = new List<CLS_FieldValues>();
 
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));              
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));              
 
                 return Functions.UpdateinBook(BookName, _FieldValues, null, Convert.ToInt64(CFDIDiarioInfo.Id), this.ConnectionString);
 
@@ -131,10 +130,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
 
                 List<CLS_FieldValues> _FieldValues = new List<CLS_FieldValues>();
 
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));                
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
-                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldDefinition.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Fecha, CFDIDiarioInfo.Fecha.ToString(), ModEnums.FieldType.DateTime));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.TipoComprobante, ((Int32)CFDIDiarioInfo.TipoComprobante).ToString(), ModEnums.FieldType.Int));                
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.Estatus, ((Int32)CFDIDiarioInfo.Estatus).ToString(), ModEnums.FieldType.Int));
+                _FieldValues.Add(new CLS_FieldValues(CLS_SatCfdiDiarioInfo.FieldNames.IdSolicitud, CFDIDiarioInfo.IdSolicitud.ToString(), ModEnums.FieldType.Int));
 
                 return Functions.InsertinBook(BookName, _FieldValues, null, this.ConnectionString);
             }

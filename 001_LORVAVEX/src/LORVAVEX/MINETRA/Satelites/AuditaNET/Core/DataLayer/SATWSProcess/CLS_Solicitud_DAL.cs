@@ -530,7 +530,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
                 _QueryStr += string.Format("BEGIN TRY {0}", "\n");
                 _QueryStr += string.Format("  BEGIN TRANSACTION {0}", "\n");
                 _QueryStr += string.Format("      UPDATE {0} SET {1}=0 WHERE NUM_DOC={2} {3}", HeaderTableName, CLS_SolicitudInfo.PrioridadEnColaStr, Num_Doc, "\n");
-                _QueryStr += string.Format("      UPDATE {0} SET {1}={1}-1 WHERE {2} = {3} OR {2} = {4} {5}", HeaderTableName, CLS_SolicitudInfo.PrioridadEnColaStr, CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.EsperaDescarga, (int)CLS_SolicitudInfo.Estatus.ProcesandoEmitidos, "\n");
+                _QueryStr += string.Format("      UPDATE {0} SET {1}={1}-1 WHERE {2} = {3} OR {2} = {4} {5}", HeaderTableName, CLS_SolicitudInfo.PrioridadEnColaStr, CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.EsperaDescarga, (int)CLS_SolicitudInfo.Estatus.Descargando, "\n");
                 _QueryStr += string.Format("  COMMIT TRANSACTION {0}", "\n");
                 _QueryStr += string.Format("END TRY {0}", "\n");
                 _QueryStr += string.Format("BEGIN CATCH {0}", "\n");
@@ -574,10 +574,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
                 string _QueryStr = string.Format("SELECT NUM_DOC FROM {0} WHERE NUM_DOC>0", HeaderTableName);
 
                 string _Query = string.Empty;
-                _Query += string.Format(" AND ({0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.DescargandoPaquetes);
-                _Query += string.Format(" OR {0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.DescargaTerminada);
-                _Query += string.Format(" OR {0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.SolicitudCreada);
-                _Query += string.Format(" OR {0}={1})", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.Descargado);
+                _Query += string.Format(" AND ({0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.Descargando);
+                _Query += string.Format(" OR {0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.Descargada);
+                _Query += string.Format(" OR {0}={1}", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.Nueva);
+                _Query += string.Format(" OR {0}={1})", CLS_SolicitudInfo.EstatusAuditaNETStr, (int)CLS_SolicitudInfo.Estatus.Terminada);
 
                 if (!string.IsNullOrEmpty(SolicitudInfo.RFCEmisor)) _Query += string.Format(" AND {0}='{1}' ", CLS_SolicitudInfo.RFCEmisorStr, SolicitudInfo.RFCEmisor.Replace("'", "''"));
                 if (!string.IsNullOrEmpty(SolicitudInfo.RFCReceptor)) _Query += string.Format(" AND {0}='{1}' ", CLS_SolicitudInfo.RFCReceptorStr, SolicitudInfo.RFCReceptor.Replace("'", "''"));

@@ -2,7 +2,7 @@ using System;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess
 {
-	public class CLS_SolicitudInfo
+	public partial class CLS_SolicitudInfo
 	{
         public enum Estatus {
             Nueva = 0,
