@@ -10,10 +10,8 @@ using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using System.Data;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.ExceptionService.DataLayer;
 using System.Windows.Forms;
 using Oracle.ManagedDataAccess.Client;
-using LORVAVEX.MINETRA.CoreFoundation.ConnectionService.DataLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
@@ -62,7 +60,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 sbSQL.AppendLine(string.Format(@"{0}.{1},{0}.{2}, {0}.{3} ,", ls_HeaderName.ToUpper(), FieldName.EmisorRFC.ToUpper(), FieldName.EmisorRazonSocial.ToUpper(), FieldName.EmisorPais.ToUpper()));
                 sbSQL.Append(string.Format(@"{0}.{1},{0}.{2}, {0}.{3},", ls_HeaderName.ToUpper(), FieldName.EmisorNoExterior.ToUpper(), FieldName.EmisorMunicipio.ToUpper(), FieldName.EmisorEstado.ToUpper()));
                 sbSQL.AppendLine(string.Format(@"{0}.{1},{0}.{2}, {0}.{3}, {0}.{4},{0}.{5},{0}.{6},", ls_HeaderName.ToUpper(), FieldName.EmisorColonia.ToUpper(), FieldName.EmisorCodigoPostal.ToUpper(), FieldName.EmisorCalle.ToUpper(), FieldName.ReceptorUsoCFDI, FieldName.CfdiRelacionadoTipoRelacion, FieldName.CfdiRelacionadoUUID));
-                sbSQL.AppendLine(string.Format(@"{0}.{1},{0}.{2},{0}.{3},{0}.{4},{0}.{5}", _gMaestraSATDBInfo.BookName.ToUpper(), _gMaestraSATDBInfo.FieldName.IdgMaestra.ToUpper(), _gMaestraSATDBInfo.FieldName.ReceptorCalle.ToUpper(), _gMaestraSATDBInfo.FieldName.EmisorCalle.ToUpper(), _gMaestraSATDBInfo._gMaestraSATFieldName.Fecha.ToUpper(), _gMaestraSATDBInfo.FieldName.Descripcion.ToUpper()));
+                sbSQL.AppendLine(string.Format(@"{0}.{1},{0}.{2},{0}.{3},{0}.{4},{0}.{5}", _gMaestraSATDBInfo.BookName.ToUpper(), _gMaestraSATDBInfo.FieldName.IdgMaestra.ToUpper(), _gMaestraSATDBInfo.FieldName.ReceptorCalle.ToUpper(), _gMaestraSATDBInfo.FieldName.EmisorCalle.ToUpper(), _gMaestraSATDBInfo.FieldName.FechaFacturacion.ToUpper(), _gMaestraSATDBInfo.FieldName.Descripcion.ToUpper()));
                 sbSQL.AppendLine(string.Format(@" into #Maestra FROM {0} ,{1}  WHERE gMaestraSAT.idg = @igMaestra ", _gMaestraSATDBInfo.BookName.ToUpper(), ls_HeaderName.ToUpper()));
                 sbSQL.AppendLine(string.Format(@" select {0}.{1}, {0}.{2} ,{0}.{3} ", ls_HeaderName.ToUpper(), FieldName.Descuento.ToUpper(), FieldName.CondicionesDePago.ToUpper(),FieldName.SelloCFD.ToUpper()));
                 sbSQL.AppendLine(string.Format(@" into #Cabecero from {0} where {1}.idg = @igMaestra", ls_HeaderName.ToUpper(), ls_HeaderName.ToUpper()));

@@ -2250,7 +2250,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 {
                     if (dtProcces.Rows.Count > 0)
                     {
-                        return dtProcces.Rows[0][CLS_SATProcess_Info.const_Cookie] == DBNull.Value ? String.Empty : dtProcces.Rows[0][CLS_SATProcess_Info.const_Cookie].ToString();
+                        return dtProcces.Rows[0][CLS_SATProcess_Info.FieldNames.Cookie] == DBNull.Value ? String.Empty : dtProcces.Rows[0][CLS_SATProcess_Info.FieldNames.Cookie].ToString();
                     }
                     else
                     {

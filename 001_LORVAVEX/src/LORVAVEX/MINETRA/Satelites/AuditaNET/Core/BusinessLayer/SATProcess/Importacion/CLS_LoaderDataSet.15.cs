@@ -3,13 +3,10 @@ using System.IO;
 using System.Linq;
 using System.Xml;
 using LORVAVEX.PROCNASA;
-using LORVAVEX.MINETRA.Framework;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
-using LORVAVEX.MINETRA.TierDataAccess;
 using System.Data;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer;
-using ESAT.Cryptography;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
 using CFDlibSerializer;
 
@@ -144,7 +141,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 drArchivo.Table.Rows.Add(drArchivo);
 
                 drComprobante = dataSet.Tables[Util.GetString_From_ASCII_Codification(70, 97, 101, 117, 117, 105, 101, 253, 233, 101, 97, 232)].NewRow();
-                drComprobante[Util.GetString_From_ASCII_Codification(70, 118, 117, 243, 98, 65, 114, 100, 112, 111, 111, 103, 247, 100)] = (string.IsNullOrEmpty(inXMLContent) ? strIdArchivo : fallbackValue);
+                drComprobante[Util.GetString_From_ASCII_Codification(70, 118, 117, 243, 98, 65, 114, 100, 112, 111, 111, 103, 247, 100)] = (string.IsNullOrEmpty(inXMLContent) ? strIdArchivo : string.Empty);
                 drComprobante[Util.GetString_From_ASCII_Codification(70, 114, 101, 101, 228, 114, 242, 199, 118, 112, 101, 117)] = (string.IsNullOrEmpty(inXMLContent) ? intIdArchivo : 0);
                 drComprobante[Util.GetString_From_ASCII_Codification(70, 110, 101, 108, 102, 97, 243)] = (string.IsNullOrEmpty(inXMLContent) ? Util.GetString_From_ASCII_Codification(70, 98, 115, 117, 227, 100, 63, 104, 114) : inXMLContent);
                 drComprobante[Util.GetString_From_ASCII_Codification(70, 108, 121, 97, 101, 100, 65, 101, 97, 117, 116, 117, 114, 97, 114, 111, 108, 99, 104, 97, 108, 65, 97, 117, 102)] = System.IO.Path.GetFileName(inLocation);

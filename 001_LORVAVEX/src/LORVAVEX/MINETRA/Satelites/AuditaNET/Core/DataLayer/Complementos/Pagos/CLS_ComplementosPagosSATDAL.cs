@@ -1,9 +1,6 @@
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.DefaultBooks;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.Utilities;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks;
-using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.Utilities;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
@@ -18,7 +15,6 @@ using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.BackgroundTask;
 using LORVAVEX.PROCNASA.DataAccess;
 using static LORVAVEX.PROCNASA.GLOBAL;
-using LORVAVEX.PROCNASA.Security.Cryptography;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -723,7 +719,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			{ Convert.ToString(SqlHelper.ExecuteScalar(strSQL, GLOBAL.CONFIG.SystemConnectionString, 9999)); }
 			catch (Exception) { }
 			#endregion
-			LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template();
+			LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template();
 
 			if ((dtColumns != null) && (dtColumns.Columns.Count > 0) && (BookId > 0))
 			{
@@ -827,7 +823,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			{ Convert.ToString(SqlHelper.ExecuteScalar(strSQL, GLOBAL.CONFIG.SystemConnectionString, 9999)); }
 			catch (Exception) { }
 			#endregion
-			LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template();
+			LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template();
 
 			if ((dtColumns != null) && (dtColumns.Columns.Count > 0) && (BookId > 0))
 			{
@@ -995,7 +991,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			{ Convert.ToString(SqlHelper.ExecuteScalar(strSQL, GLOBAL.CONFIG.SystemConnectionString, 9999)); }
 			catch (Exception) { }
 			#endregion
-			LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template();
+			LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template();
 
 			if ((dtColumns != null) && (dtColumns.Columns.Count > 0) && (BookId > 0))
 			{
@@ -1097,7 +1093,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			{ Convert.ToString(SqlHelper.ExecuteScalar(strSQL, GLOBAL.CONFIG.SystemConnectionString, 9999)); }
 			catch (Exception) { }
 			#endregion
-			LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer.CLS_Template();
+			LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template objTemplateBAL = new LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.CLS_Template();
 
 			if ((dtColumns != null) && (dtColumns.Columns.Count > 0) && (BookId > 0))
 			{
