@@ -176,7 +176,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 List<string> zipsToProcess = new List<string>();
                 CLS_Descarga_BAL downloadBal = new CLS_Descarga_BAL();
                 List<CLS_DescargaInfo> downloads = new List<CLS_DescargaInfo>();
-                string filter = $"{CLS_DescargaInfo.FieldNames.Estatus} <> {(int)CLS_DescargaInfo.Estatus.Error} AND {CLS_DescargaInfo.FieldNames.IdSolicitud} = {info.IdSolicitud?.Replace("'", "''")}";
+                string filter = $"{CLS_DescargaInfo.FieldNames.EstatusAuditaNET} <> {(int)CLS_SolicitudInfo.Estatus.Error} AND {CLS_DescargaInfo.FieldNames.IdSolicitud} = {info.IdSolicitud?.Replace("'", "''")}";
                 downloads = downloadBal.GetEntityObjectByFilter(filter);
                 if (downloads != null && downloads.Count > 0)
                 {
@@ -244,7 +244,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 var info = request_Info;
 
                 new CLS_RequestService().UpdateStatusRequestOnServer(info, "Paquete descargado y extraído correctamente.");
-                UpdateStatus(ref info, m_isImporting ? CLS_SolicitudInfo.Estatus.Terminado : CLS_SolicitudInfo.Estatus.Extraido);
+                UpdateStatus(ref info, m_isImporting ? CLS_SolicitudInfo.Estatus.Importada : CLS_SolicitudInfo.Estatus.Descargada);
 
                 GetRequest();
                 CLS_ResultSATProcess_BAL.sendEmail(string.Empty, info, proccessCFDiImport.GetResultTable(), false);
