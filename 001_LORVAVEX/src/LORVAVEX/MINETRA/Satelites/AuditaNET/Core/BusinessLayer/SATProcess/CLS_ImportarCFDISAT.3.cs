@@ -4,7 +4,6 @@ using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.CFD;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
@@ -402,7 +401,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                 if (!string.IsNullOrEmpty(objgMaestra.XML) &&
                                     (UtilImport.ImportClient || UtilImport.ImportProduct || UtilImport.ImportSupplier ||
                                      UtilImport.ImportSupplierProduct || UtilImport.ImportEmployee || UtilImport.ImportEmployeeConcept))
-                                    UtilImport.ReadXML(objgMaestra.XML); //gMaestraGLOB  
+                                    UtilImport.ReadXML(objgMaestra.XML, 0); //gMaestraGLOB  
                             }
                         }
                         catch (Exception error)

@@ -11,19 +11,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
     using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
     using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks;
     using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks;
-    using LORVAVEX.MINETRA.CoreFoundation.Log.BusinessLayer;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.Pagos;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Complementos.ComercioExterior;
-    using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.CatalogosSAT;
     using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer;
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
     using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
     using static LORVAVEX.PROCNASA.GLOBAL;
-    using LORVAVEX.MINETRA.CoreFoundation.Log;
     using LORVAVEX.PROCNASA.BackgroundTask;
     using System.Data.OleDb;
     using CFDLib.Entities.Complementos.Nomina12;
@@ -489,7 +486,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                 }
 
                                 if (!string.IsNullOrEmpty(MaestraInfo.XML) && (UtilImport.ImportClient || UtilImport.ImportProduct || UtilImport.ImportSupplier || UtilImport.ImportSupplierProduct || UtilImport.ImportEmployee || UtilImport.ImportEmployeeConcept))
-                                    UtilImport.ReadXML(MaestraInfo.XML);
+                                    UtilImport.ReadXML(MaestraInfo.XML, 0);
 
                                 SetResultToImported(UUIDActivo, "OK", true);
                             }
