@@ -7,6 +7,8 @@ using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
+using eBOOK = LORVAVEX.MINETRA.CoreFoundation.eBOOK;
+using Global = LORVAVEX.PROCNASA.GLOBAL;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
@@ -187,14 +189,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 {
                     #region Method variables
                     _columns = new List<CLS_FieldValues>();
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Año, info.Año.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Descargado, (info.Descargado ? 1 : 0).ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Dia, info.Dia.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.FechaUltimoComprobante, info.FechaUltimoComprobante > DateTime.MinValue ? info.FechaUltimoComprobante.ToString() : string.Empty, ModEnums.FieldType.fecha));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Mes, info.Mes.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.SerieFolio, info.SerieFolio, ModEnums.FieldType.caracter));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TotalComprobantes, info.TotalComprobantes.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TipoComprobante, info.TipoComprobante, ModEnums.FieldType.caracter));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Año, info.Año.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Descargado, (info.Descargado ? 1 : 0).ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Dia, info.Dia.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.FechaUltimoComprobante, info.FechaUltimoComprobante > DateTime.MinValue ? info.FechaUltimoComprobante.ToString() : string.Empty, eBOOK.DataLayer.ModEnums.FieldType.fecha));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Mes, info.Mes.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.SerieFolio, info.SerieFolio, eBOOK.DataLayer.ModEnums.FieldType.caracter));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TotalComprobantes, info.TotalComprobantes.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TipoComprobante, info.TipoComprobante, eBOOK.DataLayer.ModEnums.FieldType.caracter));
                     #endregion
                     #region Transaction Data
                     if (!string.IsNullOrEmpty(new CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA() { ConnectionString = ConnectionString }.GetHeaderTableName(BookName)))
@@ -223,14 +225,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 {
                     #region Method variables
                     _columns = new List<CLS_FieldValues>();
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Año, info.Año.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Descargado, (info.Descargado ? 1 : 0).ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Dia, info.Dia.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.FechaUltimoComprobante, info.FechaUltimoComprobante > DateTime.MinValue ? info.FechaUltimoComprobante.ToString() : string.Empty, ModEnums.FieldType.fecha));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Mes, info.Mes.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.SerieFolio, info.SerieFolio, ModEnums.FieldType.caracter));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TotalComprobantes, info.TotalComprobantes.ToString(), ModEnums.FieldType.numerico));
-                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TipoComprobante, info.TipoComprobante, ModEnums.FieldType.caracter));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Año, info.Año.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Descargado, (info.Descargado ? 1 : 0).ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Dia, info.Dia.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.FechaUltimoComprobante, info.FechaUltimoComprobante > DateTime.MinValue ? info.FechaUltimoComprobante.ToString() : string.Empty, eBOOK.DataLayer.ModEnums.FieldType.fecha));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.Mes, info.Mes.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.SerieFolio, info.SerieFolio, eBOOK.DataLayer.ModEnums.FieldType.caracter));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TotalComprobantes, info.TotalComprobantes.ToString(), eBOOK.DataLayer.ModEnums.FieldType.numerico));
+                    _columns.Add(new CLS_FieldValues(ModEnums.Fields.TipoComprobante, info.TipoComprobante, eBOOK.DataLayer.ModEnums.FieldType.caracter));
                     #endregion
                     #region Transaction Data
                     if (!string.IsNullOrEmpty(new CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA() { ConnectionString = ConnectionString }.GetHeaderTableName(BookName)))
@@ -268,7 +270,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         #region [Imported Doc SAT]
         public DataTable GetImportedResults(int SessionId)
         {
-            string bookName = PROCNASA.GLOBAL.CONFIG.ImportedDocSATBookName;
+            string bookName = Global.CONFIG.ImportedDocSATBookName;
 
             DataTable dt = new DataTable();
 
