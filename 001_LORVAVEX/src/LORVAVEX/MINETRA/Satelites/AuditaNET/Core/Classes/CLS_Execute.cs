@@ -229,7 +229,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes
 
                 string[] messages = value.Split('|');
 
-                if (messages.Length >= 10)
+                if (messages.Length >= 3)
                 {
                     response.OK = messages[1].Trim().ToLower() == "true";
                     response.Description = messages[2];
@@ -244,7 +244,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes
                     // Creamos rengón
                     var row = table.NewRow();
 
-                    for (int i = 0; i < 10; i++)
+                    for (int i = 0; i < messages.Length && i < 10; i++)
                     {
                         row[i] = messages[i];
                     }
