@@ -17,8 +17,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.mx.com.facturak.www {
     [System.Web.Services.WebServiceBindingAttribute(Name="FacturakServiceSoap", Namespace="http://tempuri.org/")]
     public partial class FacturakService : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
+        // Read before the base constructor runs: under Mono it resets a secondary domain's configuration.
+        private static readonly string configuredUrl = System.Configuration.ConfigurationManager.AppSettings["FacturakService"];
+
         public FacturakService() {
-            this.Url = System.Configuration.ConfigurationManager.AppSettings["FacturakService"] ?? "http://127.0.0.1:8708/FacturakService.asmx";
+            this.Url = configuredUrl ?? "http://127.0.0.1:8708/FacturakService.asmx";
         }
         
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/ValidateArticulo69Ex", RequestNamespace="http://tempuri.org/", ResponseNamespace="http://tempuri.org/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
