@@ -60,6 +60,14 @@ Namespace App
             Next
         End Sub
 
+        ''' <summary>Pumps until the condition holds or the seconds run out (for work done on a background thread).</summary>
+        Friend Sub PumpUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60)
+            Dim until As Date = Date.Now.AddSeconds(seconds)
+            While Not condition() AndAlso Date.Now < until
+                Pump(5)
+            End While
+        End Sub
+
         ''' <summary>Clicks the wizard's Next (or Finish) button.</summary>
         Friend Sub ClickNext(ByVal wizard As DevExpress.XtraWizard.WizardControl)
             Dim pending As New Stack(Of Control)(New Control() {wizard})
