@@ -23,14 +23,20 @@ Namespace Framework
             Loop
             Dim Service As Object = Assembly.LoadFrom(Path.Combine(Root.FullName, "stubs", "Servers", "bin", "Debug", "StandInServers.exe")) _
                                             .CreateInstance("StandInServers.License.LicenseService")
-            Listener = New HttpListener()
-            Listener.Prefixes.Add(CStr(CallByName(Service, "Prefix", CallType.Get)))
-            Try
-                Listener.Start()
-            Catch ' the port is taken: the stand-in already runs there
-                Listener = Nothing
-                Return
-            End Try
+            ' A port still taken after a few tries means the stand-in already runs there (a server
+            ' just stopped may hold it a moment longer).
+            For Attempt As Integer = 1 To 20
+                Listener = New HttpListener()
+                Listener.Prefixes.Add(CStr(CallByName(Service, "Prefix", CallType.Get)))
+                Try
+                    Listener.Start()
+                    Exit For
+                Catch
+                    Listener = Nothing
+                    Threading.Thread.Sleep(250)
+                End Try
+            Next
+            If Listener Is Nothing Then Return
             Dim Worker As New Threading.Thread(
                 Sub()
                     While Listener.IsListening
