@@ -17,27 +17,42 @@ Namespace App
         Private ReadOnly Mine As New List(Of Form)
         Private ReadOnly Handlers As New Dictionary(Of Type, Action(Of Form))
 
+        ' One thread runs every test body: Mono's WinForms synchronization context marshals to the first thread that used it.
+        Private ReadOnly Work As New System.Collections.Concurrent.BlockingCollection(Of Action)
+        Private UiThread As Thread
+
         Friend Sub Run(ByVal body As Action)
             Seen.Clear() : Mine.Clear() : Handlers.Clear() : Reply = DialogResult.Cancel
+            If UiThread Is Nothing Then
+                UiThread = New Thread(Sub()
+                                          For Each item As Action In Work.GetConsumingEnumerable()
+                                              item()
+                                          Next
+                                      End Sub) With {.IsBackground = True}
+                UiThread.SetApartmentState(ApartmentState.STA)
+                UiThread.Start()
+            End If
             Dim failure As Exception = Nothing
-            Dim worker As New Thread(Sub()
-                                         Dim Timer As New System.Windows.Forms.Timer With {.Interval = 50}
-                                         AddHandler Timer.Tick, AddressOf Answer
-                                         Timer.Start()
-                                         Try
-                                             body()
-                                         Catch ex As Exception
-                                             failure = ex
-                                         Finally
-                                             Timer.Stop()
-                                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                 f.Dispose()
-                                             Next
-                                         End Try
-                                     End Sub)
-            worker.SetApartmentState(ApartmentState.STA)
-            worker.Start()
-            worker.Join()
+            Using done As New ManualResetEvent(False)
+                Work.Add(Sub()
+                             Dim Timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                             AddHandler Timer.Tick, AddressOf Answer
+                             Timer.Start()
+                             Try
+                                 body()
+                             Catch ex As Exception
+                                 failure = ex
+                             Finally
+                                 Timer.Stop()
+                                 Timer.Dispose()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     f.Dispose()
+                                 Next
+                                 done.Set()
+                             End Try
+                         End Sub)
+                done.WaitOne()
+            End Using
             If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
         End Sub
 
