@@ -193,18 +193,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property EditValue As Object
-            Get
-                Return If(_selectedIndex >= 0 AndAlso _selectedIndex < Properties.Items.Count, Properties.Items(_selectedIndex).Value, Nothing)
-            End Get
-            Set(value As Object)
-                Dim found = -1
-                For i = 0 To Properties.Items.Count - 1
-                    If Equals(Properties.Items(i).Value, value) Then found = i
-                Next
-                SelectedIndex = found
-            End Set
-        End Property
 
         ''' <summary>One radio button per item, laid out side by side.</summary>
         Public Sub ApplyProperties() Implements IPropertiesOwner.ApplyProperties
@@ -277,16 +265,29 @@ Namespace DevExpress.XtraEditors
             Set(value As LabelAutoSizeMode)
                 _autoSizeMode = value
                 AutoSize = (value = LabelAutoSizeMode.Default OrElse value = LabelAutoSizeMode.Horizontal)
+                FitHeight()
             End Set
         End Property
         Private _autoSizeMode As LabelAutoSizeMode
+
+        ''' <summary>Vertical: the label keeps its width and grows or shrinks to the height of its wrapped text.</summary>
+        Private Sub FitHeight()
+            If _autoSizeMode = LabelAutoSizeMode.Vertical AndAlso Width > 0 Then
+                Height = TextRenderer.MeasureText(Text, Font, New Size(Width, Integer.MaxValue), TextFormatFlags.WordBreak).Height
+            End If
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            FitHeight()
+        End Sub
 
         ''' <summary>With AllowHtmlString, an &lt;href=...&gt; tag in the text is a link; a click on the label follows the first one.</summary>
         Protected Overrides Sub OnClick(e As EventArgs)
             MyBase.OnClick(e)
             If Not AllowHtmlString Then Return
             Dim found = System.Text.RegularExpressions.Regex.Match(Text, "<href\s*=\s*""?([^"">]+)""?\s*>(.*?)</href>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            If found.Success Then RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs With {.Link = found.Groups(1).Value, .Text = found.Groups(2).Value})
+            If found.Success Then RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs With {.Link = found.Groups(1).Value})
         End Sub
     End Class
 

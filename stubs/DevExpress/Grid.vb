@@ -202,11 +202,12 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _focused As Integer = -1
         Private ReadOnly _unbound As New Dictionary(Of Tuple(Of Object, GridColumn), Object)
         Private _bindingList As IBindingList
+        Private _fields As PropertyDescriptorCollection = PropertyDescriptorCollection.Empty
         Friend _initializing As Boolean
 
         Public Property Name As String = ""
         Public Property GridControl As GridControl
-        Public ReadOnly Property Columns As New GridColumnCollection
+        Public ReadOnly Property Columns As New DXCollection(Of GridColumn)
         Public Event DoubleClick As EventHandler
 
         ''' <summary>The Windows Forms control that shows the view.</summary>
@@ -227,6 +228,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             _list = If(dataSource Is Nothing, New ArrayList, TryCast(ListBindingHelper.GetList(dataSource, ""), IList))
             If _list Is Nothing Then _list = New ArrayList
             _bindingList = TryCast(_list, IBindingList)
+            _fields = ListBindingHelper.GetListItemProperties(_list)
             If _bindingList IsNot Nothing Then AddHandler _bindingList.ListChanged, AddressOf OnListChanged
             Reorder()
             _focused = If(RowCount > 0, 0, -1)
@@ -243,6 +245,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If e.ListChangedType = ListChangedType.ItemChanged Then
                 ShowValues()
             Else
+                _fields = ListBindingHelper.GetListItemProperties(_list)
                 Reorder()
                 If _focused >= RowCount Then _focused = RowCount - 1
                 If _focused < 0 AndAlso RowCount > 0 Then _focused = 0
@@ -290,7 +293,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If rowHandle >= 0 AndAlso rowHandle < RowCount Then _focused = rowHandle
         End Sub
 
-        Public Function GetRow(rowHandle As Integer) As Object
+        Friend Function GetRow(rowHandle As Integer) As Object
             If rowHandle < 0 OrElse rowHandle >= RowCount Then Return Nothing
             Return _list(_order(rowHandle))
         End Function
@@ -304,9 +307,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return If(r Is Nothing, Nothing, r.Row)
         End Function
 
-        Public Function GetFocusedDataRow() As DataRow
-            Return GetDataRow(_focused)
-        End Function
 
         Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
             Return If(rowHandle >= 0 AndAlso rowHandle < RowCount, _order(rowHandle), -1)
@@ -328,10 +328,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             FocusedRowHandle = RowCount - 1
         End Sub
 
-        Public Sub RefreshData()
-            Reorder()
-            Rebuild()
-        End Sub
 #End Region
 
 #Region "Cells"
@@ -348,9 +344,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return GetRowCellValue(_focused, column)
         End Function
 
-        Public Function GetFocusedRowCellValue(fieldName As String) As Object
-            Return GetRowCellValue(_focused, fieldName)
-        End Function
 
         Public Sub SetRowCellValue(rowHandle As Integer, column As GridColumn, value As Object)
             Dim row = GetRow(rowHandle)
@@ -374,17 +367,11 @@ Namespace DevExpress.XtraGrid.Views.Base
             ShowValues()
         End Sub
 
-        Public Sub SetRowCellValue(rowHandle As Integer, fieldName As String, value As Object)
-            SetRowCellValue(rowHandle, ColumnFor(fieldName), value)
-        End Sub
 
         Public Sub SetFocusedRowCellValue(column As GridColumn, value As Object)
             SetRowCellValue(_focused, column, value)
         End Sub
 
-        Public Sub SetFocusedRowCellValue(fieldName As String, value As Object)
-            SetRowCellValue(_focused, fieldName, value)
-        End Sub
 
         ''' <summary>The view's column for a field, or a free column for a field the view does not show.</summary>
         Private Function ColumnFor(fieldName As String) As GridColumn
@@ -394,7 +381,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         ''' <summary>Unbound: an unbound type on a field the data source does not have.</summary>
         Private Function IsUnbound(column As GridColumn) As Boolean
             If column.UnboundType = UnboundColumnType.Bound Then Return False
-            Return ListBindingHelper.GetListItemProperties(_list).Find(column.FieldName.Split("."c)(0), True) Is Nothing
+            Return _fields.Find(column.FieldName.Split("."c)(0), True) Is Nothing
         End Function
 
         Friend Function ValueOf(row As Object, column As GridColumn) As Object
@@ -478,16 +465,4 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
     End Class
 
-End Namespace
-
-Namespace DevExpress.XtraGrid.Columns
-    Public Class GridColumnCollection
-        Inherits DXCollection(Of GridColumn)
-
-        Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
-            Get
-                Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
-            End Get
-        End Property
-    End Class
 End Namespace

@@ -10,10 +10,8 @@ using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using System.Data;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.ExceptionService.DataLayer;
 using System.Windows.Forms;
 using Oracle.ManagedDataAccess.Client;
-using LORVAVEX.MINETRA.CoreFoundation.ConnectionService.DataLayer;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
