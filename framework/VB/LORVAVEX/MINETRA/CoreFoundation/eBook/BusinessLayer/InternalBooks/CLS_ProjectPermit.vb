@@ -14,6 +14,13 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
                                                              New SqlParameter("@user", If(CObj(User), DBNull.Value)), New SqlParameter("@id", ProjectId))) > 0
         End Function
 
+        ''' <summary>Los proyectos (ProjectId) a los que tiene acceso el usuario.</summary>
+        Public Function GetProjectPermitions(ByVal User As String) As DataTable
+            Return CLS_BookSql.ExecuteDatatable("SELECT ProjectId FROM [ebk_ProjectPermit] WHERE Usuario = @user",
+                                                New CLS_MAESTRA() With {.ConnectionString = ConnectionString}.ConnectionString,
+                                                New SqlParameter("@user", If(CObj(User), DBNull.Value)))
+        End Function
+
     End Class
 
 End Namespace
