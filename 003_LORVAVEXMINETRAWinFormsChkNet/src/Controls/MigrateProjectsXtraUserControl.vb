@@ -710,7 +710,7 @@ Public Class MigrateProjectsXtraUserControl
                                     Dim wherePuesto As String = String.Format(My.Resources.Text_PuestoUsersSegDbMinetra, r(NameOf(CLS_PUESTO.NombrePuesto)))
                                     Dim rowsPuestoRelations As DataRow() = Me.dtTmpPuestosSegDbMinetra.Select(wherePuesto)
                                     If rowsPuestoRelations.Length > 0 Then
-                                        UserProject.Puesto = rowsPuestoRelations(0)(NameOf(CLS_GROUP.IdGroup))
+                                        UserProject.Puesto = rowsPuestoRelations(0)(NameOf(CLS_PUESTO.IdPuesto))
                                     Else
                                         Dim rowsPuestoLocalSegRelations As DataRow() = Me.dtTmpPuestosLocal.Select(wherePuesto)
                                         If rowsPuestoLocalSegRelations.Length > 0 Then
@@ -1263,11 +1263,11 @@ Public Class MigrateProjectsXtraUserControl
                                         Me.dtTmpPuestosSegDbMinetra.Columns.Add("IdMinetra", GetType(Integer))
                                         Me.dtTmpPuestosSegDbMinetra.Columns.Add("ProjectName", GetType(String))
                                     End If
-                                    rowPuesto("IdMinetra") = rowPuesto(NameOf(CLS_GROUP.IdGroup))
+                                    rowPuesto("IdMinetra") = rowPuesto(NameOf(CLS_PUESTO.IdPuesto))
                                     rowPuesto("ProjectName") = My.Resources.Text_Status_OnlyRef
                                 Else
-                                    If Me.dtTmpPuestosLocal.Columns.Contains(NameOf(CLS_GROUP.IdGroup)) Then
-                                        rowPuesto("IdMinetra") = rowPuesto(NameOf(CLS_GROUP.IdGroup))
+                                    If Me.dtTmpPuestosLocal.Columns.Contains(NameOf(CLS_PUESTO.IdPuesto)) Then
+                                        rowPuesto("IdMinetra") = rowPuesto(NameOf(CLS_PUESTO.IdPuesto))
                                         rowPuesto("ProjectName") = My.Resources.Text_Status_OnlyRef
                                     End If
                                 End If
@@ -1353,11 +1353,11 @@ Public Class MigrateProjectsXtraUserControl
                                         Me.dtTmpUsersSegDbMinetra.Columns.Add("IdMinetra", GetType(Integer))
                                         Me.dtTmpUsersSegDbMinetra.Columns.Add("ProjectName", GetType(String))
                                     End If
-                                    rowUser("IdMinetra") = rowUser(NameOf(CLS_GROUP.IdGroup))
+                                    rowUser("IdMinetra") = rowUser(NameOf(CLS_USUARIO.ID))
                                     rowUser("ProjectName") = My.Resources.Text_Status_OnlyRef
                                 Else
-                                    If Me.dtTmpUsersLocal.Columns.Contains(NameOf(CLS_GROUP.IdGroup)) Then
-                                        rowUser("IdMinetra") = rowUser(NameOf(CLS_GROUP.IdGroup))
+                                    If Me.dtTmpUsersLocal.Columns.Contains(NameOf(CLS_USUARIO.ID)) Then
+                                        rowUser("IdMinetra") = rowUser(NameOf(CLS_USUARIO.ID))
                                         rowUser("ProjectName") = My.Resources.Text_Status_OnlyRef
                                     End If
                                 End If
