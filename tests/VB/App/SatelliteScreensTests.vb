@@ -49,7 +49,7 @@ Namespace App
             Assert.Equal("LORVAVEX.MINETRA.Satelites.AuditaNET.Core.CLS_AuditaNETAssemblyStructure", listed)
         End Sub
 
-        <Fact(Skip:="The satellite cards read ProgramCode, Name, Icon, Installed and Url, which CLS_AssemblyStructure.eFieldNames does not name yet")>
+        <Fact>
         Public Sub InstallAsksForTheSatellitesKeyAndInstallsItIntoTheProject()
             Screens.Run(Sub()
                             Screens.OnOpen(Of xCNC250010)(Sub(dialog)

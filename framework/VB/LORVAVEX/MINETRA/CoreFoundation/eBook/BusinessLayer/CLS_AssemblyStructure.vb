@@ -17,12 +17,12 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
         End Enum
 
         Public Enum eFieldNames
-            <Description("AssemblyName")> AssemblyName
-            <Description("AssemblyDescription")> AssemblyDescription
-            <Description("AssemblyIcon")> AssemblyIcon
+            <Description("ProgramCode")> AssemblyName
+            <Description("Name")> AssemblyDescription
+            <Description("Icon")> AssemblyIcon
             <Description("FileName")> ClassFullName
-            <Description("Active")> Active
-            <Description("AssemblyUrl")> AssemblyUrl
+            <Description("Installed")> Active
+            <Description("Url")> AssemblyUrl
             <Description("AssemblyXmlDir")> AssemblyXmlDir
             <Description("AssemblyEngineDir")> AssemblyEngineDir
         End Enum
