@@ -31,6 +31,11 @@ Namespace App
                                       End Sub) With {.IsBackground = True}
                 UiThread.SetApartmentState(ApartmentState.STA)
                 UiThread.Start()
+                ' Mono aborts a thread left in an unloading domain and may crash doing so: the thread ends first.
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                                     Work.CompleteAdding()
+                                                                     UiThread.Join(10000)
+                                                                 End Sub
             End If
             Dim failure As Exception = Nothing
             Using done As New ManualResetEvent(False)
