@@ -42,6 +42,15 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Return GetTableName(BookName, "DETAIL_TABLE")
         End Function
 
+        ''' <summary>Tabla física del detalle del libro con ese Id (IDTEMPLATE); vacío si no existe o no tiene detalle.</summary>
+        Public Overridable Function GetDetailTableName(ByVal BookId As Integer) As String
+            Dim r As Object = CLS_BookSql.ExecuteScalar(
+                "SELECT TOP (1) DETAIL_TABLE FROM [Book_Template] WHERE IDTEMPLATE = @id",
+                ConnectionString, New SqlParameter("@id", SqlDbType.Int) With {.Value = BookId})
+            If r Is Nothing OrElse TypeOf r Is DBNull Then Return String.Empty
+            Return CStr(r)
+        End Function
+
         ''' <summary>Id del libro (IDTEMPLATE) cuya tabla de encabezado o detalle es TableName; 0 si no hay.</summary>
         Public Overridable Function GetBookIdbyTableName(ByVal TableName As String) As Integer
             Dim r As Object = CLS_BookSql.ExecuteScalar(
