@@ -147,7 +147,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
                     .Coord_Y = n("Coord_Y"), .TabIndex = n("TabIndex"), .Hide = CBool(r("Hide")), .Read_Only = CBool(r("Read_Only")),
                     .Letter = s("Letter"), .isMandatory = CBool(r("isMandatory")), .isPassword = CBool(r("isPassword")),
                     .Documentation = s("Documentation"), .DefaultValue = s("DefaultValue"), .DisplayFormat = s("DisplayFormat"),
-                    .HelpId = n("HelpId"), .BaseField = s("BaseField")})
+                    .HelpId = n("HelpId"), .BaseField = n("BaseField")})
             Next
             Return result
         End Function
@@ -172,7 +172,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
                 New SqlParameter("@tab", f.TabIndex), New SqlParameter("@hide", f.Hide), New SqlParameter("@ro", f.Read_Only),
                 New SqlParameter("@letter", v(f.Letter)), New SqlParameter("@mand", f.isMandatory), New SqlParameter("@pwd", f.isPassword),
                 New SqlParameter("@doc", v(f.Documentation)), New SqlParameter("@def", v(f.DefaultValue)), New SqlParameter("@fmt", v(f.DisplayFormat)),
-                New SqlParameter("@help", f.HelpId), New SqlParameter("@base", v(f.BaseField))))
+                New SqlParameter("@help", f.HelpId), New SqlParameter("@base", f.BaseField)))
         End Function
 #End Region
 

@@ -25,7 +25,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
         Public Property DefaultValue As String
         Public Property DisplayFormat As String
         Public Property HelpId As Integer
-        Public Property BaseField As String
+        Public Property BaseField As Integer
 #End Region
 
     End Class
