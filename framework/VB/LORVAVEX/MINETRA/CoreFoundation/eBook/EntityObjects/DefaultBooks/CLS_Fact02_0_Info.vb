@@ -1,0 +1,11 @@
+Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks
+
+    ''' <summary>Libro FACT02_0 (comprobantes CFDI).</summary>
+    Public Class CLS_Fact02_0_Info
+
+        ''' <summary>Nombre del libro (Book_Template.BOOK_NAME).</summary>
+        Public Const NameEntity As String = "FACT02_0"
+
+    End Class
+
+End Namespace
