@@ -5,9 +5,7 @@ using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks;
-using LORVAVEX.MINETRA.CoreFoundation.Utilities;
 using LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects.InternalBooks;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
@@ -77,7 +75,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                         FieldName = "CodigoClienteProveedor",
                         Obligatorio = true,
                         Operator = "=",
-                        SectionType = "H",
+                        SectionType = 'H',
                         VariableName = "Dato1"
                     });
 
@@ -299,7 +297,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
 
             int id = 0;
 
-            int formatId = new CLS_gComproanteSAT_BAL().GetOrCreateDefaultFormatPrint();
+            int formatId = new CLS_gComprobanteSAT_BAL().GetOrCreateDefaultFormatPrint();
 
             if (subsetId > 0)
             {

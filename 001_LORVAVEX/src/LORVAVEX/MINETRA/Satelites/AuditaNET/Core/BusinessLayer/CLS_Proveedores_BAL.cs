@@ -4,7 +4,6 @@ using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects.InternalBooks;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
 using static LORVAVEX.PROCNASA.GLOBAL;
@@ -69,7 +68,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                         FieldName = "RC15a",
                         Obligatorio = true,
                         Operator = ">",
-                        SectionType = "I",
+                        SectionType = 'I',
                         VariableName = "RC15a"
                     });
                     aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "RC15a");
@@ -172,7 +171,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
             CLS_Button aux;
             List<CLS_ButtonInfo> lstResult;
             int IntRetorno = 0;
-            int IdFormato = new CLS_gComproanteSAT_BAL().GetOrCreateDefaultFormatPrint();
+            int IdFormato = new CLS_gComprobanteSAT_BAL().GetOrCreateDefaultFormatPrint();
             if (subsetId > 0)
             {
                 aux = new CLS_Button();
@@ -429,7 +428,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                         FieldName = "RC15a",
                         Obligatorio = true,
                         Operator = ">",
-                        SectionType = "I",
+                        SectionType = 'I',
                         VariableName = "RC15a"
                     });
                     aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "RC15a");
