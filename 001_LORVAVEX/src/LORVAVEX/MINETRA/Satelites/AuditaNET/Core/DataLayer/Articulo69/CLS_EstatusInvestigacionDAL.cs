@@ -89,8 +89,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
             try
             {
-                if (row[XmlDefinitions.Field_PrimaryKey] != DBNull.Value)
-                { _oCls.Id = Convert.ToInt32(row[XmlDefinitions.Field_PrimaryKey]); }
+                if (row[CLS_EstatusInvestigacionInfo.strTabla.IdAttribute] != DBNull.Value)
+                { _oCls.Id = Convert.ToInt32(row[CLS_EstatusInvestigacionInfo.strTabla.IdAttribute]); }
 
                 if (row[CLS_EstatusInvestigacionInfo.strTabla.PrimaryAttributeName] != DBNull.Value)
                 { _oCls.Estatus = row[CLS_EstatusInvestigacionInfo.strTabla.PrimaryAttributeName].ToString(); }
@@ -270,7 +270,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
 
                     if (!string.IsNullOrEmpty(vRelTableName))
                     {
-                        rowAfect = Functions.UpdateinBook(BookName, _lstFields, null, Convert.ToInt32(nRow[EstatusInvestigacionInfo.IdAttribute]), this.ConnectionString);
+                        rowAfect = Functions.UpdateinBook(BookName, _lstFields, null, Convert.ToInt32(nRow[CLS_EstatusInvestigacionInfo.strTabla.IdAttribute]), this.ConnectionString);
                         return rowAfect;
                     }
 

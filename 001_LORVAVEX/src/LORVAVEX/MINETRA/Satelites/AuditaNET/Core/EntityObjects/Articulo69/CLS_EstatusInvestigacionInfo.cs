@@ -1,7 +1,7 @@
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Articulo69
 {
-    public class CLS_EstatusInvestigacionInfo
+    public partial class CLS_EstatusInvestigacionInfo
     {
         public int Id { get; set; }
         public string Estatus { get; set; }
