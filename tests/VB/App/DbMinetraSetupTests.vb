@@ -19,7 +19,7 @@ Namespace App
                             wizard.TextEditUsuario.Text = "sa"
                             wizard.TextEditPassword.Text = "clave"
                             Screens.ClickNext(wizard.WizardControl1)
-                            Screens.PumpUntil(Function() Screens.SawText("Ocurrió ua Falla"))
+                            Screens.PumpUntil(Function() Screens.SawText("Ocurrió ua Falla"), 150)
                             Screens.Pump()
                             pageAfter = wizard.WizardControl1.SelectedPage
                             wanted = wizard.WizardPage1

@@ -21,7 +21,7 @@ Namespace App
                             LORVAVEX.PROCNASA.[GLOBAL].CONFIG = New LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer.CLS_Project().GetConnectionStringsObject(ProjectManagerTests.Project())
                             Screens.OnOpen(Of xCNC100014)(Sub(window)
                                                               Screens.Activate(window)
-                                                              Screens.PumpUntil(Function() Screens.Seen.Count > 1)
+                                                              Screens.PumpUntil(Function() Screens.Seen.Count > 1, 150)
                                                           End Sub)
                             Call New xCNC100014 With {.Project = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}.ShowDialog()
                             LORVAVEX.PROCNASA.[GLOBAL].CONFIG = Nothing
