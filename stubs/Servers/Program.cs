@@ -26,15 +26,21 @@ namespace StandInServers
                 .ToList();
             foreach (var service in services)
             {
-                var listener = new HttpListener();
-                listener.Prefixes.Add(service.Prefix);
-                listener.Start();
+                Listen(service, service.Prefix);
                 Console.WriteLine("{0} listening on {1}", service.GetType().Name, service.Prefix);
-                var worker = new Thread(() => Serve(listener, service)) { IsBackground = true };
-                worker.Start();
             }
             Thread.Sleep(Timeout.Infinite);
             return 0;
+        }
+
+        /// <summary>Serves the service on the prefix from a background thread (the tests use other ports).</summary>
+        public static HttpListener Listen(IStandInService service, string prefix)
+        {
+            var listener = new HttpListener();
+            listener.Prefixes.Add(prefix);
+            listener.Start();
+            new Thread(() => Serve(listener, service)) { IsBackground = true }.Start();
+            return listener;
         }
 
         private static void Serve(HttpListener listener, IStandInService service)

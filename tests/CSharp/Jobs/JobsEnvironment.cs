@@ -40,25 +40,13 @@ namespace AuditaNET.Tests.Jobs
                 Environment.SetEnvironmentVariable("ARTICULO69_LIST", Path.Combine(DataFolder, "Articulo69.txt"));
                 var exe = Path.GetFullPath(Path.Combine(DataFolder, "..", "..", "..", "..", "stubs", "Servers", "bin", "Debug", "StandInServers.exe"));
                 var assembly = Assembly.LoadFrom(exe);
+                var listen = assembly.GetType("StandInServers.Program").GetMethod("Listen");
                 foreach (var name in new[] { "SatAutenticacion", "SatSolicitud", "SatVerificacion", "SatDescarga", "FacturakArticulo69" })
                 {
                     Type type = null;
                     foreach (var t in assembly.GetTypes()) if (t.Name == name) type = t;
                     var service = Activator.CreateInstance(type);
-                    var handle = type.GetMethod("Handle");
-                    var listener = new HttpListener();
-                    listener.Prefixes.Add(((string)type.GetProperty("Prefix").GetValue(service, null)).Replace(":87", ":187"));
-                    listener.Start();
-                    new Thread(() =>
-                    {
-                        while (listener.IsListening)
-                        {
-                            var context = listener.GetContext();
-                            try { handle.Invoke(service, new object[] { context }); }
-                            catch (Exception) { context.Response.StatusCode = 500; }
-                            finally { context.Response.Close(); }
-                        }
-                    }) { IsBackground = true }.Start();
+                    listen.Invoke(null, new[] { service, ((string)type.GetProperty("Prefix").GetValue(service, null)).Replace(":87", ":187") });
                 }
                 started = true;
             }
