@@ -4,11 +4,11 @@ using System.Data;
 
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
-using static LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
+using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.CalculoDiesel;
 using LORVAVEX.PROCNASA.DataAccess;
-using static LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.PROCNASA.GLOBAL;
 
 internal sealed class DieselQuotaRepository
 {

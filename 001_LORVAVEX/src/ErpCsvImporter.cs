@@ -3,13 +3,13 @@ using System.Linq;
 using LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects;
 using System.Data;
 using LORVAVEX.PROCNASA.DataAccess;
-using static LORVAVEX.PROCNASA.GLOBAL;
+using LORVAVEX.PROCNASA.GLOBAL;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.DataAccess.Old;
 using System.Data.SqlClient;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.ERP;
-using static LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
+using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using System.IO;
 

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Text
-Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 
 Namespace Classes
 Public Class CLS_Process

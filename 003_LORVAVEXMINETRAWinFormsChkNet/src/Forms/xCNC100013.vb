@@ -2,7 +2,6 @@ Imports LORVAVEX.MINETRA.CoreFoundation
 Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 Imports LORVAVEX.PROCNASA.BusinessLayer
-Imports LORVAVEX.PROCNASA.GLOBAL
 Imports LORVAVEX.MINETRA.WinForms.Common
 Imports DevExpress.XtraBars
 Imports DevExpress.Utils

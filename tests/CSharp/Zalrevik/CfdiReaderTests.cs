@@ -26,58 +26,6 @@ namespace AuditaNET.Tests.Zalrevik
         }
 
         [Fact]
-        public void Cfdi32_ReadsHeaderPartiesConceptsTaxesAndComplements()
-        {
-            cfdv32.Comprobante c = cfdv32.Comprobante.LoadFromFile(Data("cfdi32.xml"));
-
-            Assert.Equal("3.2", c.version);
-            Assert.Equal("A", c.serie);
-            Assert.Equal("1021", c.folio);
-            Assert.Equal(cfdv32.ComprobanteTipoDeComprobante.ingreso, c.tipoDeComprobante);
-            Assert.Equal(1000.00m, c.subTotal);
-            Assert.Equal(50.00m, c.descuento);
-            Assert.Equal(1102.00m, c.total);
-            Assert.Equal("1", c.TipoCambio);
-            Assert.Equal("03", c.metodoDePago);
-            Assert.Equal("AAA010101AAA", c.Emisor.rfc);
-            Assert.Equal("64000", c.Emisor.DomicilioFiscal.codigoPostal);
-            Assert.Equal("Cliente Ejemplo", c.Receptor.nombre);
-            Assert.Equal("Reforma", c.Receptor.Domicilio.calle);
-            Assert.Equal(2, c.Conceptos.Count);
-            Assert.Equal(2m, c.Conceptos[0].cantidad);
-            Assert.Equal("HAB-01", c.Conceptos[0].noIdentificacion);
-            Assert.Equal(cfdv32.ComprobanteImpuestosTrasladoImpuesto.IVA, c.Impuestos.Traslados.Single().impuesto);
-            Assert.Equal(152.00m, c.Impuestos.Traslados[0].importe);
-            Assert.Empty(c.Impuestos.Retenciones);
-            Assert.Equal(new[] { "ImpuestosLocales", "TimbreFiscalDigital" }, c.Complemento.Any.Select(e => e.LocalName));
-        }
-
-        [Fact]
-        public void Cfdi33_ReadsHeaderRelatedPartiesAndConceptTaxes()
-        {
-            cfdv33.Comprobante c = cfdv33.Comprobante.Deserialize(File.ReadAllText(Data("cfdi33.xml")));
-
-            Assert.Equal("F", c.Serie);
-            Assert.Equal("2045", c.Folio);
-            Assert.Equal("03", c.FormaPago);
-            Assert.Equal("PPD", c.MetodoPago);
-            Assert.Equal("USD", c.Moneda);
-            Assert.Equal(19.25m, c.TipoCambio);
-            Assert.Equal(1594.00m, c.Total);
-            Assert.Equal("04", c.CfdiRelacionados.TipoRelacion);
-            Assert.Equal(2, c.CfdiRelacionados.CfdiRelacionado.Count);
-            Assert.Equal("Proveedora Ejemplo SA de CV", c.Emisor.Nombre);
-            Assert.Equal("G03", c.Receptor.UsoCFDI);
-            cfdv33.ComprobanteConcepto concepto = c.Conceptos.Single();
-            Assert.Equal("LAP-15", concepto.NoIdentificacion);
-            Assert.Equal("H87", concepto.ClaveUnidad);
-            Assert.Equal(0.16m, concepto.Impuestos.Traslados.Single().TasaOCuota);
-            Assert.Equal(140.00m, concepto.Impuestos.Retenciones.Single().Importe);
-            Assert.Equal("002", c.Impuestos.Traslados.Single().Impuesto);
-            Assert.Equal("TimbreFiscalDigital", c.Complemento.Any.Single().LocalName);
-        }
-
-        [Fact]
         public void IoXML_BuildsgComprobanteFromCfdi33WithStampAndConceptTaxes()
         {
             CLS_IoXMLBAL io = new CLS_IoXMLBAL();

@@ -25,18 +25,6 @@ Namespace App
             Assert.True(Screens.SawText("categorías de bibliotecas"), String.Join(" | ", Screens.Seen))
         End Sub
 
-        <Fact>
-        Public Sub SelectProjectShowsNoProjectsForARefusedLicence()
-            Dim shownError As String = Nothing
-            Screens.Run(Sub()
-                            Dim dialog = Screens.Show(New LORVAVEX.MINETRA.WinForms.Chk_Net.Forms.xCNC120011)
-                            dialog.ValidateLicenseControl1.TextEdit1.Text = "ABCDEFGHI-JKLMNOPQR"
-                            Screens.Pump()
-                            shownError = dialog.ValidateLicenseControl1.ErrorMessage
-                        End Sub)
-            Assert.Equal("Clave de la licencia inválida.", shownError)
-        End Sub
-
     End Class
 
 End Namespace

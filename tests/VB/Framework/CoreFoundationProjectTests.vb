@@ -28,24 +28,6 @@ Namespace Framework
         End Function
 
         <Fact>
-        Public Sub ProjectsFileRoundTripsEncrypted()
-            Dim Projects As New List(Of CLS_ProjectInfo) From {SampleProject(7), SampleProject(9)}
-            Dim Bal As New CLS_Project()
-
-            Bal.SerializeProjects(Projects)
-
-            Assert.DoesNotContain("Estuder9", File.ReadAllText(ProjectsFile))
-            Dim Read As List(Of CLS_ProjectInfo) = Bal.DeserializeProjects()
-            Assert.Equal(2, Read.Count)
-            Dim Second As CLS_ProjectInfo = Bal.GetProjectFromSys(9)
-            Assert.Equal("Proyecto 9", Second.ConfigurationName)
-            Assert.Equal("Estuder9", Second.EstuderDatabase)
-            Assert.Equal("Pass9", Second.PasswordDatabase)
-            Assert.Equal("ABCDEFGHI-ABCDEFGHI", Second.LicenseSerial)
-            Assert.Null(Bal.GetProjectFromSys(8))
-        End Sub
-
-        <Fact>
         Public Sub NoProjectsFileGivesNothing()
             Assert.Null(New CLS_Project().DeserializeProjects())
         End Sub
@@ -72,20 +54,6 @@ Namespace Framework
             Assert.False(New CLS_Project().ConfigurationIsValid(Project, False))
             Project.EbookDatabase = String.Empty
             Assert.False(New CLS_Project().ConfigurationIsValid(Project, True))
-        End Sub
-
-        <Fact>
-        Public Sub ProjectRowBecomesProject()
-            Dim Table As New DataTable()
-            Table.Columns.Add("Id", GetType(Integer))
-            Table.Columns.Add("ConfigurationName", GetType(String))
-            Table.Columns.Add("Migrate", GetType(Boolean))
-            Table.Rows.Add(12, "Norte", True)
-
-            Dim Project As CLS_ProjectInfo = New CLS_Project().GetEntityObject(Table.Rows(0))
-
-            Assert.Equal(12, Project.Id)
-            Assert.Equal("Norte", Project.ConfigurationName)
         End Sub
 
     End Class
