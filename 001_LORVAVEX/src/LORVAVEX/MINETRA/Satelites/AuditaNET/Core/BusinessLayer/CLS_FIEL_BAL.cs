@@ -41,7 +41,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
 
                 CLS_Book BookBLL = new CLS_Book();
                 CLS_BookInfo BookInfo = new CLS_BookInfo();
-                BookInfo = BookBLL.GetBook("TemporalSatelites");
+                BookInfo = BookBLL.GetBook(CLS_FielTemporal_DAL.BookName);
                 CLS_FileFieldAttachmentBAL FileFieldAttachmentBAL = new CLS_FileFieldAttachmentBAL();
                 FIELInfo.DataCer = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, "TemporalFIEL", FIELTemporalInfo.Id, "CertificadoSat");
                 FIELInfo.DataKey = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, "TemporalFIEL", FIELTemporalInfo.Id, "LlavePrivadaSat");

@@ -45,7 +45,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 
         public CLS_FielTemporalInfo GetFIEL()
         {
-            DataTable dt = SqlHelper.ExecuteDatatable($"SELECT FIRST 1  * FROM {BookName}", CONFIG.SystemConnectionString);
+            DataTable dt = SqlHelper.ExecuteDatatable($"SELECT TOP (1) * FROM {new CLS_MAESTRA { ConnectionString = ConnectionString }.GetHeaderTableName(BookName)}", CONFIG.SystemConnectionString);
             if (dt != null && dt.Rows.Count > 0)
             {
                 return SetFielInfo(dt.Rows[0]);
@@ -59,7 +59,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
             if (pDataRow != null)
             {
                 CLS_FielTemporalInfo item = new CLS_FielTemporalInfo();
-                item.Id = Convert.ToInt32(pDataRow[$"Id"]);
+                item.Id = Convert.ToInt32(pDataRow[CLS_FielTemporalInfo.FieldNames.Id]);
                 item.RutaCertificado = pDataRow["RutaCertificado"].ToString();
                 item.RutaKey = pDataRow["RutaKey"].ToString();
                 item.ClavePrivada = pDataRow["ClavePrivada"].ToString();
