@@ -15,7 +15,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
         public CLS_GeneralConfig_BAL()
         {
             _objGeneralConfigDAL = new DataLayer.CLS_GeneralConfig_DAL();
-            BookName = "CFDv40";
+            BookName = DataLayer.CLS_GeneralConfig_DAL.BookName;
         }
 
         public string BookName
@@ -740,12 +740,17 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
             field.Width = 112;
             fields.Add(field);
 
+            // Las columnas que lee y escribe CLS_GeneralConfig_DAL, con sus tipos (GECAGeneralConfig).
+            foreach (System.Reflection.PropertyInfo column in typeof(DataLayer.GECAGeneralConfig).GetProperties())
+                fields.Add(new CoreFoundation.eBook.BusinessLayer.CLS_Template_Fields { FieldName = column.Name, Description = column.Name, Length = 500, SectionType = 'E',
+                    FieldType = column.PropertyType == typeof(bool) ? "CheckBox" : column.PropertyType == typeof(int) ? "int" : "Text" });
+
             return fields;
         }
 
         public CoreFoundation.eBook.BusinessLayer.CLS_BookStructure GetBookStructure(string AssemblyName)
         {
-            string tableName = "CFDv40";
+            string tableName = BookName;
             //Create Book
             CoreFoundation.eBook.EntityObjects.CLS_BookInfo bookInfo = new CoreFoundation.eBook.EntityObjects.CLS_BookInfo();
             bookInfo.ActualFolio = 1;

@@ -42,7 +42,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         public CLS_GeneralConfig_Info GetGeneralConfigInfo()
         {
             DataTable dataTable = SqlHelper.ExecuteDatatable(
-                string.Format(@"SELECT * FROM {1} WITH (NOLOCK) WHERE {0} = 1;", nameof(GECAGeneralConfig.Id), BookName),
+                string.Format(@"SELECT * FROM {1} WITH (NOLOCK) WHERE {0} = 1;", CLS_MAESTRA.FieldNames.ID, BookName),
                 CONFIG.SystemConnectionString);
 
             if (dataTable != null && dataTable.Rows.Count > 0)
@@ -63,7 +63,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 {
                     TipoFecha = dataRow[nameof(GECAGeneralConfig.AuditaTipoFecha)].ToString(),
 
-                    Id = Convert.ToInt32(dataRow[nameof(GECAGeneralConfig.Id)]),
+                    Id = Convert.ToInt32(dataRow[CLS_MAESTRA.FieldNames.ID]),
                     FolderFacturasEmitidas = dataRow[nameof(GECAGeneralConfig.AuditaRutaFacturasEmitidas)].ToString(),
                     FolderFacturasRecibidas = dataRow[nameof(GECAGeneralConfig.AuditaRutaFacturasRecibidas)].ToString(),
                     FolderRetencionesEmitidas = dataRow[nameof(GECAGeneralConfig.AuditaRutaRetencionesEmitidas)].ToString(),
@@ -170,7 +170,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 if (!String.IsNullOrEmpty(sHeaderTableName))
                 {
                     DataTable data = SqlHelper.ExecuteDatatable(
-                        string.Format(@"SELECT * FROM {0} WITH (NOLOCK) WHERE __Id = 1;", sHeaderTableName),
+                        string.Format(@"SELECT * FROM {0} WITH (NOLOCK) WHERE {1} = 1;", sHeaderTableName, CLS_MAESTRA.FieldNames.ID),
                         this.ConnectionString);
 
                     if (data != null && data.Rows.Count > 0)
@@ -197,7 +197,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 sHeaderTableName = sBook.GetHeaderTableName(BookName);
                 if (!String.IsNullOrEmpty(sHeaderTableName))
                 {
-                    return (int)SqlHelper.ExecuteScalar(string.Format(@"DELETE FROM {0} WHERE __Id = {1}", sHeaderTableName, Id),
+                    return (int)SqlHelper.ExecuteScalar(string.Format(@"DELETE FROM {0} WHERE {2} = {1}", sHeaderTableName, Id, CLS_MAESTRA.FieldNames.ID),
                         this.ConnectionString);
                 }
             }
@@ -239,22 +239,22 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaFormatOutputName), GeneralConfigInfo.FormatOutputName, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportIntelisis), GeneralConfigInfo.ImportarEspirit ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIDProyIntelisis), GeneralConfigInfo.IDProyEspirit, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIntervalDays), GeneralConfigInfo.IntervalDays.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIntervalDays), GeneralConfigInfo.IntervalDays.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTryMonth), GeneralConfigInfo.TryMonth ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay1), GeneralConfigInfo.PartDay1.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay2), GeneralConfigInfo.PartDay2.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay1), GeneralConfigInfo.PartDay1.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay2), GeneralConfigInfo.PartDay2.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
 
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaDiaria), GeneralConfigInfo.frecuenciaDescarga.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaAutomatica), ((int)GeneralConfigInfo.descargaAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportacionAutomatica), ((int)GeneralConfigInfo.ImportacionAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaMonitorAutomatico), ((int)GeneralConfigInfo.MonitorAutomatico).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaDiaria), GeneralConfigInfo.frecuenciaDescarga.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaAutomatica), ((int)GeneralConfigInfo.descargaAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportacionAutomatica), ((int)GeneralConfigInfo.ImportacionAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaMonitorAutomatico), ((int)GeneralConfigInfo.MonitorAutomatico).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaVisualizarInmediatamente), GeneralConfigInfo.VisualizarInmediatamente ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
 
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaRutaDescargaZip), GeneralConfigInfo.DownloadZipPath, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTypeBackupZip), ((int)GeneralConfigInfo.TypeBackupZip).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTypeBackupZip), ((int)GeneralConfigInfo.TypeBackupZip).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaForceAnalisis), GeneralConfigInfo.ForceAnalysis ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaLimpiarBitacora), GeneralConfigInfo.LimpiarBitacora ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDiasAntigüedad), GeneralConfigInfo.DiasAntiguedad.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDiasAntigüedad), GeneralConfigInfo.DiasAntiguedad.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
 
 
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.OutputPath), GeneralConfigInfo.OutputPath.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
@@ -309,22 +309,22 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaFormatOutputName), GeneralConfigInfo.FormatOutputName, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportIntelisis), GeneralConfigInfo.ImportarEspirit ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIDProyIntelisis), GeneralConfigInfo.IDProyEspirit, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIntervalDays), GeneralConfigInfo.IntervalDays.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaIntervalDays), GeneralConfigInfo.IntervalDays.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTryMonth), GeneralConfigInfo.TryMonth ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay1), GeneralConfigInfo.PartDay1.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay2), GeneralConfigInfo.PartDay2.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay1), GeneralConfigInfo.PartDay1.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaPartDay2), GeneralConfigInfo.PartDay2.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
 
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaDiaria), GeneralConfigInfo.frecuenciaDescarga.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaAutomatica), ((int)GeneralConfigInfo.descargaAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportacionAutomatica), ((int)GeneralConfigInfo.ImportacionAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaMonitorAutomatico), ((int)GeneralConfigInfo.MonitorAutomatico).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaDiaria), GeneralConfigInfo.frecuenciaDescarga.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDescargaAutomatica), ((int)GeneralConfigInfo.descargaAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaImportacionAutomatica), ((int)GeneralConfigInfo.ImportacionAutomatica).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaMonitorAutomatico), ((int)GeneralConfigInfo.MonitorAutomatico).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaVisualizarInmediatamente), GeneralConfigInfo.VisualizarInmediatamente ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
 
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaRutaDescargaZip), GeneralConfigInfo.DownloadZipPath, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTypeBackupZip), ((int)GeneralConfigInfo.TypeBackupZip).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaTypeBackupZip), ((int)GeneralConfigInfo.TypeBackupZip).ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaForceAnalisis), GeneralConfigInfo.ForceAnalysis ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaLimpiarBitacora), GeneralConfigInfo.LimpiarBitacora ? "1" : "0", CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
-                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDiasAntigüedad), GeneralConfigInfo.DiasAntiguedad.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TrueFalse));
+                    fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.AuditaDiasAntigüedad), GeneralConfigInfo.DiasAntiguedad.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Integer));
 
                     fieldValues.Add(new CLS_FieldValues(nameof(GECAGeneralConfig.OutputPath), GeneralConfigInfo.OutputPath.ToString(), CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Text));
 
@@ -353,7 +353,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
             try
             {
                 return SqlHelper.ExecuteNonQuery(
-                    string.Format(@"UPDATE {0} SET {1} = {2} WHERE __Id = 1", BookName, nameof(Core.DataLayer.GECAGeneralConfig.AuditaVisualizarResumen), Enabled),
+                    string.Format(@"UPDATE {0} SET {1} = {2} WHERE {3} = 1", BookName, nameof(Core.DataLayer.GECAGeneralConfig.AuditaVisualizarResumen), Enabled ? 1 : 0, CLS_MAESTRA.FieldNames.ID),
                     this.ConnectionString);
             }
             catch

@@ -1,7 +1,7 @@
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 {
     /// <summary>
-    /// Renglón de la configuración general de Audita (book de configuración); CLS_GeneralConfig_DAL toma de aquí los nombres de sus columnas.
+    /// Renglón de la configuración general de Audita (book SATBrowserConfig, llave NUM_DOC); CLS_GeneralConfig_DAL toma de aquí los nombres de sus columnas y CLS_GeneralConfig_BAL las crea con sus tipos.
     /// </summary>
     public class GECAGeneralConfig
     {
@@ -12,23 +12,23 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         public bool AuditaAutoImportarTrabajador { get; set; }
         public bool AuditaAutoImportarTrabajadorProducto { get; set; }
         public string AuditaContrasenaSAT { get; set; }
-        public string AuditaDescargaAutomatica { get; set; }
-        public string AuditaDescargaDiaria { get; set; }
-        public string AuditaDiasAntigüedad { get; set; }
+        public int AuditaDescargaAutomatica { get; set; }
+        public int AuditaDescargaDiaria { get; set; }
+        public int AuditaDiasAntigüedad { get; set; }
         public bool AuditaEstadoCombustible { get; set; }
         public bool AuditaForceAnalisis { get; set; }
         public string AuditaFormatOutputName { get; set; }
         public string AuditaIDProyIntelisis { get; set; }
         public bool AuditaImportIntelisis { get; set; }
-        public string AuditaImportacionAutomatica { get; set; }
-        public string AuditaIntervalDays { get; set; }
+        public int AuditaImportacionAutomatica { get; set; }
+        public int AuditaIntervalDays { get; set; }
         public bool AuditaLimpiarBitacora { get; set; }
-        public string AuditaMonitorAutomatico { get; set; }
+        public int AuditaMonitorAutomatico { get; set; }
         public bool AuditaMostrarImpuestos { get; set; }
         public bool AuditaMostrarImpuestosDet { get; set; }
         public bool AuditaMostrarImpuestosSum { get; set; }
-        public string AuditaPartDay1 { get; set; }
-        public string AuditaPartDay2 { get; set; }
+        public int AuditaPartDay1 { get; set; }
+        public int AuditaPartDay2 { get; set; }
         public string AuditaRutaArchivosImportacion { get; set; }
         public string AuditaRutaArchivosProcesados { get; set; }
         public string AuditaRutaDescargaZip { get; set; }
@@ -39,10 +39,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         public string AuditaRutaRetencionesRecibidas { get; set; }
         public string AuditaTipoFecha { get; set; }
         public bool AuditaTryMonth { get; set; }
-        public string AuditaTypeBackupZip { get; set; }
+        public int AuditaTypeBackupZip { get; set; }
         public bool AuditaVisualizarInmediatamente { get; set; }
         public bool AuditaVisualizarResumen { get; set; }
-        public int Id { get; set; }
         public string OutputPath { get; set; }
     }
 }
