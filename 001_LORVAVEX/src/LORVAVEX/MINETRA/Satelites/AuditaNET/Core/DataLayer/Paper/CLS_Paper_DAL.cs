@@ -11,6 +11,7 @@ using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
 using LORVAVEX.PROCNASA.DataAccess;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
+using Col = LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper.CLS_Paper_Info.FielNames;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 {
@@ -139,41 +140,26 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
             return Update(info);
         }
 
+        /// <summary>Los valores del documento que tienen columna en el book MaestraSAP (CLS_Paper_BAL.GetFieldCollectionStructure).</summary>
         private List<CLS_FieldValues> GetFieldValues(CLS_Paper_Info Info)
         {
             return new List<CLS_FieldValues>
             {
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.DocumentCode, Info.DocumentCode, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.ReceptionDate, Info.ReceptionDate.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.BatchNumber, Info.BatchNumber.ToString(), ModEnums.FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyCode, Info.CompanyCode, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyName, Info.CompanyName, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CompanyRFC, Info.CompanyRFC, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerNumber, Info.CustomerNumber, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerName, Info.CustomerName, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CustomerRFC, Info.CustomerRFC, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorNumber, Info.VendorNumber, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorName, Info.VendorName, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.VendorRFC, Info.VendorRFC, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiDocumentType, Info.CfdiDocumentType, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiUUID, Info.CfdiUUID, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMontoTotal, Info.CfdiMontoTotal.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiMoneda, Info.CfdiMoneda, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTipodeCambio, Info.CfdiTipodeCambio.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiTaxCode, Info.CfdiTaxCode.ToString(), ModEnums.FieldType.Numeric),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiPaymentTerms, Info.CfdiPaymentTerms, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiNumRegistroSAP, Info.CfdiNumRegistroSAP, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.CfdiFechaRegistroSAP, Info.CfdiFechaRegistroSAP.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentBanckName, Info.PaymentBanckName, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentUUID, Info.PaymentUUID, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMontoTotal, Info.PaymentMontoTotal.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentMoneda, Info.PaymentMoneda, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentTipodeCambio, Info.PaymentTipodeCambio.ToString(CultureInfo.InvariantCulture), ModEnums.FieldType.Numeric),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentNumRegistroSAP, Info.PaymentNumRegistroSAP, ModEnums.FieldType.Text),
                 new CLS_FieldValues(CLS_Paper_Info.FielNames.PaymentFechaRegistroSAP, Info.PaymentFechaRegistroSAP.ToString("yyyy-MM-dd"), ModEnums.FieldType.Date),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.ProfitCenter, Info.ProfitCenter, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.InvoiceDocNum, Info.InvoiceDocNum, ModEnums.FieldType.Text),
-                new CLS_FieldValues(CLS_Paper_Info.FielNames.MotivoCambio, Info.MotivoCambio, ModEnums.FieldType.Text)
+                new CLS_FieldValues(CLS_Paper_Info.FielNames.InvoiceDocNum, Info.InvoiceDocNum, ModEnums.FieldType.Text)
             };
         }
 
@@ -183,60 +169,57 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 
         /// <summary>
         /// Papel de trabajo del periodo sobre la fecha dada (Campo), de un RFC, UUID o número de registro SAP;
-        /// el tipo de reporte "Clientes" o "Proveedores" deja sólo los documentos de ese lado.
+        /// el tipo de reporte "Proveedores" deja sólo los documentos con proveedor (el book no tiene datos de clientes).
         /// </summary>
         public DataTable ReportePaper(string Campo, string FechaInicial, string FechaFinal, string RFC, string UUID, string Numref, string TipoReporte)
         {
             StringBuilder query = new StringBuilder(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND CAST({1} AS DATE) BETWEEN @ini AND @fin", TableName, DateColumn(Campo)));
-            query.Append(" AND (@rfc = '' OR VendorRFC = @rfc OR CustomerRFC = @rfc)");
-            query.Append(" AND (@uuid = '' OR CfdiUUID = @uuid OR PaymentUUID = @uuid)");
-            query.Append(" AND (@numref = '' OR CfdiNumRegistroSAP = @numref OR PaymentNumRegistroSAP = @numref)");
-            if (string.Equals(TipoReporte, "Clientes", StringComparison.OrdinalIgnoreCase))
-                query.Append(" AND ISNULL(CustomerRFC, '') <> ''");
-            else if (string.Equals(TipoReporte, "Proveedores", StringComparison.OrdinalIgnoreCase))
-                query.Append(" AND ISNULL(VendorRFC, '') <> ''");
-            query.Append(" ORDER BY DocumentCode");
+            query.Append(" AND (@rfc = '' OR " + Col.VendorRFC + " = @rfc)");
+            query.Append(" AND (@uuid = '' OR " + Col.CfdiUUID + " = @uuid OR " + Col.PaymentUUID + " = @uuid)");
+            query.Append(" AND (@numref = '' OR " + Col.CfdiNumRegistroSAP + " = @numref OR " + Col.PaymentNumRegistroSAP + " = @numref)");
+            if (string.Equals(TipoReporte, "Proveedores", StringComparison.OrdinalIgnoreCase))
+                query.Append(" AND ISNULL(" + Col.VendorRFC + ", '') <> ''");
+            query.Append(" ORDER BY " + Col.DocumentCode);
             return Query(query.ToString(), new SqlParameter("@ini", FechaInicial ?? string.Empty), new SqlParameter("@fin", FechaFinal ?? string.Empty),
                 new SqlParameter("@rfc", RFC ?? string.Empty), new SqlParameter("@uuid", UUID ?? string.Empty), new SqlParameter("@numref", Numref ?? string.Empty));
         }
 
         /// <summary>
-        /// Papel de trabajo del periodo (CampoFecha): por estatus ("Conciliado": con CFDI y pago; "Pendiente": sin alguno), tipo de
-        /// documento CFDI, códigos de documento a incluir o excluir (separados por coma) y un intervalo de códigos de documento.
+        /// Papel de trabajo del periodo (CampoFecha): por estatus ("Conciliado": con CFDI y pago; "Pendiente": sin alguno),
+        /// códigos de documento a incluir o excluir (separados por coma) y un intervalo de códigos de documento (el book no tiene el tipo de documento CFDI).
         /// </summary>
         public DataTable ReportePaper02(string FechaInicial, string FechaFinal, string Status, string Tipo, string CampoFecha, string Incluir, string Excluir, string Inter_Ini, string Inter_Fin)
         {
             List<SqlParameter> parameters = new List<SqlParameter>
             {
-                new SqlParameter("@ini", FechaInicial ?? string.Empty), new SqlParameter("@fin", FechaFinal ?? string.Empty), new SqlParameter("@tipo", Tipo ?? string.Empty),
+                new SqlParameter("@ini", FechaInicial ?? string.Empty), new SqlParameter("@fin", FechaFinal ?? string.Empty),
                 new SqlParameter("@interIni", Inter_Ini ?? string.Empty), new SqlParameter("@interFin", Inter_Fin ?? string.Empty)
             };
             StringBuilder query = new StringBuilder(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND CAST({1} AS DATE) BETWEEN @ini AND @fin", TableName, DateColumn(CampoFecha)));
-            query.Append(" AND (@tipo = '' OR CfdiDocumentType = @tipo)");
-            query.Append(" AND (@interIni = '' OR DocumentCode >= @interIni) AND (@interFin = '' OR DocumentCode <= @interFin)");
+            query.Append(" AND (@interIni = '' OR " + Col.DocumentCode + " >= @interIni) AND (@interFin = '' OR " + Col.DocumentCode + " <= @interFin)");
             if (string.Equals(Status, "Conciliado", StringComparison.OrdinalIgnoreCase))
-                query.Append(" AND ISNULL(CfdiUUID, '') <> '' AND ISNULL(PaymentUUID, '') <> ''");
+                query.Append(" AND ISNULL(" + Col.CfdiUUID + ", '') <> '' AND ISNULL(" + Col.PaymentUUID + ", '') <> ''");
             else if (string.Equals(Status, "Pendiente", StringComparison.OrdinalIgnoreCase))
-                query.Append(" AND (ISNULL(CfdiUUID, '') = '' OR ISNULL(PaymentUUID, '') = '')");
-            string incluir = InList("DocumentCode", Incluir, "@inc", parameters);
+                query.Append(" AND (ISNULL(" + Col.CfdiUUID + ", '') = '' OR ISNULL(" + Col.PaymentUUID + ", '') = '')");
+            string incluir = InList(Col.DocumentCode, Incluir, "@inc", parameters);
             if (incluir.Length > 0)
                 query.Append(" AND " + incluir);
-            string excluir = InList("DocumentCode", Excluir, "@exc", parameters);
+            string excluir = InList(Col.DocumentCode, Excluir, "@exc", parameters);
             if (excluir.Length > 0)
                 query.Append(" AND NOT " + excluir);
-            query.Append(" ORDER BY DocumentCode");
+            query.Append(" ORDER BY " + Col.DocumentCode);
             return Query(query.ToString(), parameters.ToArray());
         }
 
         public DataTable GetSAPbyIntervalosDocumentCode(string FechaInicial, string FechaFinal, string DocumentoCode)
         {
-            return Query(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND CAST(ReceptionDate AS DATE) BETWEEN @ini AND @fin AND DocumentCode = @code", TableName),
+            return Query(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND CAST(" + Col.ReceptionDate + " AS DATE) BETWEEN @ini AND @fin AND " + Col.DocumentCode + " = @code", TableName),
                 new SqlParameter("@ini", FechaInicial ?? string.Empty), new SqlParameter("@fin", FechaFinal ?? string.Empty), new SqlParameter("@code", DocumentoCode ?? string.Empty));
         }
 
         public int EliminarSAPbyIntervalosDocumentCode(string FechaInicial, string FechaFinal, string DocumentoCode)
         {
-            return Execute(string.Format("DELETE FROM {0} WHERE NUM_DOC > 0 AND CAST(ReceptionDate AS DATE) BETWEEN @ini AND @fin AND DocumentCode = @code", TableName),
+            return Execute(string.Format("DELETE FROM {0} WHERE NUM_DOC > 0 AND CAST(" + Col.ReceptionDate + " AS DATE) BETWEEN @ini AND @fin AND " + Col.DocumentCode + " = @code", TableName),
                 new SqlParameter("@ini", FechaInicial ?? string.Empty), new SqlParameter("@fin", FechaFinal ?? string.Empty), new SqlParameter("@code", DocumentoCode ?? string.Empty));
         }
 
@@ -245,7 +228,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         /// </summary>
         public DataTable SearchNumRegistroSAP(string NumRegistro, string Filtro)
         {
-            return Query(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND (CfdiNumRegistroSAP = @num OR PaymentNumRegistroSAP = @num){1}", TableName,
+            return Query(string.Format("SELECT * FROM {0} WHERE NUM_DOC > 0 AND (" + Col.CfdiNumRegistroSAP + " = @num OR " + Col.PaymentNumRegistroSAP + " = @num){1}", TableName,
                 string.IsNullOrWhiteSpace(Filtro) ? string.Empty : " AND (" + Filtro + ")"), new SqlParameter("@num", NumRegistro ?? string.Empty));
         }
 
@@ -271,7 +254,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         /// </summary>
         public int VerificarUUID(string DocCode, string CFDIUUID, string PAYMENTUUID, decimal CFDITotal, decimal PaymentTotal)
         {
-            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND DocumentCode = @code AND ISNULL(CfdiUUID, '') = @cfdi AND ISNULL(PaymentUUID, '') = @pago AND ISNULL(CfdiMontoTotal, 0) = @cfdiTotal AND ISNULL(PaymentMontoTotal, 0) = @pagoTotal", TableName),
+            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND " + Col.DocumentCode + " = @code AND ISNULL(" + Col.CfdiUUID + ", '') = @cfdi AND ISNULL(" + Col.PaymentUUID + ", '') = @pago AND ISNULL(" + Col.CfdiMontoTotal + ", 0) = @cfdiTotal AND ISNULL(" + Col.PaymentMontoTotal + ", 0) = @pagoTotal", TableName),
                 new SqlParameter("@code", DocCode ?? string.Empty), new SqlParameter("@cfdi", CFDIUUID ?? string.Empty), new SqlParameter("@pago", PAYMENTUUID ?? string.Empty),
                 new SqlParameter("@cfdiTotal", CFDITotal), new SqlParameter("@pagoTotal", PaymentTotal));
         }
@@ -281,7 +264,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         /// </summary>
         public int VerificarUUID(string CfdiNumRegistroSAP, string DocumentCode, string PaymentNumRegistroSAP)
         {
-            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND DocumentCode = @code AND ISNULL(CfdiNumRegistroSAP, '') = @cfdi AND ISNULL(PaymentNumRegistroSAP, '') = @pago", TableName),
+            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND " + Col.DocumentCode + " = @code AND ISNULL(" + Col.CfdiNumRegistroSAP + ", '') = @cfdi AND ISNULL(" + Col.PaymentNumRegistroSAP + ", '') = @pago", TableName),
                 new SqlParameter("@code", DocumentCode ?? string.Empty), new SqlParameter("@cfdi", CfdiNumRegistroSAP ?? string.Empty), new SqlParameter("@pago", PaymentNumRegistroSAP ?? string.Empty));
         }
 
@@ -290,7 +273,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         /// </summary>
         public int VerificarDoctoPago39(string DoctoPago39)
         {
-            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND PaymentNumRegistroSAP = @docto", TableName), new SqlParameter("@docto", DoctoPago39 ?? string.Empty));
+            return Count(string.Format("SELECT COUNT(*) FROM {0} WHERE NUM_DOC > 0 AND " + Col.PaymentNumRegistroSAP + " = @docto", TableName), new SqlParameter("@docto", DoctoPago39 ?? string.Empty));
         }
 
         #endregion
@@ -351,7 +334,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
         public int CreateMaestraSAPIndex()
         {
             StringBuilder qry = new StringBuilder();
-            foreach (string column in new[] { "ReceptionDate", "DocumentCode" })
+            foreach (string column in new[] { Col.ReceptionDate, Col.DocumentCode })
             {
                 qry.AppendLine(string.Format("IF NOT EXISTS (SELECT name FROM sysindexes WHERE name = 'idx_{0}_{1}')", TableName, column));
                 qry.AppendLine(string.Format("CREATE INDEX [idx_{0}_{1}] ON [dbo].[{0}] ([{1}])", TableName, column));

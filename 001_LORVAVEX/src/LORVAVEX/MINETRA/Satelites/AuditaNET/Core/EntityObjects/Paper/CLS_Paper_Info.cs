@@ -43,10 +43,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper {
             Rojo
         }
 
+        /// <summary>Columnas del book MaestraSAP (CLS_Paper_BAL.GetFieldCollectionStructure); los datos sin columna en él conservan su nombre.</summary>
         public class FielNames {
             public const String Id = "NUM_DOC";
-            public const String DocumentCode = "DocumentCode";
-            public const String ReceptionDate = "ReceptionDate";
+            public const String DocumentCode = "DocumentoSAP";
+            public const String ReceptionDate = "DocDate";
             public const String BatchNumber = "BatchNumber";
             public const String CompanyCode = "CompanyCode";
             public const String CompanyName = "CompanyName";
@@ -54,27 +55,27 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper {
             public const String CustomerNumber = "CustomerNumber";
             public const String CustomerName = "CustomerName";
             public const String CustomerRFC = "CustomerRFC";
-            public const String VendorNumber = "VendorNumber";
-            public const String VendorName = "VendorName";
-            public const String VendorRFC = "VendorRFC";
+            public const String VendorNumber = "NumProveedor";
+            public const String VendorName = "RazonSocial";
+            public const String VendorRFC = "RFC";
             public const String CfdiDocumentType = "CfdiDocumentType";
-            public const String CfdiUUID = "CfdiUUID";
-            public const String CfdiMontoTotal = "CfdiMontoTotal";
+            public const String CfdiUUID = "UUID";
+            public const String CfdiMontoTotal = "Total";
             public const String CfdiMoneda = "CfdiMoneda";
             public const String CfdiTipodeCambio = "CfdiTipodecambio";
-            public const String CfdiTaxCode = "fdiTaxCode";
-            public const String CfdiPaymentTerms = "CfdiPaymentTerms";
-            public const String CfdiNumRegistroSAP = "CfdiNumRegistroSAP";
-            public const String CfdiFechaRegistroSAP = "CfdiFechaRegistroSAP";
+            public const String CfdiTaxCode = "CfdiTaxCode";
+            public const String CfdiPaymentTerms = "Condicionespago";
+            public const String CfdiNumRegistroSAP = "NumRegistroSAP";
+            public const String CfdiFechaRegistroSAP = "CreationDate";
             public const String PaymentBanckName = "PaymentBanckName";
             public const String PaymentUUID = "PaymentUUID";
-            public const String PaymentMontoTotal = "PaymentMontoTotal";
+            public const String PaymentMontoTotal = "PaymentTotal";
             public const String PaymentMoneda = "PaymentMoneda";
             public const String PaymentTipodeCambio = "PaymentTipodeCambio";
-            public const String PaymentNumRegistroSAP = "PaymentNumRegistroSAP";
-            public const String PaymentFechaRegistroSAP = "PaymentFechaRegistroSAP";
+            public const String PaymentNumRegistroSAP = "NumRegistroSecundario";
+            public const String PaymentFechaRegistroSAP = "PaymentFecha";
             public const String ProfitCenter = "ProfitCenter";
-            public const String InvoiceDocNum = "InvoiceDocNum";
+            public const String InvoiceDocNum = "DocNum";
             public const String MotivoCambio = "MotivoCambio";
         }
 
