@@ -1397,18 +1397,22 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                             MssgDet = string.Format(Variables.CLS_PagosERP_InsertBulkPagos, iCounter, TablaTemporal.Rows.Count)
                         });
 
+                        bool omitir = false;
                         if (System.Convert.ToBoolean(dr["has_error"]))
                         {
                             iInvalidInfo++;
                             if (dr[PagosErpFieldNames.CLS_PagosERP_Errors].ToString().Contains(CoreFoundation.ChkNet.BusinessLayer.Cryptography.Variables.CHKNET_CFDI_VALIDACION_NOCANCELADO) ||
                                 dr[PagosErpFieldNames.CLS_PagosERP_Errors].ToString().Contains(CoreFoundation.ChkNet.BusinessLayer.Cryptography.Variables.CHKNET_CFDI_GENERAL_ERROR))
                             {
-                                continue;
+                                omitir = true;
                             }
                         }
-                        System.Threading.Thread.Sleep(1);
-                        InsertarBookPagoERP(ref dtSAT, dr, iSaved);
-                        iSaved++;
+                        if (!omitir)
+                        {
+                            System.Threading.Thread.Sleep(1);
+                            InsertarBookPagoERP(ref dtSAT, dr, iSaved);
+                            iSaved++;
+                        }
                     }
                     if (iSaved == iLimitSave || TablaTemporal.Rows.Count == iCounter + 1)
                     {
@@ -1476,18 +1480,22 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                             MssgDet = string.Format(Variables.CLS_PagosERP_InsertBulkPagos, iCounter, TablaTemporal.Rows.Count)
                         });
 
+                        bool omitir = false;
                         if (System.Convert.ToBoolean(dr["has_error"]))
                         {
                             iInvalidInfo++;
                             if (dr[PagosErpFieldNames.CLS_PagosERP_Errors].ToString().Contains(CoreFoundation.ChkNet.BusinessLayer.Cryptography.Variables.CHKNET_CFDI_VALIDACION_NOCANCELADO) ||
                                 dr[PagosErpFieldNames.CLS_PagosERP_Errors].ToString().Contains(CoreFoundation.ChkNet.BusinessLayer.Cryptography.Variables.CHKNET_CFDI_GENERAL_ERROR))
                             {
-                                continue;
+                                omitir = true;
                             }
                         }
-                        System.Threading.Thread.Sleep(1);
-                        InsertarBookPagoERP(ref dtSAT, dr, iSaved);
-                        iSaved++;
+                        if (!omitir)
+                        {
+                            System.Threading.Thread.Sleep(1);
+                            InsertarBookPagoERP(ref dtSAT, dr, iSaved);
+                            iSaved++;
+                        }
                     }
                     if (iSaved == iLimitSave || TablaTemporal.Rows.Count == iCounter + 1)
                     {
@@ -1685,7 +1693,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
             {
                 if (!string.IsNullOrEmpty(strBookHeaderTable) && !string.IsNullOrEmpty(Nom_doc))
                 {
-                    return Convert.ToInt32(SqlHelper.ExecuteScalar(string.Format(Resources.Query_DeleteByListDoctoPago,strBookHeaderTable ,Variables.Id,Nom_doc), ConnectionString));
+                    return Convert.ToInt32(SqlHelper.ExecuteScalar(string.Format(Resources.Query_DeleteByListDoctoPago,strBookHeaderTable ,Variables.Id,Nom_doc.Replace(",", "','")), ConnectionString));
                 }
             }
             catch (Exception ex)
@@ -1979,12 +1987,13 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
         }
 
         /// <summary>
-        /// Método de conciliación de pagos; no realiza ninguna acción.
+        /// Método de conciliación de pagos: concilia todos los pagos (CLS_PagoConciliado_DAL).
         /// </summary>
         public void ConciliarPagos()
         {
             try
             {
+                new CLS_PagoConciliado_DAL { CallBack = CallBack }.ConciliarPagos(string.Empty, string.Empty, string.Empty, string.Empty);
             }
             catch (Exception ex)
             {
