@@ -14,12 +14,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
     {
 
         #region "Propiedades Básicas"
-        public override string BookName { get { return "AuditaNET_SAT_RepSubPagos"; } }
-        public override string BookName2 { get { return "AuditaNET_SAT_Pago"; } }
-        public override string BookName3 { get { return "AuditaNET_SAT_DoctoRelacionado"; } }
-        public override string BookName4 { get { return "AuditaNET_SAT_Impuestos"; } }
-        public override string BookName5 { get { return "AuditaNET_SAT_Retencion"; } }
-        public override string BookName6 { get { return "AuditaNET_SAT_Traslado"; } }
+        public override string BookName { get { return _ComplementoPagosDAL.BookName; } }
+        public override string BookName2 { get { return _ComplementoPagosDAL.BookName2; } }
+        public override string BookName3 { get { return _ComplementoPagosDAL.BookName3; } }
+        public override string BookName4 { get { return _ComplementoPagosDAL.BookName4; } }
+        public override string BookName5 { get { return _ComplementoPagosDAL.BookName5; } }
+        public override string BookName6 { get { return _ComplementoPagosDAL.BookName6; } }
         public override string BookName7 { get { return "AuditaNET_SAT_PagosTotales"; } }
 
         public override ENTITYZALREVIK.CLS_ComplementosPagosInfo.FieldNames FieldName

@@ -540,10 +540,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			try
 			{
 				DataTable data = SqlHelper.ExecuteDatatable(
-					string.Format("SELECT TOP (1) [" + CLS_gMaestraSAT_DAL.FieldNameXML + "] FROM [" + CLS_gMaestraSAT_DAL.DataBaseName + "] Where [{2}] = '{0}' AND [Tipo de Comprobante] = '{1}'",
+					string.Format("SELECT TOP (1) [" + CLS_gMaestraSAT_DAL.FieldNameXML + "] FROM [" + CLS_gMaestraSAT_DAL.DataBaseName + "] Where [{2}] = '{0}' AND [{3}] = '{1}'",
 					EscapeSqlValue(UUIDSAT),
 					CLS_gMaestraSAT_DAL.CfdTypePago,
-					CLS_gMaestraSAT_DAL.FieldNameUUIDSAT)
+					CLS_gMaestraSAT_DAL.FieldNameUUIDSAT,
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.TipoComprobante)
 					, ConnectionString);
 
 				return data;
@@ -561,20 +562,21 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 			{
 				CLS_MAESTRA objMaestra = new CLS_MAESTRA { ConnectionString = ConnectionString };
 				System.Text.StringBuilder strSQL = new System.Text.StringBuilder();
-				strSQL.Append(string.Format("SELECT M.[{1}], M.[{2}] FROM [{3}] M WHERE M.[{5}] = '{0}' AND M.[{1}] NOT IN (SELECT P.[{6}] FROM [{4}] P) AND M.[{7}] = {8} AND M.[{9}] = '{10}' AND M.[{11}] = '{12}'",
+				strSQL.Append(string.Format("SELECT M.[{1}], M.[{2}] FROM [{3}] M WHERE M.[{5}] = '{0}' AND M.[{13}] NOT IN (SELECT P.[{6}] FROM [{4}] P) AND M.[{7}] = {8} AND M.[{9}] = '{10}' AND M.[{11}] = '{12}'",
 					CLS_gMaestraSAT_DAL.CfdTypePago,
 					CLS_gMaestraSAT_DAL.FieldNameUUIDSAT,
 					CLS_gMaestraSAT_DAL.FieldNameXML,
-					new CLS_gMaestraSAT_DAL().BookName,
+					objMaestra.GetHeaderTableName(CLS_gMaestraSAT_DAL.SATBookName),
 					objMaestra.GetHeaderTableName(new CLS_ComplementosPagosSATDAL().BookName2),
-					"Tipo de Comprobante",
-					"UUID",
-					"Año",
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.TipoComprobante,
+					CLS_PagoSATFieldsName.Fields.OperacionId,
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.Año,
 					Year,
-					"Mes",
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.Mes,
 					GetMonth(Month),
-					"Origen",
-					EscapeSqlValue(Origin)));
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.Origen,
+					EscapeSqlValue(Origin),
+					CLS_gMaestraSATFieldNames.DataBaseFieldName.ID));
 
 				return SqlHelper.ExecuteDatatable(strSQL.ToString(), ConnectionString, 999);
 			}
