@@ -16,7 +16,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
         Public Property XMLName As String
         Public Property XMLContent As String
         Public Property DashboardType As eDashboardType = eDashboardType.Contabilidad
-        Public Property UpdateByChk As Boolean
+        Public Property UpdateByChk As Boolean = True
         Public Property Questions As New List(Of CLS_DashboardQuestionInfo)
 #End Region
 

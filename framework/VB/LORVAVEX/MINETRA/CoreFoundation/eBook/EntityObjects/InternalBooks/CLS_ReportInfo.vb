@@ -17,7 +17,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
         Public Property Description As String
         Public Property SQLStatement As String
         Public Property ReportType As eReportType = eReportType.Default
-        Public Property ActualizarPorChk As Boolean
+        Public Property ActualizarPorChk As Boolean = True
         Public Property Questions As New List(Of CLS_ReportQuestionInfo)
 #End Region
 
