@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
-using System.Configuration;
 using System.Data;
 using System.Globalization;
 using System.IO;
@@ -10,6 +9,8 @@ using System.Xml;
 using System.Xml.Linq;
 using System.Xml.Serialization;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks;
 using cfdv3_2 = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
 using Nomina12 = CFDLib.Entities.Complementos.Nomina12;
 
@@ -25,8 +26,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
         public const string BookName = "gRecibosSAT";
         public const string Nomina12Namespace = "http://www.sat.gob.mx/nomina12";
         public const string Nomina11Namespace = "http://www.sat.gob.mx/nomina";
-        /// <summary>Setting con el identificador del formato de impresión de los recibos.</summary>
-        public const string FormatPrintSetting = "FormatoImpresionRecibosSAT";
+        /// <summary>Reporte del formato de impresión de los recibos (el que abre el botón de nómina): el procedimiento RPT_USP_GetReciboNomina.</summary>
+        public const string FormatPrintName = "eBook_SAT_Recibo_Nomina";
 
         #region Entidades
 
@@ -77,13 +78,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
         }
 
         /// <summary>
-        /// Identificador del formato de impresión de los recibos (setting FormatoImpresionRecibosSAT); 0 si no hay ninguno.
-        /// El catálogo de formatos de impresión de la plataforma no está en este árbol.
+        /// Identificador del formato de impresión de los recibos en el libro de reportes; si no existe, lo da de alta.
         /// </summary>
         public int GetOrCreateDefaultFormatPrint()
         {
-            int id;
-            return int.TryParse(ConfigurationManager.AppSettings[FormatPrintSetting], out id) ? id : 0;
+            CLS_ReportBAL reports = new CLS_ReportBAL();
+            CLS_ReportInfo format = reports.GetReport(FormatPrintName);
+            if (format != null && format.Id > 0)
+                return format.Id;
+            return reports.Save(new CLS_ReportInfo { Name = FormatPrintName, Description = "Formato de impresión de los recibos de nómina del SAT",
+                ReportType = CLS_ReportInfo.eReportType.COMPROBANTE, SQLStatement = "RPT_USP_GetReciboNomina" }, null);
         }
 
         private static List<CLS_BookDataset> ToBookDatasets(List<DataTable> tables)

@@ -1,4 +1,5 @@
-using System.Configuration;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks;
 
 namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
 {
@@ -7,16 +8,20 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
     /// </summary>
     public class CLS_gComprobanteSAT_BAL
     {
-        public const string FormatPrintSetting = "FormatoImpresionComprobantesSAT";
+        /// <summary>Reporte del formato de impresión de las facturas: el procedimiento gComprobanteSAT_SP (CLS_gComprobanteSAT_DAL).</summary>
+        public const string FormatPrintName = "eBook_SAT_Comprobante";
 
         /// <summary>
-        /// Identificador del formato de impresión de las facturas (setting FormatoImpresionComprobantesSAT); 0 si no hay ninguno.
-        /// El catálogo de formatos de impresión de la plataforma no está en este árbol.
+        /// Identificador del formato de impresión de las facturas en el libro de reportes; si no existe, lo da de alta.
         /// </summary>
         public int GetOrCreateDefaultFormatPrint()
         {
-            int id;
-            return int.TryParse(ConfigurationManager.AppSettings[FormatPrintSetting], out id) ? id : 0;
+            CLS_ReportBAL reports = new CLS_ReportBAL();
+            CLS_ReportInfo format = reports.GetReport(FormatPrintName);
+            if (format != null && format.Id > 0)
+                return format.Id;
+            return reports.Save(new CLS_ReportInfo { Name = FormatPrintName, Description = "Formato de impresión de las facturas del SAT",
+                ReportType = CLS_ReportInfo.eReportType.COMPROBANTE, SQLStatement = "gComprobanteSAT_SP" }, null);
         }
     }
 }
