@@ -35,15 +35,17 @@ namespace Source.CORE.AuditaNET.Core.DataAccess.Properties
 
         private const string ResumenSelect = "SELECT CAST(FechaFacturacionSAT AS DATE) AS Fecha, COUNT(*) AS Numero FROM gMaestraSAT WITH (NOLOCK) WHERE NUM_DOC > 0 ";
         private const string ResumenGroup = " GROUP BY CAST(FechaFacturacionSAT AS DATE) ORDER BY Fecha";
+        /// <summary>Las entradas: los comprobantes de ingreso, como los guarda CLS_IoXML_BAL.getTipoComprobante (CFDI 3.3 "i", 3.2 "ingreso").</summary>
+        private const string Entradas = " AND TipoComprobanteSAT IN ('i', 'ingreso')";
 
         /// <summary>Emitidos: {0} año, {1} mes, {2} días del mes, {3} RFC.</summary>
         public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_ANIOMES = ResumenSelect + "AND RFCEmisorSAT = '{3}' AND CAST(FechaFacturacionSAT AS DATE) BETWEEN DATEFROMPARTS({0}, {1}, 1) AND DATEFROMPARTS({0}, {1}, {2})" + ResumenGroup;
         /// <summary>Emitidos: {0} año, {1} RFC.</summary>
         public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_ANIO = ResumenSelect + "AND RFCEmisorSAT = '{1}' AND YEAR(FechaFacturacionSAT) = {0}" + ResumenGroup;
-        /// <summary>Recibidos capturados como entradas: {0} año, {1} mes, {2} días del mes, {3} RFC.</summary>
-        public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_RECIBIDAS_ENTRADAS_ANIOMES = ResumenSelect + "AND RFCReceptorSAT = '{3}' AND CAST(FechaFacturacionSAT AS DATE) BETWEEN DATEFROMPARTS({0}, {1}, 1) AND DATEFROMPARTS({0}, {1}, {2})" + ResumenGroup;
-        /// <summary>Recibidos capturados como entradas: {0} año, {1} RFC.</summary>
-        public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_RECIBIDAS_ENTRADAS_ANIO = ResumenSelect + "AND RFCReceptorSAT = '{1}' AND YEAR(FechaFacturacionSAT) = {0}" + ResumenGroup;
+        /// <summary>Recibidos capturados como entradas (comprobantes de ingreso): {0} año, {1} mes, {2} días del mes, {3} RFC.</summary>
+        public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_RECIBIDAS_ENTRADAS_ANIOMES = ResumenSelect + "AND RFCReceptorSAT = '{3}'" + Entradas + " AND CAST(FechaFacturacionSAT AS DATE) BETWEEN DATEFROMPARTS({0}, {1}, 1) AND DATEFROMPARTS({0}, {1}, {2})" + ResumenGroup;
+        /// <summary>Recibidos capturados como entradas (comprobantes de ingreso): {0} año, {1} RFC.</summary>
+        public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_RECIBIDAS_ENTRADAS_ANIO = ResumenSelect + "AND RFCReceptorSAT = '{1}'" + Entradas + " AND YEAR(FechaFacturacionSAT) = {0}" + ResumenGroup;
         /// <summary>Recibidos descargados del SAT: {0} año, {1} mes, {2} días del mes, {3} RFC.</summary>
         public const string BY_CONSULTA_RESUMEN_CFDI_FACTURA_RECIBIDAS_ENTRADAS_WS = ResumenSelect + "AND RFCReceptorSAT = '{3}' AND CAST(FechaFacturacionSAT AS DATE) BETWEEN DATEFROMPARTS({0}, {1}, 1) AND DATEFROMPARTS({0}, {1}, {2})" + ResumenGroup;
         /// <summary>Recibidos descargados del SAT: {0} año, {1} RFC.</summary>
