@@ -43,8 +43,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                 CLS_BookInfo BookInfo = new CLS_BookInfo();
                 BookInfo = BookBLL.GetBook(CLS_FielTemporal_DAL.BookName);
                 CLS_FileFieldAttachmentBAL FileFieldAttachmentBAL = new CLS_FileFieldAttachmentBAL();
-                FIELInfo.DataCer = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, "TemporalFIEL", FIELTemporalInfo.Id, "CertificadoSat");
-                FIELInfo.DataKey = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, "TemporalFIEL", FIELTemporalInfo.Id, "LlavePrivadaSat");
+                FIELInfo.DataCer = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, CLS_FielTemporal_DAL.BookName, FIELTemporalInfo.Id, "CertificadoSat");
+                FIELInfo.DataKey = FileFieldAttachmentBAL.GetFileData(BookInfo.Id, CLS_FielTemporal_DAL.BookName, FIELTemporalInfo.Id, "LlavePrivadaSat");
 
                 return FIELInfo;
             }
