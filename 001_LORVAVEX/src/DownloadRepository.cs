@@ -100,7 +100,7 @@ sealed class DownloadRepository
         {
             if (!String.IsNullOrEmpty(this.HEADERTABLENAME))
             {
-                DataTable datosApi = SqlHelper.ExecuteDatatable(String.Format("SELECT * FROM {0} WHERE ID = {1}", this.HEADERTABLENAME, Id), this.GetConnectionString());
+                DataTable datosApi = SqlHelper.ExecuteDatatable(String.Format("SELECT * FROM {0} WHERE NUM_DOC = {1}", this.HEADERTABLENAME, Id), this.GetConnectionString());
 
                 if (datosApi != null && datosApi.Rows.Count > 0)
                     return MapDownload(datosApi.Rows[0]);
@@ -152,8 +152,8 @@ sealed class DownloadRepository
             if (Descargadr != null)
             {
                 CLS_DescargaInfo oDescarga = new CLS_DescargaInfo();
-                if (Descargadr["ID"] != null)
-                    oDescarga.Id = Int32.Parse(Descargadr["ID"].ToString());
+                if (Descargadr["NUM_DOC"] != null)
+                    oDescarga.Id = Int32.Parse(Descargadr["NUM_DOC"].ToString());
                 if (Descargadr["IDSOLICITUD"] != null)
                     oDescarga.IdSolicitud = Descargadr["IDSOLICITUD"].ToString();
                 if (Descargadr["RFCSOLICITANTE"] != null)

@@ -14,9 +14,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core
 
         #region Monitor de solicitudes
 
-        /// <summary>Archivo con los proyectos registrados en el monitor (junto al programa).</summary>
-        public static string ProjectsFileName { get { return "Projects.xml"; } }
-
         /// <summary>Programa que ejecuta la descarga o la importación de una solicitud (CLS_Execute.ExecuteOption).</summary>
         public static string DownloadFileName { get { return "AuditaNET.Host.exe"; } }
 

@@ -622,14 +622,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                 {
                     gMaestraInfo.FechaTimbrado = DateTime.Parse(this.ActualDataSet.Tables[EVRERA.ContabilidadElectronica.Core.Resources.ContabilidadElectronica._11.CatalogoSAT.ComprobanteTimbreFiscalDigital.TFD].Rows[0][EVRERA.ContabilidadElectronica.Core.Resources.ContabilidadElectronica._11.CatalogoSAT.ComprobanteTimbreFiscalDigital.TFD_FTIMBRADO].ToString());
                 }
-                fechaTemp = DateTime.Parse(this.ActualDataSet.Tables["cfdi:Comprobante"].Rows[0]["Fecha"].ToString());
+                fechaTemp = DateTime.Parse(this.ActualDataSet.Tables[Resources.Language.CFDI_COMPROBANTE].Rows[0]["Fecha"].ToString());
                 if (!string.IsNullOrEmpty(fechaTemp.ToString(Resources.Language.FORMATO_FECHA_HORA)))
                 {
-                    gMaestraInfo.FechaFacturacion = DateTimeOffset.Parse(ActualDataSet.Tables["cfdi:Comprobante"].Rows[0]["Fecha"].ToString(), null).UtcDateTime;
+                    gMaestraInfo.FechaFacturacion = DateTimeOffset.Parse(ActualDataSet.Tables[Resources.Language.CFDI_COMPROBANTE].Rows[0]["Fecha"].ToString(), null).UtcDateTime;
                 }
                 else
                 {
-                    gMaestraInfo.FechaFacturacion = DateTime.Parse(this.ActualDataSet.Tables["cfdi:Comprobante"].Rows[0]["Fecha"].ToString());
+                    gMaestraInfo.FechaFacturacion = DateTime.Parse(this.ActualDataSet.Tables[Resources.Language.CFDI_COMPROBANTE].Rows[0]["Fecha"].ToString());
                 }
                 gMaestraInfo.RFCEmisor = comprobante.Emisor.Rfc;
                 gMaestraInfo.RFCReceptor = comprobante.Receptor.Rfc;

@@ -40,7 +40,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
         }
 
         /// <summary>
-        /// Devuelve la versión del comprobante (V32, V33, V40) según el atributo version del nodo Comprobante.
+        /// Devuelve la versión del comprobante (3.2, 3.3, 4.0) según el atributo version del nodo Comprobante.
         /// </summary>
         public string GetVersionComprobante(string XML)
         {
@@ -58,7 +58,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                 version = comprobante.GetAttribute("version");
             }
 
-            return string.IsNullOrEmpty(version) ? string.Empty : "V" + version.Replace(".", string.Empty);
+            return version;
         }
 
         public CLS_gMaestraInfo GetEntityObjectByUUID(string UUID, string Connection)

@@ -69,7 +69,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes
 
 			try
 			{
-				if (GLOBAL.CONFIG != null || string.IsNullOrEmpty(GLOBAL.CONFIG.SystemConnectionString))
+				if (GLOBAL.CONFIG == null || string.IsNullOrEmpty(GLOBAL.CONFIG.SystemConnectionString))
 				{
 					GLOBAL.CONFIG = new CLS_Config99("ConfigPM.xml", Path);
 					GLOBAL.CONFIG.Read();

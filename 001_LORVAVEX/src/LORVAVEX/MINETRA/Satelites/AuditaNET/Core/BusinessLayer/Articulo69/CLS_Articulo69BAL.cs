@@ -701,7 +701,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Articulo69
                 //Si fue encontrado en Art.69 o Art. 69-B
                 if (response != null && response.IsArticulo69)
                 {
-                    int Id = ValidarRFC(response.RFC, response.Tipo);
+                    int Id = ValidarRFC(response.RFC, response.Tipo, response.FechaInicial);
                     dt = ValidarEstatusRFC(response.RFC);
                     row = dtListaRFCsPdfMail.NewRow();
                     row[StringLookup.wk(996434701)] = Id;

@@ -287,6 +287,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
         }
         private string StartImport(CLS_SolicitudInfo solicitud, List<List<string>> lstFiles)
         {
+            WSSolicitudInfo = solicitud;
             ValidateResumeActive();
             var strResult = string.Empty;
             foreach (var xmlList in lstFiles)

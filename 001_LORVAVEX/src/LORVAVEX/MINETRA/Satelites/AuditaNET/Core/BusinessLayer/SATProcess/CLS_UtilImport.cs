@@ -396,7 +396,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                 var comprobante33 = new cfdv3_3.Comprobante();
                 var comprobante32 = new cfdv3_2.Comprobante();
                 
-                bool XMLVersion = objMaestraBAL.GetVersionComprobante(XMLString) == "V33";
+                bool XMLVersion = objMaestraBAL.GetVersionComprobante(XMLString) == "3.3";
 
                 if (XMLVersion)
                 {

@@ -373,8 +373,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
 
                 CLS_VerificacionInfo verifRequest;
 
-                //Filtrar información por id_solicitud
-                verifRequest = verifBAL.GetEntityObjectByFilter($"{"id_solicitud"}={solInfo.IdSolicitud}");
+                //Filtrar información por IdSolicitud
+                verifRequest = verifBAL.GetEntityObjectByFilter(string.Format("{0} = '{1}'", LORVAVEX.MINETRA.Satelites.AuditaNET.Core.ReferenceData.ENUM_Constantes.COL_NAME_IDSOLICITUD, (solInfo.IdSolicitud ?? string.Empty).Replace("'", "''")));
 
                 if (verifRequest == null)
                 {

@@ -29,6 +29,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         private LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.CLS_GeneralConfig_Info genralConfig_Info;
         private CLS_CompaniaInfo companiaInfo;
         private CfdiImporter proccessCFDiImport;
+        private CLS_ImportarCFDISATv2 importa;
         private string result = string.Empty;
         private bool localBackup, centralBackup, withBackup;
         private int countAllPackage;
@@ -176,7 +177,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 List<string> zipsToProcess = new List<string>();
                 CLS_Descarga_BAL downloadBal = new CLS_Descarga_BAL();
                 List<CLS_DescargaInfo> downloads = new List<CLS_DescargaInfo>();
-                string filter = $"{CLS_DescargaInfo.FieldNames.EstatusAuditaNET} <> {(int)CLS_SolicitudInfo.Estatus.Error} AND {CLS_DescargaInfo.FieldNames.IdSolicitud} = {info.IdSolicitud?.Replace("'", "''")}";
+                string filter = $"ESTATUSSATWS <> {(int)CLS_SolicitudInfo.Estatus.Error} AND {CLS_DescargaInfo.FieldNames.IdSolicitud} = '{info.IdSolicitud?.Replace("'", "''")}'";
                 downloads = downloadBal.GetEntityObjectByFilter(filter);
                 if (downloads != null && downloads.Count > 0)
                 {
@@ -247,7 +248,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 UpdateStatus(ref info, m_isImporting ? CLS_SolicitudInfo.Estatus.Importada : CLS_SolicitudInfo.Estatus.Descargada);
 
                 GetRequest();
-                CLS_ResultSATProcess_BAL.sendEmail(string.Empty, info, proccessCFDiImport.GetResultTable(), false);
+                CLS_ResultSATProcess_BAL.sendEmail(string.Empty, info, importa?.GetResumenImport(), false);
                 m_WithBackup = false;
             }
         }
@@ -428,6 +429,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         private void RunAsyncImportation(ref CLS_SolicitudInfo Solicitud, string xmlFilesPath)
         {
             Log("Iniciando proceso de importación");
+            m_isImporting = true;
             UpdateStatus(ref Solicitud, CLS_SolicitudInfo.Estatus.Importando);
 
             int maxSteps = 3;
@@ -452,8 +454,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
             string result = string.Empty;
             try
             {
-                CLS_ImportarCFDISATv2 importa = new CLS_ImportarCFDISATv2(string.Empty);
-                importa.StartImport(Solicitud, xmlFilesPath);
+                importa = new CLS_ImportarCFDISATv2(string.Empty) { ActiveResume = true };
+                result = importa.StartImport(Solicitud, xmlFilesPath);
             }
             catch (Exception ex)
             {

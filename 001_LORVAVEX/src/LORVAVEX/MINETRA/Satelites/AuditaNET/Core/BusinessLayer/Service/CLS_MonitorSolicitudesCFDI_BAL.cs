@@ -96,7 +96,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 }
 
                 // Verifica existencia del archivo con los proyectos registrados
-                if (!File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Resources.ProjectsFileName)))
+                if (!File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, GLOBAL.PATH_USERS)))
                 {
                     throw new Exception("No existe el archivo de proyectos, comuníquese con personal de soporte de CHEQMASTER para obtenerlo.");
                 }

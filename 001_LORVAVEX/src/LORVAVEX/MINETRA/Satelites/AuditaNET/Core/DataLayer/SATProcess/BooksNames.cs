@@ -5,9 +5,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
     /// </summary>
     public static class BooksNames
     {
-        public const string Maestra = "Maestra";
-        public const string Comprobante = "Comprobante";
+        public static readonly string Maestra = StringLookup.wk(996495903);
+        public static readonly string Comprobante = StringLookup.wk(996428319);
         public static readonly string ComprobanteDET = StringLookup.wk(996459613);
-        public const string Bitacora = "BitacoraImportacion";
+        public static readonly string Bitacora = StringLookup.wk(996459661);
     }
 }

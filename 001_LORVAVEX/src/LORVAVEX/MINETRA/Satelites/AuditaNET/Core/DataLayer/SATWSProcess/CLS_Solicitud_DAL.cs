@@ -89,7 +89,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
                     HeaderFieldValues.Add(new CLS_FieldValues("FechaInicial", SolicitudInfo.FechaInicial.ToString(), ModEnums.FieldType.DateTime));
                     HeaderFieldValues.Add(new CLS_FieldValues("FechaFinal", SolicitudInfo.FechaFinal.ToString(), ModEnums.FieldType.DateTime));
                     HeaderFieldValues.Add(new CLS_FieldValues("RFCSolicitante", SolicitudInfo.RFCSolicitante, ModEnums.FieldType.String));
-                    HeaderFieldValues.Add(new CLS_FieldValues("RFCEmisor", SolicitudInfo.RFCEmisor, ModEnums.FieldType.Integer));
+                    HeaderFieldValues.Add(new CLS_FieldValues("RFCEmisor", SolicitudInfo.RFCEmisor, ModEnums.FieldType.String));
                     HeaderFieldValues.Add(new CLS_FieldValues("RFCReceptor", SolicitudInfo.RFCReceptor, ModEnums.FieldType.String));
                     HeaderFieldValues.Add(new CLS_FieldValues("TipoSolicitud", SolicitudInfo.TipoSolicitud, ModEnums.FieldType.String));
                     HeaderFieldValues.Add(new CLS_FieldValues("IdSolicitud", SolicitudInfo.IdSolicitud, ModEnums.FieldType.String));
