@@ -3,7 +3,8 @@
 // SatSolicitud (8705), SatVerificacion (8706) and SatDescarga (8707) do the work on this machine: a request
 // (RFC, dates) is kept in a state folder; its verification gathers the CFDI XML files of the folder
 // SAT_STANDIN_CFDI (default: SatCfdi beside this program) whose RFC and date fit, and packs them in zip
-// packages; the download serves a package as the SOAP message the client expects.
+// packages (for a Metadata request, one text file of their metadata, fields separated by ~); the download serves
+// a package as the SOAP message the client expects.
 // State lives in SAT_STANDIN_STATE (default: <temp>/sat-standin), so the four may run in separate processes.
 using System;
 using System.Collections.Generic;
@@ -108,7 +109,7 @@ namespace StandInServers.Sat
                 File.WriteAllLines(Path.Combine(SatSoap.StateFolder("solicitudes"), id + ".txt"), new[]
                 {
                     SatSoap.Attr(solicitud, "RfcSolicitante"), SatSoap.Attr(solicitud, "RfcEmisor"), SatSoap.Attr(solicitud, "RfcReceptor"),
-                    SatSoap.Attr(solicitud, "FechaInicial"), SatSoap.Attr(solicitud, "FechaFinal")
+                    SatSoap.Attr(solicitud, "FechaInicial"), SatSoap.Attr(solicitud, "FechaFinal"), SatSoap.Attr(solicitud, "TipoSolicitud")
                 });
                 codigo = "5000"; mensaje = "Solicitud Aceptada";
             }
@@ -154,8 +155,13 @@ namespace StandInServers.Sat
                         if (File.Exists(zipPath)) File.Delete(zipPath);
                         using (var zip = ZipFile.Open(zipPath, ZipArchiveMode.Create))
                         {
-                            foreach (var xml in xmls.Skip(i * SatSoap.PackageSize).Take(SatSoap.PackageSize))
-                                zip.CreateEntryFromFile(xml, Path.GetFileName(xml));
+                            var grupo = xmls.Skip(i * SatSoap.PackageSize).Take(SatSoap.PackageSize);
+                            if (datos.Length > 5 && datos[5] == "Metadata")
+                                using (var writer = new StreamWriter(zip.CreateEntry(idPaquete + ".txt").Open(), new UTF8Encoding(false)))
+                                    writer.Write(Metadata(grupo));
+                            else
+                                foreach (var xml in grupo)
+                                    zip.CreateEntryFromFile(xml, Path.GetFileName(xml));
                         }
                         ids.Add(idPaquete);
                     }
@@ -165,6 +171,24 @@ namespace StandInServers.Sat
                 }
             }
             SatSoap.Reply(context, new XElement(ns + "VerificaSolicitudDescargaResponse", result));
+        }
+
+        /// <summary>The metadata lines of the files, as SAT writes them: a header and one line per CFDI, fields separated by ~.</summary>
+        private static string Metadata(IEnumerable<string> xmls)
+        {
+            var texto = new StringBuilder("Uuid~RfcEmisor~NombreEmisor~RfcReceptor~NombreReceptor~RfcPac~FechaEmision~FechaCertificacionSat~Monto~EfectoComprobante~Estatus~FechaCancelacion\r\n");
+            foreach (var xml in xmls)
+            {
+                var comprobante = XDocument.Load(xml).Root;
+                var emisor = comprobante.Elements().FirstOrDefault(e => e.Name.LocalName == "Emisor");
+                var receptor = comprobante.Elements().FirstOrDefault(e => e.Name.LocalName == "Receptor");
+                var timbre = comprobante.Descendants().FirstOrDefault(e => e.Name.LocalName == "TimbreFiscalDigital");
+                texto.Append(string.Join("~", SatSoap.Attr(timbre, "UUID"), SatSoap.Attr(emisor, "Rfc"), SatSoap.Attr(emisor, "Nombre"),
+                    SatSoap.Attr(receptor, "Rfc"), SatSoap.Attr(receptor, "Nombre"), SatSoap.Attr(timbre, "RfcProvCertif"),
+                    SatSoap.Attr(comprobante, "Fecha").Replace('T', ' '), SatSoap.Attr(timbre, "FechaTimbrado").Replace('T', ' '),
+                    SatSoap.Attr(comprobante, "Total"), SatSoap.Attr(comprobante, "TipoDeComprobante"), "1", string.Empty)).Append("\r\n");
+            }
+            return texto.ToString();
         }
 
         private static IEnumerable<string> Matching(string rfcEmisor, string rfcReceptor, DateTime desde, DateTime hasta)

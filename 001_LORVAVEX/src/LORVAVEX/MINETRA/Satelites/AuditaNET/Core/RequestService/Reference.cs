@@ -11,8 +11,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.RequestService {
     [System.Web.Services.WebServiceBindingAttribute(Name="ServiceSoap", Namespace="http://tempuri.org/")]
     public partial class Service : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
+        // Read before the base constructor runs: under Mono it resets a secondary domain's configuration.
+        private static readonly string configuredUrl = System.Configuration.ConfigurationManager.AppSettings["RequestService"];
+
         public Service() {
-            this.Url = System.Configuration.ConfigurationManager.AppSettings["RequestService"];
+            this.Url = configuredUrl;
         }
         
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/ExistRequestSAT", RequestNamespace="http://tempuri.org/", ResponseNamespace="http://tempuri.org/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
