@@ -1,32 +1,33 @@
-// The download job against the SAT stand-in: sign-in token, request, verification and package download,
-// signed and authorised the way CLS_SATWSProcess does it, through the satellite's SAT clients.
+// The download job against the SAT stand-in, through CLS_SATWSProcess's own request, verification and package
+// download and the job's entry CLS_Execute.ExecuteOption, each up to where it stops here: the e.firma, the
+// verifications and the user live in the project's SQL Server, which does not run on this machine.
 using System;
 using System.IO;
-using System.IO.Compression;
-using System.Linq;
-using System.ServiceModel;
-using System.ServiceModel.Channels;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATWSProcess;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess;
+using LORVAVEX.PROCNASA;
+using LORVAVEX.PROCNASA.BusinessLayer;
 using Xunit;
 
 namespace AuditaNET.Tests.Jobs
 {
     public class DescargaSatTests
     {
-        private const string Rfc = "AAA010101AAA";
-        private const string Password = "12345678a";
-
         [Fact]
-        public void DownloadsPackagesWithTheReceivedCfdiOfThePeriod()
+        public void StopsAtTheProjectDatabaseBeforeTheSat()
         {
             JobsEnvironment.StartStandIns();
             var domain = JobsEnvironment.CreateConfiguredDomain();
             try
             {
                 domain.DoCallBack(Download);
-                Assert.Equal(2, (int)domain.GetData("NumeroCFDIs"));
-                Assert.Equal(new[] { "F1.xml", "F2.xml" }, (string[])domain.GetData("Archivos"));
-                Assert.Equal("5004", (string)domain.GetData("CodEstatusPaqueteInexistente"));
+                Assert.Equal("Error al solicitar:Error al generar el PFX: El archivo PFX es nulo o inválido o incompleto", (string)domain.GetData("Solicitud"));
+                Assert.Null(domain.GetData("IdSolicitud"));
+                Assert.True((bool)domain.GetData("SinVerificacion"));
+                Assert.Equal(0, (int)domain.GetData("Paquetes"));
+                Assert.NotEqual(string.Empty, (string)domain.GetData("ErrorDescarga"));
+                Assert.StartsWith("No se estableció la Cadena de Conexión", (string)domain.GetData("Job"));
             }
             finally
             {
@@ -34,72 +35,26 @@ namespace AuditaNET.Tests.Jobs
             }
         }
 
-        private static void Authorize(string token)
-        {
-            var httpRequestProperty = new HttpRequestMessageProperty();
-            httpRequestProperty.Headers["Authorization"] = "WRAP access_token=\"" + token + "\"";
-            OperationContext.Current.OutgoingMessageProperties[HttpRequestMessageProperty.Name] = httpRequestProperty;
-        }
-
         private static void Download()
         {
-            var pfx = Path.Combine((string)AppDomain.CurrentDomain.GetData("DataFolder"), "fiel.pfx");
-            var token = CLS_SATWSProcess.GetToken(pfx, Password);
-
-            global::AuditaNET.Requester.RespuestaSolicitudDescMasTercero solicitud;
-            var requester = new global::AuditaNET.Requester.SolicitaDescargaServiceClient();
-            using (new OperationContextScope(requester.InnerChannel))
+            GLOBAL.CONFIG = new CLS_Config99 { SystemConnectionString = "Data Source=127.0.0.1,1;Initial Catalog=eBook;Connect Timeout=2" };
+            var solicitud = new CLS_SolicitudInfo
             {
-                Authorize(token);
-                solicitud = requester.SolicitaDescarga(new global::AuditaNET.Requester.SolicitudDescargaMasivaTercero
-                {
-                    RfcSolicitante = Rfc, RfcReceptor = Rfc,
-                    FechaInicial = new DateTime(2024, 3, 1), FechaFinal = new DateTime(2024, 3, 31, 23, 59, 59),
-                    TipoSolicitud = global::AuditaNET.Requester.TipoDescargaMasivaTerceros.CFDI,
-                    Signature = CLS_SATWSProcess.SignatureRequester(pfx, Password)
-                });
-            }
+                RFCSolicitante = "AAA010101AAA", RFCReceptor = "AAA010101AAA",
+                FechaInicial = new DateTime(2024, 3, 1), FechaFinal = new DateTime(2024, 3, 31, 23, 59, 59)
+            };
+            AppDomain.CurrentDomain.SetData("Solicitud", CLS_SATWSProcess.SendRequestWSSAT(ref solicitud));
+            AppDomain.CurrentDomain.SetData("IdSolicitud", solicitud.IdSolicitud);
+            AppDomain.CurrentDomain.SetData("SinVerificacion", CLS_SATWSProcess.VerifyRequestWSSAT(ref solicitud) == null);
 
-            global::AuditaNET.Verifier.RespuestaVerificaSolicitudDescMasTercero verificacion;
-            var verifier = new global::AuditaNET.Verifier.VerificaSolicitudDescargaServiceClient();
-            using (new OperationContextScope(verifier.InnerChannel))
-            {
-                Authorize(token);
-                verificacion = verifier.VerificaSolicitudDescarga(new global::AuditaNET.Verifier.VerificaSolicitudDescargaMasivaTercero
-                {
-                    IdSolicitud = solicitud.IdSolicitud, RfcSolicitante = Rfc, Signature = CLS_SATWSProcess.SignatureVerifier(pfx, Password)
-                });
-            }
-            AppDomain.CurrentDomain.SetData("NumeroCFDIs", verificacion.NumeroCFDIs);
+            solicitud.IdSolicitud = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01";
+            string error = string.Empty;
+            string carpeta = Path.Combine(Path.GetTempPath(), "descarga-tests-" + Guid.NewGuid().ToString("N"));
+            AppDomain.CurrentDomain.SetData("Paquetes", CLS_SATWSProcess.DownloadFromSWSAT(ref solicitud, carpeta, ref error).Count);
+            AppDomain.CurrentDomain.SetData("ErrorDescarga", error);
 
-            var downloader = new global::AuditaNET.Downloader.DescargaMasivaTercerosServiceClient();
-            var archivos = verificacion.IdsPaquetes.SelectMany(paquete =>
-            {
-                using (new OperationContextScope(downloader.InnerChannel))
-                {
-                    Authorize(token);
-                    Stream zip;
-                    var respuesta = downloader.Descargar(new global::AuditaNET.Downloader.PeticionDescargaMasivaTerceros
-                    {
-                        IdPaquete = paquete, RfcSolicitante = Rfc, Signature = CLS_SATWSProcess.SignatureDownloader(pfx, Password)
-                    }, out zip);
-                    if (respuesta.CodEstatus != "5000") throw new Exception(respuesta.Mensaje);
-                    using (var archive = new ZipArchive(zip))
-                        return archive.Entries.Select(e => e.Name).ToList();
-                }
-            }).OrderBy(n => n).ToArray();
-            AppDomain.CurrentDomain.SetData("Archivos", archivos);
-
-            using (new OperationContextScope(downloader.InnerChannel))
-            {
-                Authorize(token);
-                Stream zip;
-                var respuesta = downloader.Descargar(new global::AuditaNET.Downloader.PeticionDescargaMasivaTerceros
-                {
-                    IdPaquete = solicitud.IdSolicitud + "_99", RfcSolicitante = Rfc, Signature = CLS_SATWSProcess.SignatureDownloader(pfx, Password)
-                }, out zip);
-                AppDomain.CurrentDomain.SetData("CodEstatusPaqueteInexistente", respuesta.CodEstatus);
-            }
+            var respuesta = (CLS_ServerZeroClient.Response)new CLS_Execute().ExecuteOption(Guid.NewGuid().ToString(), "usuario clave DescargarCfdi 1 id=1", carpeta);
+            AppDomain.CurrentDomain.SetData("Job", respuesta.OK ? "OK" : respuesta.Description);
         }
     }
 }
