@@ -1,9 +1,16 @@
-// The import job's data set: ImportDataSetFromXMLsBySAT builds it (CLS_SchemaTables) from the CFDI XML files of a group.
+// The import job's data set: ImportDataSetFromXMLsBySAT builds it (CLS_SchemaTables) from the CFDI XML files of a group;
+// and the importers' 3.3 branch, chosen by the version GetVersionComprobante answers, reading the master from the CFDI.
+using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects;
+using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects;
+using LORVAVEX.PROCNASA;
+using LORVAVEX.PROCNASA.BusinessLayer;
 using Xunit;
 
 namespace AuditaNET.Tests.Jobs
@@ -41,6 +48,33 @@ namespace AuditaNET.Tests.Jobs
 
             Assert.Equal(new object[] { "SinTimbre.xml" }, Column(ds.Tables["FailImport"], "Folio"));
             Assert.Equal(new object[] { "101", "7" }, Column(ds.Tables["ResumenImport"], "Folio"));
+        }
+
+        [Fact]
+        public void ReadsA33CfdiThroughThe33Branch()
+        {
+            var domain = JobsEnvironment.CreateConfiguredDomain();
+            try
+            {
+                domain.DoCallBack(Read33);
+                Assert.Equal("3.3|CCC010101CCC|580|2024-03-15", (string)domain.GetData("Maestra"));
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+            }
+        }
+
+        private static void Read33()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            GLOBAL.gUsuario = new LORVAVEX.PROCNASA.Classes.CLS_USUARIO { Login = "prueba" };
+            string file = Path.Combine((string)AppDomain.CurrentDomain.GetData("DataFolder"), "Sat", "F2.xml");
+            var ioXml = new CLS_IoXML_BAL { GralConfig = new CLS_GeneralConfig_Info(), AgrupacionesList = new List<CLS_AgrupacionesInfo>() };
+            ioXml.IsValid(file);
+            string version = new CLS_gMaestraSAT_BAL().GetVersionComprobante(File.ReadAllText(file));
+            CLS_gMaestraInfo maestra = ioXml.GetXMLInfo3_3(new CLS_gMaestraInfo(), LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.Comprobante.LoadFromFile(file), new CLS_BitacoraInfo());
+            AppDomain.CurrentDomain.SetData("Maestra", string.Join("|", version, maestra.RFCEmisor, maestra.Total, maestra.FechaFacturacion.ToString("yyyy-MM-dd")));
         }
     }
 }
