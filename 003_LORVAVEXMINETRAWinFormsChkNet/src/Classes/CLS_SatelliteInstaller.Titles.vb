@@ -14,12 +14,13 @@ Namespace Classes
         End Structure
 
         ''' <summary>
-        ''' Extensions of the installer's files: the logs are text files, as CLS_Process writes them.
+        ''' Where the installer's log name ends its folder: xCNC270010 cuts the log's folder from
+        ''' LogFullFileName at the last separator.
         ''' </summary>
         Public Structure ext
             Private _Reserved As Byte
 
-            Public Const LogFile As String = ".txt"
+            Public Shared ReadOnly LogFile As String = IO.Path.DirectorySeparatorChar
         End Structure
 
     End Class

@@ -174,7 +174,7 @@ Partial Class xCNC270010
         'GridColumn1
         '
         Me.GridColumn1.Caption = "Etapa"
-        Me.GridColumn1.FieldName = "Step"
+        Me.GridColumn1.FieldName = "Proceso"
         Me.GridColumn1.Name = "GridColumn1"
         Me.GridColumn1.OptionsColumn.AllowEdit = False
         Me.GridColumn1.OptionsColumn.ReadOnly = True
@@ -185,7 +185,7 @@ Partial Class xCNC270010
         'GridColumn8
         '
         Me.GridColumn8.Caption = "StrStep"
-        Me.GridColumn8.FieldName = "StrStep"
+        Me.GridColumn8.FieldName = "Tarea"
         Me.GridColumn8.Name = "GridColumn8"
         Me.GridColumn8.OptionsColumn.AllowEdit = False
         Me.GridColumn8.OptionsColumn.ReadOnly = True
@@ -197,7 +197,7 @@ Partial Class xCNC270010
         '
         Me.GridColumn10.Caption = "Status"
         Me.GridColumn10.ColumnEdit = Me.RepositoryItemPictureEdit3
-        Me.GridColumn10.FieldName = "Status"
+        Me.GridColumn10.FieldName = "Estatus"
         Me.GridColumn10.Name = "GridColumn10"
         Me.GridColumn10.OptionsColumn.AllowEdit = False
         Me.GridColumn10.OptionsColumn.ReadOnly = True
@@ -213,7 +213,7 @@ Partial Class xCNC270010
         '
         Me.GridColumn12.Caption = "ProgressAmount"
         Me.GridColumn12.ColumnEdit = Me.RepositoryItemProgressBar2
-        Me.GridColumn12.FieldName = "ProgressAmount"
+        Me.GridColumn12.FieldName = "Producto"
         Me.GridColumn12.Name = "GridColumn12"
         Me.GridColumn12.OptionsColumn.AllowEdit = False
         Me.GridColumn12.OptionsColumn.ReadOnly = True
@@ -230,7 +230,7 @@ Partial Class xCNC270010
         'GridColumn14
         '
         Me.GridColumn14.Caption = "Message"
-        Me.GridColumn14.FieldName = "Message"
+        Me.GridColumn14.FieldName = "Mensaje"
         Me.GridColumn14.Name = "GridColumn14"
         Me.GridColumn14.OptionsColumn.AllowEdit = False
         Me.GridColumn14.OptionsColumn.ReadOnly = True
@@ -310,7 +310,7 @@ Partial Class xCNC270010
         'GridColumn2
         '
         Me.GridColumn2.Caption = "Etapa"
-        Me.GridColumn2.FieldName = "Step"
+        Me.GridColumn2.FieldName = "Proceso"
         Me.GridColumn2.Name = "GridColumn2"
         Me.GridColumn2.OptionsColumn.AllowEdit = False
         Me.GridColumn2.OptionsColumn.ReadOnly = True
@@ -321,7 +321,7 @@ Partial Class xCNC270010
         'GridColumn9
         '
         Me.GridColumn9.Caption = "Componente"
-        Me.GridColumn9.FieldName = "StrStep"
+        Me.GridColumn9.FieldName = "Tarea"
         Me.GridColumn9.Name = "GridColumn9"
         Me.GridColumn9.OptionsColumn.AllowEdit = False
         Me.GridColumn9.OptionsColumn.ReadOnly = True
@@ -333,7 +333,7 @@ Partial Class xCNC270010
         '
         Me.GridColumn11.Caption = "Estado"
         Me.GridColumn11.ColumnEdit = Me.RepositoryItemPictureEdit2
-        Me.GridColumn11.FieldName = "Status"
+        Me.GridColumn11.FieldName = "Estatus"
         Me.GridColumn11.Name = "GridColumn11"
         Me.GridColumn11.OptionsColumn.AllowEdit = False
         Me.GridColumn11.OptionsColumn.ReadOnly = True
@@ -348,7 +348,7 @@ Partial Class xCNC270010
         'GridColumn4
         '
         Me.GridColumn4.Caption = "Mensaje"
-        Me.GridColumn4.FieldName = "Message"
+        Me.GridColumn4.FieldName = "Mensaje"
         Me.GridColumn4.Name = "GridColumn4"
         Me.GridColumn4.OptionsColumn.AllowEdit = False
         Me.GridColumn4.OptionsColumn.ReadOnly = True

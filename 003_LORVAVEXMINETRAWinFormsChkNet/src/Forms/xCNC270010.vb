@@ -436,9 +436,9 @@ Partial Public Class xCNC270010
                     'Obtengo el Id a buscar en el Grid
                     Dim rowSearch As String = String.Empty
                     Dim idStep As Integer = ConvertCurrentStepToVerifyStep(obj)
-                    ' Builds a DataTable filter; for BackupDB it is "[Step]=5". If no row matches,
+                    ' Builds a DataTable filter; for BackupDB it is "[Proceso]=5". If no row matches,
                     ' the grid is left unchanged but FinishTask still runs.
-                    rowSearch = String.Format("[{0}]={1}", "Step", idStep)
+                    rowSearch = String.Format("[{0}]={1}", CLS_Process.ColumnNames.Proceso, idStep)
 
                     Dim row As DataRow
                     Dim rows() As DataRow = _stepsDefault.Select(rowSearch)
@@ -447,11 +447,11 @@ Partial Public Class xCNC270010
 
                         row = rows(0)
                         row.BeginEdit()
-                        row.Item("Status") = CLS_Process.GetImageFromCollection(obj.Status)
+                        row.Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(obj.Status)
                         ' A negative ProgressAmount or a Nothing Message leaves that cell as it
                         ' was, so a step can report status alone.
-                        If obj.ProgressAmount >= 0 Then row.Item("ProgressAmount") = obj.ProgressAmount
-                        If Not obj.Message Is Nothing Then row.Item("Message") = obj.Message
+                        If obj.ProgressAmount >= 0 Then row.Item(CLS_Process.ColumnNames.Producto) = obj.ProgressAmount
+                        If Not obj.Message Is Nothing Then row.Item(CLS_Process.ColumnNames.Mensaje) = obj.Message
                         row.EndEdit()
                     End If
 
@@ -465,15 +465,15 @@ Partial Public Class xCNC270010
 
                     'Obtengo el Id a buscar en el Grid
                     Dim rowSearch As String = String.Empty
-                    rowSearch = String.Format("[{0}]={1}", "Step", CInt(obj2.CurrentStep))
+                    rowSearch = String.Format("[{0}]={1}", CLS_Process.ColumnNames.Proceso, CInt(obj2.CurrentStep))
 
                     Dim rows() As DataRow = _stepsVerifyDefault.Select(rowSearch)
 
                     If Not rows Is Nothing AndAlso rows.Count > 0 Then
                         With rows(0)
                             .BeginEdit()
-                            .Item("Status") = CLS_Process.GetImageFromCollection(obj2.Status)
-                            .Item("Message") = obj2.Message.Trim
+                            .Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(obj2.Status)
+                            .Item(CLS_Process.ColumnNames.Mensaje) = obj2.Message.Trim
                             .EndEdit()
                         End With
                     End If

@@ -24,7 +24,7 @@ Namespace App
                                                               Screens.PumpUntil(Function() Screens.Seen.Count > 1, 150)
                                                           End Sub)
                             Call New xCNC100014 With {.Project = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}.ShowDialog()
-                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = Nothing
+                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99()
                         End Sub)
             Assert.True(Screens.SawText("No se detectó una conexión a Internet."), String.Join(" | ", Screens.Seen))
         End Sub
@@ -44,7 +44,7 @@ Namespace App
             Screens.Run(Sub()
                             Dim satellites = OpenSatellites()
                             listed = satellites.LdContent.GetFocusedRowCellValue(satellites.LcFileName)
-                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = Nothing
+                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99()
                         End Sub)
             Assert.Equal("LORVAVEX.MINETRA.Satelites.AuditaNET.Core.CLS_AuditaNETAssemblyStructure", listed)
         End Sub
@@ -57,10 +57,32 @@ Namespace App
                                                               dialog.AcceptSimpleButton.PerformClick()
                                                           End Sub)
                             RaiseClick(OpenSatellites().RepositoryItemMemoEdit2)
-                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = Nothing
+                            LORVAVEX.PROCNASA.[GLOBAL].CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99()
                         End Sub)
             Assert.Contains("xCNC250010", Screens.Seen)
             Assert.False(Screens.SawText("It was not possible to load the Assembly Object Istance."), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
+        Public Sub InstallWizardShowsEachCheckAndStepInItsRow()
+            Dim connection As String = Nothing, search As String = Nothing
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectName = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
+                            Dim checks = DirectCast(wizard.GridControl2.DataSource, DataTable)
+                            Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
+                            Screens.PumpUntil(Function() checks.Rows(2)("Mensaje").ToString().StartsWith("Error"))
+                            connection = CStr(checks.Rows(0)("Mensaje"))
+                            ' With no SQL Server the disk-space check fails and keeps Next off: the user goes on unverified, as the wizard asks.
+                            wizard.WizardPage3.AllowNext = True
+                            Screens.Reply = DialogResult.Yes
+                            Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
+                            Dim steps = DirectCast(wizard.GridControl1.DataSource, DataTable)
+                            Screens.PumpUntil(Function() steps.Rows(0)("Mensaje").ToString().StartsWith("Error"))
+                            search = CStr(steps.Rows(0)("Mensaje"))
+                        End Sub)
+            Assert.Equal("No hay conexión a Internet", connection)
+            Assert.Equal("Error en proceso: No hay conexión a Internet", search)
+            Assert.False(Screens.SawText("Cannot find column") OrElse Screens.SawText("Path cannot"), String.Join(" | ", Screens.Seen))
         End Sub
 
         <Fact>

@@ -105,16 +105,19 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             If IsDBNull(ExecuteScalar(ConnectionString, "SELECT OBJECT_ID(N'BOTS.USUARIOS', N'U')")) Then
                 ExecuteNonQuery(ConnectionString, PROCNASA.Classes.UsersSchema.PASS_DATABASE)
             End If
+            ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.BackupProcedures)
             Return True
         End Function
 
         Public Function EstuderDatabaseVerification(ByVal ConnectionString As String) As Boolean
             ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.EstuderSchema)
+            ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.BackupProcedures)
             Return True
         End Function
 
         Public Function EbookDatabaseVerification(ByVal ConnectionString As String) As Boolean
             ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.EbookSchema)
+            ExecuteNonQuery(ConnectionString, CLS_ProjectSchema.BackupProcedures)
             Return True
         End Function
 

@@ -35,6 +35,31 @@ IF OBJECT_ID(N'dbo.ProjectLicense', N'U') IS NULL
         LicenseId INT NOT NULL, ClientId INT NOT NULL, SerialKey NVARCHAR(50) NULL, LicenseKey NVARCHAR(200) NULL,
         MaximumProjects INT NOT NULL, MaximumUsers INT NOT NULL, ExpirationDate DATETIME NULL, SavedDate DATETIME NOT NULL DEFAULT GETDATE());"
 
+        ''' <summary>
+        ''' Each of the three databases: the procedures that the satellite installer (CLS_ProductsProcess)
+        ''' calls before it backs the project up: whether the login may back the database up, whether the
+        ''' server runs on the program's machine, and the size in KB of the last backup of a type
+        ''' (1 full, 2 differential, 3 log) or, with none, of the data (second result).
+        ''' </summary>
+        Friend Const BackupProcedures As String =
+"IF OBJECT_ID(N'dbo.USP_HasBackupPermission', N'P') IS NULL
+    EXEC(N'CREATE PROCEDURE dbo.USP_HasBackupPermission AS
+        SELECT 1 AS HasPermission WHERE HAS_PERMS_BY_NAME(DB_NAME(), N''DATABASE'', N''BACKUP DATABASE'') = 1;');
+IF OBJECT_ID(N'dbo.USP_Is_Local_DB', N'P') IS NULL
+    EXEC(N'CREATE PROCEDURE dbo.USP_Is_Local_DB AS
+        SELECT CASE WHEN CAST(SERVERPROPERTY(''MachineName'') AS NVARCHAR(128)) = HOST_NAME() THEN 1 ELSE 0 END;');
+IF OBJECT_ID(N'dbo.USP_CheckSizeBackup', N'P') IS NULL
+    EXEC(N'CREATE PROCEDURE dbo.USP_CheckSizeBackup @BackupType INT = 1 AS
+    BEGIN
+        DECLARE @Type CHAR(1) = CHOOSE(@BackupType, ''D'', ''I'', ''L'');
+        DECLARE @Last TABLE (LastBackupDate DATETIME, LastBackupSize BIGINT);
+        INSERT INTO @Last SELECT TOP (1) backup_finish_date, CAST(backup_size / 1024 AS BIGINT) FROM msdb.dbo.backupset
+            WHERE database_name = DB_NAME() AND type = @Type ORDER BY backup_finish_date DESC;
+        SELECT LastBackupDate, LastBackupSize FROM @Last;
+        SELECT ISNULL((SELECT LastBackupSize FROM @Last),
+            (SELECT SUM(CAST(FILEPROPERTY(name, ''SpaceUsed'') AS BIGINT)) * 8 FROM sys.database_files WHERE type = 0)) AS LastBackupSize;
+    END');"
+
         ''' <summary>DbMinetra (corporate) database: the projects and the licences of the company.</summary>
         Friend Const MinetraSchema As String =
 "IF OBJECT_ID(N'dbo.Projects', N'U') IS NULL
