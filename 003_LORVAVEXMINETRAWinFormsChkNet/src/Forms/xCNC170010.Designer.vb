@@ -180,7 +180,6 @@ Partial Class xCNC170010
         'txEnviarClave
         '
         Me.txEnviarClave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.txEnviarClave.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.txEnviarClave.Image = Global.LORVAVEX.MINETRA.WinForms.Chk_Net.My.Resources.Resources.Archive_SetPassword
         Me.txEnviarClave.Location = New System.Drawing.Point(279, 104)
         Me.txEnviarClave.Name = "txEnviarClave"
@@ -191,6 +190,7 @@ Partial Class xCNC170010
         'txCancelar
         '
         Me.txCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txCancelar.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.txCancelar.Image = Global.LORVAVEX.MINETRA.WinForms.Chk_Net.My.Resources.Resources.Archive_Close
         Me.txCancelar.Location = New System.Drawing.Point(198, 104)
         Me.txCancelar.Name = "txCancelar"

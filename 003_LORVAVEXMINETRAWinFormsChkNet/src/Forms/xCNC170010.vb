@@ -38,7 +38,7 @@ Public Class xCNC170010
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles txCancelar.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles txEnviarClave.Click
         If bEnableEvents Then
             bEnableEvents = False
             Me.Cursor = Cursors.WaitCursor

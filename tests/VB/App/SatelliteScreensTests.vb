@@ -112,6 +112,18 @@ Namespace App
             Assert.True(Screens.SawText("rechaza la solicitud"), String.Join(" | ", Screens.Seen))
         End Sub
 
+        <Fact>
+        Public Sub SecurityCodeRecoveryIsSentByEnviarClaveToTheLicenceServerWhichRefusesIt()
+            Dim closedWith As DialogResult = DialogResult.None
+            Screens.Run(Sub()
+                            Dim dialog = Screens.Show(New xCNC170010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            dialog.txEnviarClave.PerformClick()
+                            closedWith = dialog.DialogResult
+                        End Sub)
+            Assert.True(Screens.SawText("Problema al recuperar los códigos de seguridad"), String.Join(" | ", Screens.Seen))
+            Assert.NotEqual(DialogResult.OK, closedWith)
+        End Sub
+
     End Class
 
 End Namespace
