@@ -760,12 +760,12 @@ Public Class MigrateProjectsXtraUserControl
                                 Dim rowsProduct As DataRow() = Me.dtTmpProducts.Select(String.Format(My.Resources.Text_ProjectContains, Me.ProjectInfo.Id))
                                 If rowsProduct.Length > 0 Then
                                     ' These globals are set to the current project before
-                                    ' SaveByName is called for its products.
+                                    ' SaveByNameDbMinetra is called for its products.
                                     CONFIG.ProjectCode = Me.ProjectInfo.Id
                                     CONFIG.LicenseSerial = Me.ProjectInfo.LicenseSerial
                                     For Each rp As DataRow In rowsProduct
                                         Try
-                                            Dim idProduct As Integer = productoBusiness.SaveByName(productoBusiness.GetEntityObject(rp))
+                                            Dim idProduct As Integer = productoBusiness.SaveByNameDbMinetra(productoBusiness.GetEntityObject(rp))
                                             rp(NameOf(CLS_ProductoSatelliteInfo.Status)) = If(idProduct > 0, Funciones.StatusProcess.Success, Funciones.StatusProcess.Fail)
                                             rp("IdMinetra") = If(idProduct > 0, idProduct, 0)
                                         Catch ex As Exception
@@ -1085,6 +1085,7 @@ Public Class MigrateProjectsXtraUserControl
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.Status), GetType(Integer))
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProjectInfo.Id), GetType(String))
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProjectInfo.ConfigurationName), GetType(String))
+        Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.Name), GetType(String))
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.ClientId), GetType(Integer))
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.FullName), GetType(String))
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.Version), GetType(String))
@@ -1112,6 +1113,7 @@ Public Class MigrateProjectsXtraUserControl
                     row(NameOf(CLS_ProductoSatelliteInfo.Status)) = 0
                     row(NameOf(CLS_ProjectInfo.Id)) = idProject
                     row(NameOf(CLS_ProjectInfo.ConfigurationName)) = configurationName
+                    row(NameOf(CLS_ProductoSatelliteInfo.Name)) = p1.ProgramCode
                     row(NameOf(CLS_ProductoSatelliteInfo.FullName)) = Product.FullName
                     ' An empty satellite version is replaced by Text_NoFound.
                     row(NameOf(CLS_ProductoSatelliteInfo.Version)) = If(String.IsNullOrEmpty(p1.Version), My.Resources.Text_NoFound, p1.Version)

@@ -60,7 +60,13 @@ IF OBJECT_ID(N'dbo.USP_CheckSizeBackup', N'P') IS NULL
             (SELECT SUM(CAST(FILEPROPERTY(name, ''SpaceUsed'') AS BIGINT)) * 8 FROM sys.database_files WHERE type = 0)) AS LastBackupSize;
     END');"
 
-        ''' <summary>DbMinetra (corporate) database: the projects and the licences of the company.</summary>
+        ''' <summary>
+        ''' DbMinetra (corporate) database: the projects and the licences of the company, and the products
+        ''' installed in each project, under the names the product updates (UpdateProductsXtraUserControl)
+        ''' read: a project's Id also as Serial and SerialProject, its version as RevisionProject and its key
+        ''' as NameKeyProduct; a product's project as SerialProject and SerialProduct, its name as
+        ''' RevisionProject and its version as SatelliteRevision.
+        ''' </summary>
         Friend Const MinetraSchema As String =
 "IF OBJECT_ID(N'dbo.Projects', N'U') IS NULL
     CREATE TABLE dbo.Projects (Consecutivo INT IDENTITY(1,1) PRIMARY KEY, Id INT NOT NULL, ClientId INT NOT NULL,
@@ -68,7 +74,11 @@ IF OBJECT_ID(N'dbo.USP_CheckSizeBackup', N'P') IS NULL
         EbookServer NVARCHAR(200) NULL, EbookUser NVARCHAR(100) NULL, EbookPassword NVARCHAR(100) NULL, EbookDatabase NVARCHAR(128) NULL,
         EstuderServer NVARCHAR(200) NULL, EstuderUser NVARCHAR(100) NULL, EstuderPassword NVARCHAR(100) NULL, EstuderDatabase NVARCHAR(128) NULL,
         PasswordServer NVARCHAR(200) NULL, PasswordUser NVARCHAR(100) NULL, PasswordPassword NVARCHAR(100) NULL, PasswordDatabase NVARCHAR(128) NULL,
-        Exe_Version NVARCHAR(50) NULL, IdSerial INT NOT NULL, LicenseObjectId NVARCHAR(200) NULL, LicenseSerial NVARCHAR(50) NULL);
+        Exe_Version NVARCHAR(50) NULL, IdSerial INT NOT NULL, LicenseObjectId NVARCHAR(200) NULL, LicenseSerial NVARCHAR(50) NULL,
+        Serial AS Id, SerialProject AS Id, RevisionProject AS Exe_Version, NameKeyProduct AS ProjectKey);
+IF OBJECT_ID(N'dbo.Products', N'U') IS NULL
+    CREATE TABLE dbo.Products (Id INT IDENTITY(1,1) PRIMARY KEY, SerialProject INT NOT NULL, SerialProduct AS SerialProject,
+        RevisionProject NVARCHAR(255) NOT NULL, SatelliteRevision NVARCHAR(50) NULL, StartDateLicense DATETIME NULL, EndDateLicense DATETIME NULL);
 IF OBJECT_ID(N'dbo.Licenses', N'U') IS NULL
     CREATE TABLE dbo.Licenses (SerialKey NVARCHAR(50) NOT NULL PRIMARY KEY, LicenseId INT NOT NULL, ClientId INT NOT NULL,
         LicenseKey NVARCHAR(200) NULL, Email NVARCHAR(200) NULL, MaximumProjects INT NOT NULL, MaximumUsers INT NOT NULL,

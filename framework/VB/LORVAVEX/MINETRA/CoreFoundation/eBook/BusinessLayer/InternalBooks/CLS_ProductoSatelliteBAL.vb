@@ -17,8 +17,9 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
             Return Store().FindBy()
         End Function
 
+        ''' <summary>Los productos de cada proyecto que guarda DbMinetra (SaveByNameDbMinetra).</summary>
         Public Function GetProductosTable() As DataTable
-            Return CLS_BookSql.ExecuteDatatable("SELECT * FROM [ebk_ProductoSatellite] ORDER BY Name", New CLS_MAESTRA() With {.ConnectionString = ConnectionString}.ConnectionString)
+            Return CLS_BookSql.ExecuteDatatable("SELECT * FROM dbo.Products ORDER BY SerialProject, RevisionProject", PROCNASA.[GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
         End Function
 
         ''' <summary>El producto de ese nombre; Nothing si no está.</summary>
@@ -26,7 +27,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
             Return Store().FindFirst("Name", Name)
         End Function
 
-        ''' <summary>El producto de un renglón de GetProductosTable.</summary>
+        ''' <summary>El producto de un renglón cuyas columnas llevan los nombres de sus propiedades.</summary>
         Public Function GetEntityObject(ByVal Row As DataRow) As CLS_ProductoSatelliteInfo
             Dim info As New CLS_ProductoSatelliteInfo()
             For Each p In GetType(CLS_ProductoSatelliteInfo).GetProperties()
@@ -56,9 +57,20 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks
             Return Store().Save(existing)
         End Function
 
-        ''' <summary>Guarda las fechas de instalación y vencimiento que da DbMinetra; devuelve su Id.</summary>
+        ''' <summary>
+        ''' Alta o cambio, en DbMinetra, del producto de ese nombre en el proyecto en uso (CONFIG.ProjectCode):
+        ''' su versión y sus fechas de instalación y vencimiento; devuelve su Id allí.
+        ''' </summary>
         Public Function SaveByNameDbMinetra(ByVal Product As CLS_ProductoSatelliteInfo) As Integer
-            Return SaveByName(Product)
+            Dim DateOrNull = Function(Value As DateTime) If(Value = DateTime.MinValue, DBNull.Value, CObj(Value))
+            Return Convert.ToInt32(CLS_BookSql.ExecuteScalar(
+"UPDATE dbo.Products SET SatelliteRevision = @Version, StartDateLicense = @Start, EndDateLicense = @End WHERE SerialProject = @Project AND RevisionProject = @Name;
+IF @@ROWCOUNT = 0 INSERT INTO dbo.Products (SerialProject, RevisionProject, SatelliteRevision, StartDateLicense, EndDateLicense) VALUES (@Project, @Name, @Version, @Start, @End);
+SELECT Id FROM dbo.Products WHERE SerialProject = @Project AND RevisionProject = @Name;",
+                PROCNASA.[GLOBAL].CONFIG_CORP.DbMinetraConnectionString,
+                New SqlParameter("@Project", CInt(PROCNASA.[GLOBAL].CONFIG.ProjectCode)), New SqlParameter("@Name", Product.Name),
+                New SqlParameter("@Version", If(CObj(Product.Version), DBNull.Value)),
+                New SqlParameter("@Start", DateOrNull(Product.InstallationDate)), New SqlParameter("@End", DateOrNull(Product.ExpirationDate))))
         End Function
 
     End Class
