@@ -15,9 +15,9 @@ Namespace LORVAVEX.PROCNASA.Classes
                                       Nothing, ConnectionString)
         End Function
 
-        ''' <summary>The additional data of each user (documents, signature, key): CLS_RelationUserAdd rows.</summary>
+        ''' <summary>The additional data of each user (documents, signature, key): CLS_RelationUserAdd rows, with the user's id also as IdMinetra.</summary>
         Public Shared Function GetAllRelations(ByVal ConnectionString As String) As DataTable
-            Return SqlHelper.RunQuery("SELECT A.IdUsuario, U.INICIALES AS Iniciales, A.Documento, A.Firma, A.Clave FROM BOTS.USUARIOS_ADD A INNER JOIN BOTS.USUARIOS U ON U.ID = A.IdUsuario",
+            Return SqlHelper.RunQuery("SELECT A.IdUsuario, A.IdUsuario AS IdMinetra, U.INICIALES AS Iniciales, A.Documento, A.Firma, A.Clave FROM BOTS.USUARIOS_ADD A INNER JOIN BOTS.USUARIOS U ON U.ID = A.IdUsuario",
                                       Nothing, ConnectionString)
         End Function
 

@@ -44,9 +44,9 @@ Namespace LORVAVEX.PROCNASA.Classes
             Return If(oTable.Rows.Count > 0, GetEntityObject(oTable.Rows(0)), Nothing)
         End Function
 
-        ''' <summary>All users of a project's Pass database, with the names of their group and puesto.</summary>
+        ''' <summary>All users of a project's Pass database, with the names of their group and puesto and their id also as IdMinetra.</summary>
         Public Shared Function GetAllUsuario_(ByVal ConnectionString As String) As DataTable
-            Return SqlHelper.RunQuery(SELECT_USUARIOS, Nothing, ConnectionString)
+            Return SqlHelper.RunQuery(SELECT_USUARIOS.Replace("SELECT U.ID,", "SELECT U.ID, U.ID AS IdMinetra,"), Nothing, ConnectionString)
         End Function
 
         ''' <summary>All users of the corporate database (DbMinetra), with their id there as IdMinetra.</summary>

@@ -61,7 +61,8 @@ Namespace LORVAVEX.MINETRA.WinForms.ABCP.Controls
         Protected Function InsertUser(ByVal ConnectionString As String, ByVal LicenseSerial As String) As Boolean
             CoreFoundation.Chk_Net.BusinessLayer.CLS_SqlCommands.ExecuteNonQuery(ConnectionString,
                 "INSERT INTO BOTS.USUARIOS (LOGIN, [CONTRASEÑA], INICIALES, NOMBRE, EMAIL, ACTIVO" & If(LicenseSerial Is Nothing, "", ", LicenseSerial") & ") " &
-                "VALUES (@Login, @Password, @Initials, @Name, @Email, 1" & If(LicenseSerial Is Nothing, "", ", @LicenseSerial") & ");",
+                "VALUES (@Login, @Password, @Initials, @Name, @Email, 1" & If(LicenseSerial Is Nothing, "", ", @LicenseSerial") & "); " &
+                "INSERT INTO BOTS.USUARIOS_ADD (IdUsuario) VALUES (SCOPE_IDENTITY());",
                 "@Login", UserNameTextEdit.Text.Trim(), "@Password", Funciones.Codifica_(PasswordTextEdit.Text),
                 "@Initials", InitialsTextEdit.Text.Trim(), "@Name", NameTextEdit.Text.Trim(), "@Email", UserEmail, "@LicenseSerial", LicenseSerial)
             Return True
