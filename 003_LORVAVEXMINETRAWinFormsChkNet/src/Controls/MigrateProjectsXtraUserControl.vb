@@ -396,6 +396,15 @@ Public Class MigrateProjectsXtraUserControl
                                     Call Me.LoadingImportProject_FireEvent(CurrentProcess)
                                     connectionString = SqlHelper.BuildSQLConnectionString(server, user, password, database)
                                     CONFIG.PassConnectionString = connectionString
+                                    ' These CONFIG values are process-wide. They are set to
+                                    ' this project's Ebook connection before its users'
+                                    ' permissions and its satellites are read, and are
+                                    ' overwritten for every project.
+                                    CONFIG.DbSystem = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookDatabase))
+                                    CONFIG.Username = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookUser))
+                                    CONFIG.Server = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookServer))
+                                    CONFIG.Password = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookPassword))
+                                    CONFIG.LicenseSerial = Me.LicenseSerial
                                     r = r + 1
                                     ' Looks for a project already queued in this run with the same
                                     ' PasswordDatabase and PasswordServer values. If one is found,
@@ -452,15 +461,6 @@ Public Class MigrateProjectsXtraUserControl
                                         ' here.
                                         Me._projectInfos = CLS_ProductsProcess.GetProducts(New CLS_ProjectInfo With {.Id = Me.ProjectId, .LicenseSerial = Me.LicenseSerial})
 
-                                        ' These CONFIG values are process-wide. They are set to
-                                        ' this project's Ebook connection before GetSatellites is
-                                        ' called and are overwritten for every project.
-                                        CONFIG.DbSystem = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookDatabase))
-                                        CONFIG.Username = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookUser))
-                                        CONFIG.Server = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookServer))
-                                        CONFIG.Password = Me.dtProjects.AsEnumerable().ElementAtOrDefault(i)(NameOf(CLS_ProjectInfo.EbookPassword))
-                                        CONFIG.LicenseSerial = Me.LicenseSerial
-
                                         If SqlHelper.IsHostAvailable(CONFIG.Server, 5) Then
                                             Dim productsIn6 As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites()
                                             LoadingImportProject_Producto(productsIn6, Me.ProjectId, Me.ProjectName)
@@ -516,6 +516,7 @@ Public Class MigrateProjectsXtraUserControl
                     .ProjectId = Me.ProjectId
                     .MessageError = String.Format(My.Resources.Text_Error_ImportProject, ex.Message)
                 End With
+                Call sender.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = UpdateProgressError, .StrValue = CurrentProcess.MessageError})
             End If
         Finally
             Call sender.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = UpdateProgressStop})
@@ -559,9 +560,11 @@ Public Class MigrateProjectsXtraUserControl
                     Me.LoadingImport.SetDescription(String.Format(My.Resources.Text_StatusImportProject, e.Response.StrValue, e.Response.IntValue + 1, Me.ProjectsCount))
                     Me.LoadingImport.Show()
 
-                ' Intentionally left empty. This splash is hidden in the UpdateProgressProject
-                ' case, which the worker sends before the final UpdateProgressStop.
+                ' Sent last on every path: after UpdateProgressProject, or after an error that ended
+                ' the pass before it.
                 Case UpdateProgressStop
+                    Me.LoadingImport.Hide()
+                    EnableControl(True)
 
                 Case UpdateProgressProject
                     Me.LoadingImport.Hide()
@@ -621,7 +624,7 @@ Public Class MigrateProjectsXtraUserControl
                             If savedProjectId > 0 Then
                                 Me.ProjectInfo.Consecutivo = savedProjectId
                                 bal.SaveProjectsWS(Me.ProjectInfo)
-                                dr("ProjectIdDbMinetra") = savedProjectId
+                                dr("ProjectIdMinetra") = savedProjectId
                             End If
                         End If
 
