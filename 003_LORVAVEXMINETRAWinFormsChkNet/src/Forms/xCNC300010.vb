@@ -328,6 +328,7 @@ Public Class xCNC300010
                 CONFIG_CORP.DbMinetraUser = _projectInfo.MinetraUser
                 CONFIG_CORP.DbMinetraPassword = _projectInfo.MinetraPassword
                 CONFIG_CORP.DbMinetraDataBase = _projectInfo.MinetraDatabase
+                CONFIG_CORP.Save()
 
                 ' Reached only after the database exists and CONFIG_CORP holds the new connection.
                 ' If a later call throws, the steps already done are not undone and the task
@@ -435,6 +436,7 @@ Public Class xCNC300010
     ''' Reloads the product data each time the page is entered.
     ''' </summary>
     Private Sub WizardPage8_PageInit(sender As Object, e As EventArgs) Handles WizardPage8.PageInit
+        CONFIG.LicenseSerial = LicenseInfo.SerialKey
         UpdateProductsXtraUserControl1.LoadDataControl()
     End Sub
 

@@ -14,7 +14,9 @@ Namespace My
         Protected Overrides Sub OnCreateMainForm()
             Dim Admin As New Forms.xCNC160010 With {.LicenseInfo = Licencia.LicenseInfo, .LicenseServiceProxy = Licencia.LicenseServiceProxy}
             If Not String.IsNullOrEmpty(Licencia.LicenseInfo.SecurityCode) Then Admin.ShowDialog()
-            ' With no DbMinetra connection yet, the administrator first runs the DbMinetra setup wizard; the project manager opens after it.
+            ' With no DbMinetra connection yet (ConfigCorp.xml, which the wizard writes), the administrator first runs the DbMinetra
+            ' setup wizard; the project manager opens after it.
+            If IO.File.Exists(LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.FileName) Then LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.Read()
             If Admin.AdminHasBeenValidated AndAlso String.IsNullOrEmpty(LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.DbMinetraServer) Then
                 Call New Forms.xCNC300010 With {.LicenseInfo = Licencia.LicenseInfo, .LicenseServiceProxy = Licencia.LicenseServiceProxy}.ShowDialog()
             End If

@@ -1,4 +1,6 @@
+Imports System.Reflection
 Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
 
 Namespace App
@@ -27,6 +29,61 @@ Namespace App
             Assert.True(Screens.SawText("Ingrese PassWord"), String.Join(" | ", Screens.Seen))
             Assert.True(Screens.SawText("Ocurrió ua Falla"), String.Join(" | ", Screens.Seen))
             Assert.Same(wanted, pageAfter)
+        End Sub
+
+        <Fact>
+        Public Sub SetupKeepsTheDbMinetraConnectionWhereTheStartReadsIt()
+            Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+            Try
+                Call New LORVAVEX.PROCNASA.BusinessLayer.CLS_ConfigCorp("CORP", folder) With {.DbMinetraServer = "otro"}.Save()
+                Call New LORVAVEX.PROCNASA.BusinessLayer.CLS_ConfigCorp("My_MINETRA", folder) With {.DbMinetraServer = "127.0.0.1", .DbMinetraDataBase = "DbMinetra"}.Save()
+                Dim kept As New LORVAVEX.PROCNASA.BusinessLayer.CLS_ConfigCorp("My_MINETRA", folder), other As New LORVAVEX.PROCNASA.BusinessLayer.CLS_ConfigCorp("CORP", folder)
+                kept.Read()
+                other.Read()
+                Assert.Equal("127.0.0.1", kept.DbMinetraServer)
+                Assert.Equal("DbMinetra", kept.DbMinetraDataBase)
+                Assert.Equal("otro", other.DbMinetraServer)
+            Finally
+                If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+            End Try
+        End Sub
+
+        ' Past the connection page the wizard needs SQL Server (the DbMinetra database, the super-user): these tests go
+        ' to the later pages as the wizard does after them.
+
+        <Fact>
+        Public Sub MigrationReportsWhyItCannotReadAProjectAndFreesItsButtons()
+            Dim enabled As Boolean
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC300010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            wizard.WizardControl1.SelectedPage = wizard.WizardPage7
+                            Dim migrate = wizard.MigrateProjectsXtraUserControl1
+                            Screens.PumpUntil(Function() migrate.SimpleButton2.Enabled)
+                            ' The licence server's stand-in refuses the licence's projects: the test lists one, as the server would.
+                            Dim projects = DirectCast(migrate.GetType().GetMethod("ConverToDataTable", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(migrate, New Object() {New List(Of CLS_ProjectInfo) From {ProjectManagerTests.Project()}}), DataTable)
+                            projects.Rows(0)("Migrate") = True
+                            migrate.SimpleButton1.Enabled = True
+                            Screens.Reply = DialogResult.Yes
+                            migrate.SimpleButton1.PerformClick()
+                            Screens.PumpUntil(Function() Screens.SawText("Error al leer el proyecto"))
+                            Screens.Pump()
+                            enabled = migrate.SimpleButton1.Enabled AndAlso migrate.SimpleButton2.Enabled
+                        End Sub)
+            Assert.True(Screens.SawText("Ocurrió un error en el proceso: Error al leer el proyecto"), String.Join(" | ", Screens.Seen))
+            Assert.True(enabled)
+        End Sub
+
+        <Fact>
+        Public Sub ProductUpdatesReadTheLicencesProjectsFromDbMinetra()
+            Dim serial As String = Nothing
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC300010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            wizard.WizardControl1.SelectedPage = wizard.WizardPage8
+                            Screens.PumpUntil(Function() Screens.SawText("No fue posible consultar la informacion."))
+                            serial = LORVAVEX.PROCNASA.[GLOBAL].CONFIG.LicenseSerial
+                        End Sub)
+            Assert.Equal(ProjectManagerTests.Licence.SerialKey, serial)
+            Assert.DoesNotContain("Object reference", Screens.Seen.First(Function(s) s.StartsWith("No fue posible consultar la informacion.")))
         End Sub
 
     End Class

@@ -14,7 +14,7 @@ Namespace LORVAVEX.PROCNASA
 
 #Region "Configuración"
         ''' <summary>Connection configuration of the project in use.</summary>
-        Public CONFIG As CLS_Config99
+        Public CONFIG As New CLS_Config99()
         ''' <summary>Connection configuration of the corporate database (DbMinetra).</summary>
         Public CONFIG_CORP As New CLS_ConfigCorp()
         ''' <summary>The user signed in.</summary>

@@ -6,7 +6,7 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
     ''' <summary>
     ''' A connection to the corporate database (DbMinetra), kept under its name (for example CORP or
     ''' My_MINETRA) as one row of ConfigCorp.xml in the program's folder or the folder given, each
-    ''' value encrypted.
+    ''' value encrypted; the file keeps the rows of the other names.
     ''' </summary>
     Public Class CLS_ConfigCorp
 
@@ -64,6 +64,30 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
                         Exit For
                     End If
                 Next
+            End Using
+        End Sub
+
+        ''' <summary>Writes the connection under ConfigName, replacing the row of that name.</summary>
+        Public Sub Save()
+            Using oData As New DataSet("CONFIGCORP")
+                If File.Exists(FileName) Then oData.ReadXml(FileName)
+                Dim oTable As DataTable = If(oData.Tables(TABLE_NAME), oData.Tables.Add(TABLE_NAME))
+                Dim oValues As New Dictionary(Of String, String) From {
+                    {"Name", ConfigName}, {"DbMinetraServer", CLS_Encryption.Encrypt(DbMinetraServer)}, {"DbMinetraUser", CLS_Encryption.Encrypt(DbMinetraUser)},
+                    {"DbMinetraPassword", CLS_Encryption.Encrypt(DbMinetraPassword)}, {"DbMinetraDataBase", CLS_Encryption.Encrypt(DbMinetraDataBase)}}
+                For Each sColumn As String In oValues.Keys
+                    If Not oTable.Columns.Contains(sColumn) Then oTable.Columns.Add(sColumn, GetType(String))
+                Next
+                For Each oRow As DataRow In oTable.Select().Where(Function(r) String.Equals(r("Name").ToString(), ConfigName, StringComparison.OrdinalIgnoreCase))
+                    oRow.Delete()
+                Next
+                Dim oNew As DataRow = oTable.NewRow()
+                For Each oValue In oValues
+                    oNew(oValue.Key) = oValue.Value
+                Next
+                oTable.Rows.Add(oNew)
+                Directory.CreateDirectory(Me.Path)
+                oData.WriteXml(FileName, XmlWriteMode.WriteSchema)
             End Using
         End Sub
 
