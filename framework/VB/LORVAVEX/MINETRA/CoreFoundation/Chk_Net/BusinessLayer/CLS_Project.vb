@@ -100,7 +100,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             Return EbookDatabaseVerification(BuildConnectionString(Project.EbookServer, Project.EbookUser, Project.EbookPassword, Project.EbookDatabase))
         End Function
 
-        ''' <summary>Lays the users' tables (PROCNASA's UsersSchema) when the database lacks them.</summary>
+        ''' <summary>Lays the users' tables (PROCNASA's UsersSchema) when the database lacks them, and the installer's backup procedures.</summary>
         Public Function PassDatabaseVerification(ByVal ConnectionString As String) As Boolean
             If IsDBNull(ExecuteScalar(ConnectionString, "SELECT OBJECT_ID(N'BOTS.USUARIOS', N'U')")) Then
                 ExecuteNonQuery(ConnectionString, PROCNASA.Classes.UsersSchema.PASS_DATABASE)
