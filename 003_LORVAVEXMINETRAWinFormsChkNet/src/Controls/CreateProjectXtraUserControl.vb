@@ -127,7 +127,7 @@ Partial Public Class CreateProjectXtraUserControl
   Public Function GetSQLExpressConnectionInfo() As Boolean
     Me.ServerTextEdit.Text = "(LOCAL)\SQLEXPRESS"
     Me.UserNameTextEdit.Text = "sa"
-    Me.PassDatabaseTextEdit.Text = "cons"
+    Me.PasswordTextEdit.Text = "cons"
     Return True
   End Function
 

@@ -9,7 +9,7 @@ Namespace App
 
         <Fact>
         Public Sub NewProjectWizardTakesNameAndCodeAndMovesToTheDatabases()
-            Dim pageAfter As Object = Nothing, wanted As Object = Nothing
+            Dim pageAfter As Object = Nothing, wanted As Object = Nothing, passDatabase As String = Nothing, password As String = Nothing, fits As Boolean
             Screens.Run(Sub()
                             Dim wizard = Screens.Show(New xCNC230010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
                             Screens.ClickNext(wizard.WizardControl)
@@ -18,8 +18,34 @@ Namespace App
                             Screens.ClickNext(wizard.WizardControl)
                             pageAfter = wizard.WizardControl.SelectedPage
                             wanted = wizard.WizardPage2
+                            Dim databases = wizard.CreateProjectXtraUserControl1
+                            passDatabase = databases.PassDatabaseTextEdit.Text
+                            password = databases.PasswordTextEdit.Text
+                            fits = databases.eBookDatabaseTextEdit.Bottom <= databases.LayoutControl1.ClientSize.Height
                         End Sub)
             Assert.Same(wanted, pageAfter)
+            Assert.StartsWith("ABCDPass", passDatabase)
+            Assert.Equal("cons", password)
+            Assert.True(fits)
+        End Sub
+
+        <Fact>
+        Public Sub NewProjectWizardsAdministratorPageReadsTheConfigurationTheCreationSaved()
+            Dim saved = New CLS_Project().GetConnectionStringsObject(ProjectManagerTests.Project())
+            saved.Save()
+            Dim read As LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99 = Nothing
+            Try
+                Screens.Run(Sub()
+                                Dim wizard = Screens.Show(New xCNC230010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                                wizard.WizardControl.SelectedPage = wizard.WizardPage6
+                                Screens.ClickNext(wizard.WizardControl)
+                                read = LORVAVEX.PROCNASA.GLOBAL.CONFIG
+                            End Sub)
+            Finally
+                IO.File.Delete(saved.FileName)
+            End Try
+            Assert.Equal("Demo", read.ProjectName)
+            Assert.Equal("DemoPass", read.DbPass)
         End Sub
 
         <Fact>

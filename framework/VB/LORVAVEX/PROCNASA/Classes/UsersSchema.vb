@@ -4,6 +4,7 @@ Namespace LORVAVEX.PROCNASA.Classes
     ''' The tables of users (schema BOTS) that CLS_USUARIO, CLS_GROUP, CLS_PUESTO and CLS_DBMINETRA read
     ''' and write: PASS_DATABASE for a project's Pass database, DBMINETRA_DATABASE for the corporate
     ''' database; each runs as one batch. Passwords (CONTRASEÑA) are stored as Funciones.Codifica_ gives them.
+    ''' A Pass database starts with the administrator (CLS_USUARIO.ADM_), whose password is empty.
     ''' </summary>
     Public NotInheritable Class UsersSchema
 
@@ -21,7 +22,9 @@ CREATE TABLE BOTS.USUARIOS_ADD (IdUsuario INT NOT NULL PRIMARY KEY REFERENCES BO
         Public Shared ReadOnly PASS_DATABASE As String =
 "IF SCHEMA_ID('BOTS') IS NULL EXEC('CREATE SCHEMA BOTS');" & vbCrLf &
 "CREATE TABLE BOTS.GRUPOS (IdGroup INT IDENTITY(1,1) PRIMARY KEY, NombreGrupo NVARCHAR(100) NOT NULL);" & vbCrLf &
-String.Format(TABLES, String.Empty)
+String.Format(TABLES, String.Empty) & vbCrLf &
+"INSERT INTO BOTS.USUARIOS (LOGIN, [CONTRASEÑA], INICIALES) VALUES ('admin', '', 'ADM');" & vbCrLf &
+"INSERT INTO BOTS.USUARIOS_ADD (IdUsuario) VALUES (SCOPE_IDENTITY());"
 
         Public Shared ReadOnly DBMINETRA_DATABASE As String =
 "IF SCHEMA_ID('BOTS') IS NULL EXEC('CREATE SCHEMA BOTS');" & vbCrLf &
