@@ -505,8 +505,8 @@ Public Class CLS_Project
     End Function
 
     ''' <summary>
-    ''' Returns the project Id issued by the license server. Unlike CreateProject, this method
-    ''' does not store it in TargetProjectInfo.Id or CONFIG.ProjectCode.
+    ''' Returns the project Id issued by the license server, stored as CreateProject stores it
+    ''' in TargetProjectInfo.Id and CONFIG.ProjectCode.
     ''' </summary>
     Public Function CopyProject(LicenseInfo As CLS_LicenseInfo, ByVal SourceProjectInfo As CLS_ProjectInfo, ByVal TargetProjectInfo As CLS_ProjectInfo, ByVal LicenseServiceProxy As CLS_LicenseServiceProxy, ByVal WindowsAuth As Boolean) As Integer
         Try
@@ -652,6 +652,9 @@ Public Class CLS_Project
             Application.DoEvents()
 
             Dim pResult As Integer = LicenseServiceProxy.CreateProject(TargetProjectInfo)
+            TargetProjectInfo.Id = pResult
+            CONFIG.ProjectCode = CStr(pResult)
+            CONFIG.Save()
 
             ProgressRow.Value += 1
             ProgressRow.Message = "Guardando licencia del proyecto en el servidor..."
