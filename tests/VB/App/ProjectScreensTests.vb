@@ -50,11 +50,13 @@ Namespace App
 
         <Fact>
         Public Sub CopyProjectReportsThatTheSourceDatabasesCannotBeReached()
+            Dim reachable As Boolean
             Screens.Run(Sub()
                             Dim dialog As New xCNC210010 With {.LicenseInfo = ProjectManagerTests.Licence, .SourceProjectInfo = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}
                             dialog.GetNewProjectDefaultDatabase()
                             dialog.SuggestDatabaseNames()
                             Screens.Show(dialog)
+                            reachable = dialog.ctrlCreateProject.LayoutControl1.DisplayRectangle.Contains(dialog.ctrlCreateProject.eBookDatabaseTextEdit.Bounds)
                             dialog.ctrlCreateProject.ProjectNameTextEdit.Text = "Copia"
                             dialog.ctrlCreateProject.ProjectCodeTextEdit.Text = "COPIA"
                             dialog.ctrlCreateProject.ServerTextEdit.Text = "127.0.0.1"
@@ -63,6 +65,7 @@ Namespace App
                             dialog.btnCopy.PerformClick()
                             Screens.Pump()
                         End Sub)
+            Assert.True(reachable)
             Assert.Contains("xFrmProgress", Screens.Seen)
             Assert.True(Screens.SawText("No se puede conectar a la base de datos [DemoPass]"), String.Join(" | ", Screens.Seen))
         End Sub
