@@ -357,7 +357,7 @@ Partial Class CC130010
         'DescriptionGridColumn
         '
         Me.DescriptionGridColumn.Caption = "Description"
-        Me.DescriptionGridColumn.FieldName = "Description"
+        Me.DescriptionGridColumn.FieldName = "Name"
         Me.DescriptionGridColumn.Name = "DescriptionGridColumn"
         Me.DescriptionGridColumn.OptionsColumn.AllowEdit = False
         Me.DescriptionGridColumn.OptionsColumn.AllowFocus = False
@@ -524,7 +524,7 @@ Partial Class CC130010
         'ProgressGridColumn
         '
         Me.ProgressGridColumn.Caption = "Progress"
-        Me.ProgressGridColumn.FieldName = "Progress"
+        Me.ProgressGridColumn.FieldName = "Step"
         Me.ProgressGridColumn.Name = "ProgressGridColumn"
         Me.ProgressGridColumn.OptionsColumn.AllowEdit = False
         Me.ProgressGridColumn.OptionsColumn.AllowFocus = False
@@ -535,7 +535,7 @@ Partial Class CC130010
         'StageGridColumn
         '
         Me.StageGridColumn.Caption = "Stage"
-        Me.StageGridColumn.FieldName = "Stage"
+        Me.StageGridColumn.FieldName = "StepDescription"
         Me.StageGridColumn.Name = "StageGridColumn"
         Me.StageGridColumn.OptionsColumn.AllowEdit = False
         Me.StageGridColumn.OptionsColumn.AllowFocus = False
@@ -546,7 +546,7 @@ Partial Class CC130010
         'MessageGridColumn
         '
         Me.MessageGridColumn.Caption = "Message"
-        Me.MessageGridColumn.FieldName = "Message"
+        Me.MessageGridColumn.FieldName = "StepMessage"
         Me.MessageGridColumn.Name = "MessageGridColumn"
         Me.MessageGridColumn.OptionsColumn.AllowEdit = False
         Me.MessageGridColumn.OptionsColumn.AllowFocus = False
@@ -558,7 +558,7 @@ Partial Class CC130010
         '
         Me.DateTimeGridColumn.Caption = "DateTime"
         Me.DateTimeGridColumn.ColumnEdit = Me.ImportRepositoryItemCheckEdit
-        Me.DateTimeGridColumn.FieldName = "DateTime"
+        Me.DateTimeGridColumn.FieldName = "StepResult"
         Me.DateTimeGridColumn.Name = "DateTimeGridColumn"
         Me.DateTimeGridColumn.OptionsColumn.AllowEdit = False
         Me.DateTimeGridColumn.OptionsColumn.AllowFocus = False

@@ -159,6 +159,8 @@ Public Class CC130010
             Try
                 With Me.CreateProjectXtraUserControl
                     .LicenseInfo = LicenseInfo
+                    .LicenseServiceProxy = New CLS_LicenseServiceProxy
+                    .ReadOnly = False
                     ' The page's validation requires a focused row, so the proposed project
                     ' name comes from that row's Description.
                     .ProjectNameTextEdit.Text = Me.AdministrationGridView.GetFocusedRowCellValue(Me.DescriptionGridColumn).ToString
