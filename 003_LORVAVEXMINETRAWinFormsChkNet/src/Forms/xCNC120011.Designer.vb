@@ -140,7 +140,7 @@ Partial Class xCNC120011
         'colProjectID
         '
         Me.colProjectID.Caption = "ProjectID"
-        Me.colProjectID.FieldName = "ProjectID"
+        Me.colProjectID.FieldName = "Id"
         Me.colProjectID.Name = "colProjectID"
         Me.colProjectID.ToolTip = "Identificador de Proyecto"
         Me.colProjectID.Visible = True
@@ -149,7 +149,7 @@ Partial Class xCNC120011
         'GridColumn1
         '
         Me.GridColumn1.Caption = "Proyecto"
-        Me.GridColumn1.FieldName = "ProyectoName"
+        Me.GridColumn1.FieldName = "ConfigurationName"
         Me.GridColumn1.Name = "GridColumn1"
         Me.GridColumn1.ToolTip = "Proyecto Asociado"
         Me.GridColumn1.Visible = True
@@ -158,7 +158,7 @@ Partial Class xCNC120011
         'colProyectoID
         '
         Me.colProyectoID.Caption = "Subproyecto"
-        Me.colProyectoID.FieldName = "SubProject"
+        Me.colProyectoID.FieldName = "ProjectKey"
         Me.colProyectoID.Name = "colProyectoID"
         Me.colProyectoID.Summary.AddRange(New DevExpress.XtraGrid.GridSummaryItem() {New DevExpress.XtraGrid.GridColumnSummaryItem(DevExpress.Data.SummaryItemType.Count, "SubProject", "Registros = {0}")})
         Me.colProyectoID.ToolTip = "Descripcion Subproyecto"

@@ -149,7 +149,7 @@ Partial Class xCNC180010
         'GridColumn1
         '
         Me.GridColumn1.Caption = "Nombre del Proyecto"
-        Me.GridColumn1.FieldName = "Nombre del Proyecto"
+        Me.GridColumn1.FieldName = "ConfigurationName"
         Me.GridColumn1.Name = "GridColumn1"
         Me.GridColumn1.ToolTip = "Aquí se muestra el identificador numérico del proyecto y su nombre."
         Me.GridColumn1.Visible = True
@@ -158,7 +158,7 @@ Partial Class xCNC180010
         'GridColumn2
         '
         Me.GridColumn2.Caption = "Programa"
-        Me.GridColumn2.FieldName = "CLS_UniStudiesInfo.CodProgramUni"
+        Me.GridColumn2.FieldName = "Exe_Version"
         Me.GridColumn2.Name = "GridColumn2"
         Me.GridColumn2.ToolTip = "Nombre del programa al que pertenece el proyecto."
         Me.GridColumn2.Visible = True
@@ -167,7 +167,7 @@ Partial Class xCNC180010
         'GridColumn3
         '
         Me.GridColumn3.Caption = "Código SUCH"
-        Me.GridColumn3.FieldName = "CodSuch"
+        Me.GridColumn3.FieldName = "ProjectKey"
         Me.GridColumn3.Name = "GridColumn3"
         Me.GridColumn3.Summary.AddRange(New DevExpress.XtraGrid.GridSummaryItem() {New DevExpress.XtraGrid.GridColumnSummaryItem(DevExpress.Data.SummaryItemType.Count, "CodSuch", "#de proyectos = {0}")})
         Me.GridColumn3.ToolTip = "Código SUCH de la universidad a la que hace referencia el proyecto."
@@ -177,7 +177,7 @@ Partial Class xCNC180010
         'GridColumn4
         '
         Me.GridColumn4.Caption = "Universidad"
-        Me.GridColumn4.FieldName = "Universidad"
+        Me.GridColumn4.FieldName = "ClientId"
         Me.GridColumn4.Name = "GridColumn4"
         Me.GridColumn4.ToolTip = "Nombre de la Universidad a la que pertenece el proyecto."
         Me.GridColumn4.Visible = True
@@ -186,7 +186,7 @@ Partial Class xCNC180010
         'GridColumn5
         '
         Me.GridColumn5.Caption = "Fecha de Creación"
-        Me.GridColumn5.FieldName = "Fecha_Creacion"
+        Me.GridColumn5.FieldName = "CreationDate"
         Me.GridColumn5.Name = "GridColumn5"
         Me.GridColumn5.ToolTip = "Fecha en la que se creo el proyecto."
         Me.GridColumn5.Visible = True

@@ -39,6 +39,16 @@ Namespace App
         End Sub
 
         <Fact>
+        Public Sub ProjectGridShowsEachProjectsNameKeyAndCreationDate()
+            Dim cells As Object() = Nothing
+            Screens.Run(Sub()
+                            Dim window = OpenProjectManager()
+                            cells = {window.GridColumn1, window.GridColumn3, window.GridColumn5}.Select(Function(c) window.GridView1.GetRowCellValue(0, c)).ToArray()
+                        End Sub)
+            Assert.Equal(New Object() {"Demo", "DEMO", Date.MinValue}, cells)
+        End Sub
+
+        <Fact>
         Public Sub ViewConfigurationOpensTheProjectsConfiguration()
             Dim shown As CLS_ProjectInfo = Nothing
             Screens.Run(Sub()

@@ -40,6 +40,15 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
         Public Property LicenseSerial As String
         Public Property Consecutivo As Integer
 
+        ' The client's contact data that the pick dialog (CC120010) shows.
+        Public Property Address As String
+        Public Property City As String
+        Public Property Phone As String
+        Public Property Contact As String
+        Public Property OfficePhone As String
+        Public Property Fax As String
+        Public Property Mobile As String
+
     End Class
 
 End Namespace
