@@ -230,7 +230,7 @@ Namespace DevExpress.XtraLayout
                 Dim r As New Row With {.Controls = {pair.Key.Control, pair.Key.Caption}.Where(Function(c) c IsNot Nothing AndAlso c.Parent Is Me).ToArray(), .Shown = pair.Value}
                 If Not r.Shown Then Array.ForEach(r.Controls, Sub(c) c.Visible = False)
                 If r.Controls.Length = 0 OrElse Home Is Nothing OrElse Not r.Controls.All(Function(c) Home.ContainsKey(c)) Then Continue For
-                r.Top = r.Controls.Min(Function(c) Home(c))
+                r.Top = Math.Max(0, r.Controls.Min(Function(c) Home(c)))
                 r.Bottom = r.Controls.Max(Function(c) Home(c) + c.Height)
                 rows.Add(r)
             Next
