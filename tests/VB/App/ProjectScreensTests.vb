@@ -9,7 +9,7 @@ Namespace App
 
         <Fact>
         Public Sub NewProjectWizardTakesNameAndCodeAndMovesToTheDatabases()
-            Dim pageAfter As Object = Nothing, wanted As Object = Nothing
+            Dim pageAfter As Object = Nothing, wanted As Object = Nothing, passDatabase As String = Nothing, password As String = Nothing, fits As Boolean
             Screens.Run(Sub()
                             Dim wizard = Screens.Show(New xCNC230010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
                             Screens.ClickNext(wizard.WizardControl)
@@ -18,17 +18,45 @@ Namespace App
                             Screens.ClickNext(wizard.WizardControl)
                             pageAfter = wizard.WizardControl.SelectedPage
                             wanted = wizard.WizardPage2
+                            Dim databases = wizard.CreateProjectXtraUserControl1
+                            passDatabase = databases.PassDatabaseTextEdit.Text
+                            password = databases.PasswordTextEdit.Text
+                            fits = databases.eBookDatabaseTextEdit.Bottom <= databases.LayoutControl1.ClientSize.Height
                         End Sub)
             Assert.Same(wanted, pageAfter)
+            Assert.StartsWith("ABCDPass", passDatabase)
+            Assert.Equal("cons", password)
+            Assert.True(fits)
+        End Sub
+
+        <Fact>
+        Public Sub NewProjectWizardsAdministratorPageReadsTheConfigurationTheCreationSaved()
+            Dim saved = New CLS_Project().GetConnectionStringsObject(ProjectManagerTests.Project())
+            saved.Save()
+            Dim read As LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99 = Nothing
+            Try
+                Screens.Run(Sub()
+                                Dim wizard = Screens.Show(New xCNC230010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                                wizard.WizardControl.SelectedPage = wizard.WizardPage6
+                                Screens.ClickNext(wizard.WizardControl)
+                                read = LORVAVEX.PROCNASA.GLOBAL.CONFIG
+                            End Sub)
+            Finally
+                IO.File.Delete(saved.FileName)
+            End Try
+            Assert.Equal("Demo", read.ProjectName)
+            Assert.Equal("DemoPass", read.DbPass)
         End Sub
 
         <Fact>
         Public Sub CopyProjectReportsThatTheSourceDatabasesCannotBeReached()
+            Dim reachable As Boolean
             Screens.Run(Sub()
                             Dim dialog As New xCNC210010 With {.LicenseInfo = ProjectManagerTests.Licence, .SourceProjectInfo = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}
                             dialog.GetNewProjectDefaultDatabase()
                             dialog.SuggestDatabaseNames()
                             Screens.Show(dialog)
+                            reachable = dialog.ctrlCreateProject.LayoutControl1.DisplayRectangle.Contains(dialog.ctrlCreateProject.eBookDatabaseTextEdit.Bounds)
                             dialog.ctrlCreateProject.ProjectNameTextEdit.Text = "Copia"
                             dialog.ctrlCreateProject.ProjectCodeTextEdit.Text = "COPIA"
                             dialog.ctrlCreateProject.ServerTextEdit.Text = "127.0.0.1"
@@ -37,6 +65,7 @@ Namespace App
                             dialog.btnCopy.PerformClick()
                             Screens.Pump()
                         End Sub)
+            Assert.True(reachable)
             Assert.Contains("xFrmProgress", Screens.Seen)
             Assert.True(Screens.SawText("No se puede conectar a la base de datos [DemoPass]"), String.Join(" | ", Screens.Seen))
         End Sub
