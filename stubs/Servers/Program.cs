@@ -4,6 +4,8 @@
 using System;
 using System.Linq;
 using System.Net;
+using System.Security.Cryptography;
+using System.Text;
 using System.Threading;
 
 namespace StandInServers
@@ -55,6 +57,28 @@ namespace StandInServers
                     try { context.Response.StatusCode = 500; } catch { }
                 }
                 finally { try { context.Response.Close(); } catch { } }
+            }
+        }
+
+        /// <summary>
+        /// The services' encryption, the one PROCNASA's CLS_Encryption uses on the client: AES-256 (CBC, PKCS7) with the
+        /// key and IV derived from the shared passphrase, as Base64.
+        /// </summary>
+        public static string Crypt(string value, bool encrypt)
+        {
+            if (string.IsNullOrEmpty(value)) return string.Empty;
+            using (var key = new Rfc2898DeriveBytes("LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption", Encoding.ASCII.GetBytes("PROCNASA-Config99"), 1000))
+            using (Aes aes = Aes.Create())
+            {
+                aes.KeySize = 256;
+                aes.Key = key.GetBytes(32);
+                aes.IV = key.GetBytes(16);
+                byte[] bytes = encrypt ? Encoding.UTF8.GetBytes(value) : Convert.FromBase64String(value);
+                using (ICryptoTransform transform = encrypt ? aes.CreateEncryptor() : aes.CreateDecryptor())
+                {
+                    byte[] result = transform.TransformFinalBlock(bytes, 0, bytes.Length);
+                    return encrypt ? Convert.ToBase64String(result) : Encoding.UTF8.GetString(result);
+                }
             }
         }
     }

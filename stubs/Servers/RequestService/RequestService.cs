@@ -8,7 +8,6 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Net;
-using System.Security.Cryptography;
 using System.Text;
 using System.Xml.Linq;
 
@@ -28,8 +27,8 @@ namespace StandInServers.RequestService
         {
             XElement method = XDocument.Load(context.Request.InputStream).Descendants(Soap + "Body").Elements().First();
             XElement call = method.Descendants("call").First();
-            string table = Crypt((string)call.Element("operation").Element("infoSaling").Attribute("oooltttn"), false);
-            var data = call.Element("requestInfo").Element("accusationInfo").Attributes().ToDictionary(a => a.Name.LocalName, a => Crypt(a.Value, false));
+            string table = Program.Crypt((string)call.Element("operation").Element("infoSaling").Attribute("oooltttn"), false);
+            var data = call.Element("requestInfo").Element("accusationInfo").Attributes().ToDictionary(a => a.Name.LocalName, a => Program.Crypt(a.Value, false));
             XElement answer;
             lock (Gate)
             {
@@ -73,7 +72,7 @@ namespace StandInServers.RequestService
                         XElement download = Record(store, "Download", data.Select(d => new XAttribute(d.Key, d.Value)).ToArray());
                         store.Add(download);
                         return new XElement("Response", new XElement("Body", new XElement("Result",
-                            new XAttribute("Id", Crypt((string)download.Attribute("Id"), true)), new XAttribute("Message", Crypt("Descarga registrada", true)))));
+                            new XAttribute("Id", Program.Crypt((string)download.Attribute("Id"), true)), new XAttribute("Message", Program.Crypt("Descarga registrada", true)))));
                     }
                 case "GetDownloadSAT":
                 case "FindDownloadsSAT":
@@ -88,7 +87,7 @@ namespace StandInServers.RequestService
                         XElement package = Record(store, "Package", new XAttribute("identificador", id));
                         store.Add(package);
                         return new XElement("Response", new XElement("Datos", new XElement("Respuesta",
-                            new XAttribute("CveRespuesta", Crypt((string)package.Attribute("Id"), true)), new XAttribute("Respuesta", Crypt("Paquete respaldado", true)))));
+                            new XAttribute("CveRespuesta", Program.Crypt((string)package.Attribute("Id"), true)), new XAttribute("Respuesta", Program.Crypt("Paquete respaldado", true)))));
                     }
                 case "GetPackageBackSAT":
                     return Legacy("accusation", find("Package").Count(p => (string)p.Attribute("identificador") == value("VZWXn")).ToString(), string.Empty);
@@ -108,29 +107,7 @@ namespace StandInServers.RequestService
         static XElement Legacy(string node, string count, string message, string error = "")
         {
             return new XElement("legacy", new XElement("transport", new XElement(node,
-                new XAttribute("cujns", Crypt(count, true)), new XAttribute("YQNCY", Crypt(message, true)), new XAttribute("GTABG", Crypt(error, true)))));
-        }
-
-        /// <summary>
-        /// The service's encryption, the one PROCNASA's CLS_Encryption uses on the client: AES-256 (CBC, PKCS7) with the
-        /// key and IV derived from the shared passphrase, as Base64.
-        /// </summary>
-        static string Crypt(string value, bool encrypt)
-        {
-            if (string.IsNullOrEmpty(value)) return string.Empty;
-            using (var key = new Rfc2898DeriveBytes("LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption", Encoding.ASCII.GetBytes("PROCNASA-Config99"), 1000))
-            using (Aes aes = Aes.Create())
-            {
-                aes.KeySize = 256;
-                aes.Key = key.GetBytes(32);
-                aes.IV = key.GetBytes(16);
-                byte[] bytes = encrypt ? Encoding.UTF8.GetBytes(value) : Convert.FromBase64String(value);
-                using (ICryptoTransform transform = encrypt ? aes.CreateEncryptor() : aes.CreateDecryptor())
-                {
-                    byte[] result = transform.TransformFinalBlock(bytes, 0, bytes.Length);
-                    return encrypt ? Convert.ToBase64String(result) : Encoding.UTF8.GetString(result);
-                }
-            }
+                new XAttribute("cujns", Program.Crypt(count, true)), new XAttribute("YQNCY", Program.Crypt(message, true)), new XAttribute("GTABG", Program.Crypt(error, true)))));
         }
     }
 }

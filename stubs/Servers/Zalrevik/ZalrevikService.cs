@@ -7,7 +7,6 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Net;
-using System.Security.Cryptography;
 using System.Text;
 using System.Xml.Linq;
 
@@ -37,31 +36,10 @@ namespace StandInServers.Zalrevik
             var reply = new XElement(Soap + "Envelope", new XElement(Soap + "Body",
                 new XElement(Ws + "GetZalrevikConnectionInfoResponse",
                     new XElement(Ws + "GetZalrevikConnectionInfoResult", new XAttribute(XNamespace.Xmlns + "a", Entities),
-                        new[] { "Login", "Password", "Server" }.Select(n => new XElement(Entities + n, Encrypt((string)connection.Element(n))))))));
+                        new[] { "Login", "Password", "Server" }.Select(n => new XElement(Entities + n, Program.Crypt((string)connection.Element(n), true)))))));
             byte[] body = Encoding.UTF8.GetBytes(reply.ToString(SaveOptions.DisableFormatting));
             context.Response.ContentType = "text/xml; charset=utf-8";
             context.Response.OutputStream.Write(body, 0, body.Length);
-        }
-
-        /// <summary>
-        /// The service's encryption of a value, the one PROCNASA's CLS_Encryption.Decrypt reverses:
-        /// AES-256 (CBC, PKCS7) with the key and IV derived from the shared passphrase, as Base64.
-        /// </summary>
-        static string Encrypt(string value)
-        {
-            if (string.IsNullOrEmpty(value)) return string.Empty;
-            using (var key = new Rfc2898DeriveBytes("LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption", Encoding.ASCII.GetBytes("PROCNASA-Config99"), 1000))
-            using (Aes aes = Aes.Create())
-            {
-                aes.KeySize = 256;
-                aes.Key = key.GetBytes(32);
-                aes.IV = key.GetBytes(16);
-                aes.Mode = CipherMode.CBC;
-                aes.Padding = PaddingMode.PKCS7;
-                byte[] bytes = Encoding.UTF8.GetBytes(value);
-                using (ICryptoTransform encryptor = aes.CreateEncryptor())
-                    return Convert.ToBase64String(encryptor.TransformFinalBlock(bytes, 0, bytes.Length));
-            }
         }
     }
 }
