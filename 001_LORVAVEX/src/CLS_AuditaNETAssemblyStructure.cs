@@ -30,6 +30,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core
                 new CLS_GeneralConfig_BAL().GetBookStructure(name),
                 new CLS_SerieBAL().GetSeriesBookStructure(name),
                 new BusinessLayer.Articulo69.CLS_Articulo69BAL().GetBookStructure(name),
+                new BusinessLayer.Paper.CLS_Paper_BAL().GetBookStructure(name),
                 Book(name, CLS_Solicitud_DAL.BookName, "Solicitudes de descarga masiva al SAT", "FechaSolicitud:TYPE_DATE", "FechaInicial:TYPE_DATE",
                     "FechaFinal:TYPE_DATE", "RFCSolicitante:TEXT", "RFCEmisor:TEXT", "RFCReceptor:TEXT", "TipoSolicitud:TEXT", "IdSolicitud:TEXT",
                     "CodEstatus:TEXT", "Mensaje:TEXT", "NumVerificaciones:INTEGER", "EstatusAuditaNET:INTEGER", "PrioridadEnCola:INTEGER",

@@ -1,9 +1,20 @@
-// Paper: a row of the MaestraSAP book, with the columns CLS_Paper_BAL defines for it, is read into CLS_Paper_Info.
+// Paper: a row of the MaestraSAP book, with the columns CLS_Paper_BAL defines for it, is read into CLS_Paper_Info;
+// the install creates that book, and a row's insert names its table and columns, with values that fit their types.
 using System;
+using System.Collections.Generic;
 using System.Data;
+using System.Linq;
+using System.Reflection;
+using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
+using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
 using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.BusinessLayer;
+using LORVAVEX.PROCNASA.Classes;
 using Xunit;
 
 namespace AuditaNET.Tests.Jobs
@@ -38,6 +49,34 @@ namespace AuditaNET.Tests.Jobs
             Assert.Equal(116.50m, info.CfdiMontoTotal);
             Assert.Equal("6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02", info.PaymentUUID);
             Assert.Equal("1900000456", info.CfdiNumRegistroSAP);
+        }
+
+        [Fact]
+        public void InsertNamesTheInstalledMaestraSapTableAndColumnsWithTypesThatFit()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            GLOBAL.gUsuario = new CLS_USUARIO { Login = "admin" };
+            var books = (List<CLS_BookStructure>)typeof(CLS_AuditaNETAssemblyStructure).GetMethod("GetBooksStructure", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(new CLS_AuditaNETAssemblyStructure(), null);
+            var book = books.Single(b => b.Book.Name == CLS_Paper_DAL.BookName);
+            var info = new CLS_Paper_Info { DocumentCode = "5100000123", ReceptionDate = new DateTime(2024, 12, 2), VendorNumber = "100234", VendorName = "Proveedor SA de CV",
+                VendorRFC = "BBB010101BBB", CfdiUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01", CfdiMontoTotal = 1160.50m, CfdiPaymentTerms = "Contado",
+                CfdiNumRegistroSAP = "1900000456", CfdiFechaRegistroSAP = new DateTime(2024, 12, 2), PaymentUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02",
+                PaymentMontoTotal = 1160.50m, PaymentNumRegistroSAP = "1500000789", PaymentFechaRegistroSAP = new DateTime(2024, 12, 9), InvoiceDocNum = "4711" };
+            var values = (List<CLS_FieldValues>)typeof(CLS_Paper_DAL).GetMethod("GetFieldValues", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(new CLS_Paper_DAL(), new object[] { info });
+            var types = new Dictionary<SqlDbType, string> { { SqlDbType.NVarChar, "varchar" }, { SqlDbType.Decimal, "numeric" }, { SqlDbType.DateTime, "datetime" } };
+
+            using (var command = CLS_BookSql.BuildInsert(book.Book.HeaderTableName, values, FieldNames.ID, true))
+            {
+                Assert.StartsWith("INSERT INTO [MaestraSAP] (", command.CommandText);
+                for (int i = 0; i < values.Count; i++)
+                {
+                    var field = book.Template.Fields.Single(f => f.FieldName == values[i].FieldName);
+                    var value = command.Parameters["@p" + i];
+                    Assert.Equal(types[value.SqlDbType], field.FieldType);
+                    Assert.True(!(value.Value is string) || ((string)value.Value).Length <= field.Length, field.FieldName);
+                }
+            }
         }
     }
 }

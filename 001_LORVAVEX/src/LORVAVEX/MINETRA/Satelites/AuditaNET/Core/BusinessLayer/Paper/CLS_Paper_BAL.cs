@@ -499,8 +499,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "UUID";
             field.Documentation = string.Empty;
             field.FieldName = "UUID";
-            field.FieldType = "datetime";
-            field.Length = 2;
+            field.FieldType = "varchar";
+            field.Length = 36;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 3;
@@ -640,7 +640,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Documentation = string.Empty;
             field.FieldName = "NumRegistroSAP";
             field.FieldType = "varchar";
-            field.Length = 2;
+            field.Length = 16;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 13;
@@ -679,8 +679,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "Total";
             field.Documentation = string.Empty;
             field.FieldName = "Total";
-            field.FieldType = "varchar";
-            field.Length = 3;
+            field.FieldType = "numeric";
+            field.Length = 38;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 16;
@@ -706,8 +706,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "PaymentUUID";
             field.Documentation = string.Empty;
             field.FieldName = "PaymentUUID";
-            field.FieldType = "datetime";
-            field.Length = 2;
+            field.FieldType = "varchar";
+            field.Length = 36;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 18;
@@ -719,8 +719,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "PaymentFecha";
             field.Documentation = string.Empty;
             field.FieldName = "PaymentFecha";
-            field.FieldType = "varchar";
-            field.Length = 4;
+            field.FieldType = "datetime";
+            field.Length = 19;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 19;
@@ -760,8 +760,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "PaymentTotal";
             field.Documentation = string.Empty;
             field.FieldName = "PaymentTotal";
-            field.FieldType = "varchar";
-            field.Length = 5;
+            field.FieldType = "numeric";
+            field.Length = 38;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 22;
@@ -788,8 +788,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "DocNum";
             field.Documentation = string.Empty;
             field.FieldName = "DocNum";
-            field.FieldType = "datetime";
-            field.Length = 19;
+            field.FieldType = "varchar";
+            field.Length = 50;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 24;
@@ -801,8 +801,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper
             field.Description = "CreationDate";
             field.Documentation = string.Empty;
             field.FieldName = "CreationDate";
-            field.FieldType = "varchar";
-            field.Length = 3;
+            field.FieldType = "datetime";
+            field.Length = 19;
             field.Width = 112;
             field.SectionType = 'E';
             field.TabIndex = 25;
