@@ -590,7 +590,7 @@ Partial Class CC120010
         'GridColumn1
         '
         Me.GridColumn1.Caption = "Proyecto"
-        Me.GridColumn1.FieldName = "Name"
+        Me.GridColumn1.FieldName = "ConfigurationName"
         Me.GridColumn1.Name = "clmGridField1"
         Me.GridColumn1.OptionsColumn.AllowEdit = False
         Me.GridColumn1.OptionsColumn.AllowFocus = False

@@ -24,13 +24,25 @@ Namespace App
         End Sub
 
         <Fact>
+        Public Sub ProjectByLicenceKeyShowsTheProjectNames()
+            Dim name As Object = Nothing
+            Screens.Run(Sub()
+                            Dim dialog = Screens.Show(New LORVAVEX.MINETRA.WinForms.Chk_Net.CC120010)
+                            ' The licence server refuses every key: the grid gets the projects a valid key lists.
+                            dialog.gridControlProject.DataSource = New List(Of CLS_ProjectInfo) From {ProjectManagerTests.Project()}
+                            name = dialog.gridViewProject.GetRowCellValue(0, dialog.GridColumn1)
+                        End Sub)
+            Assert.Equal("Demo", name)
+        End Sub
+
+        <Fact>
         Public Sub LibraryImportReportsThatTheLicenceServiceGivesNoCategories()
             Screens.Run(Sub() Screens.Show(New LORVAVEX.MINETRA.WinForms.Chk_Net.CC130010 With {.LicenseInfo = ProjectManagerTests.Licence}))
             Assert.True(Screens.SawText("categorías de bibliotecas"), String.Join(" | ", Screens.Seen))
         End Sub
 
         <Fact>
-        Public Sub ImportPageTakesTheLibrarysProjectAndReachesTheLicenceLimit()
+        Public Sub ImportPageTakesTheLibrarysProjectAndStopsWhereTheServerCannotBeReached()
             Dim name As String = Nothing, passDatabase As String = Nothing, stage As Object = Nothing
             Screens.Run(Sub()
                             Dim dialog = Screens.Show(New CC130010 With {.LicenseInfo = ProjectManagerTests.Licence})
@@ -48,7 +60,7 @@ Namespace App
                         End Sub)
             Assert.Equal("Biblioteca", name)
             Assert.StartsWith("ABCDPass", passDatabase)
-            Assert.True(Screens.SawText("Se alcanzó el número máximo de proyectos de la licencia."), String.Join(" | ", Screens.Seen))
+            Assert.True(Screens.SawText("Snix_Connect"), String.Join(" | ", Screens.Seen))
             Assert.Equal("Creando Password.mdf", stage)
         End Sub
 

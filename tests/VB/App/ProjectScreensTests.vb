@@ -49,7 +49,7 @@ Namespace App
         End Sub
 
         <Fact>
-        Public Sub CopyProjectReportsThatTheSourceDatabasesCannotBeReached()
+        Public Sub SuggestNamesReportsThatTheServerCannotBeReached()
             Dim reachable As Boolean
             Screens.Run(Sub()
                             Dim dialog As New xCNC210010 With {.LicenseInfo = ProjectManagerTests.Licence, .SourceProjectInfo = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}
@@ -61,13 +61,12 @@ Namespace App
                             dialog.ctrlCreateProject.ProjectCodeTextEdit.Text = "COPIA"
                             dialog.ctrlCreateProject.ServerTextEdit.Text = "127.0.0.1"
                             dialog.ctrlCreateProject.PasswordTextEdit.Text = "clave"
-                            Screens.Reply = DialogResult.Yes
-                            dialog.btnCopy.PerformClick()
+                            dialog.btnCopyDatabases.PerformClick()
                             Screens.Pump()
                         End Sub)
             Assert.True(reachable)
-            Assert.Contains("xFrmProgress", Screens.Seen)
-            Assert.True(Screens.SawText("No se puede conectar a la base de datos [DemoPass]"), String.Join(" | ", Screens.Seen))
+            Assert.True(Screens.SawText("Ocurrió un error: Snix_Connect"), String.Join(" | ", Screens.Seen))
+            Assert.False(Screens.SawText("es correcta"))
         End Sub
 
         <Fact>

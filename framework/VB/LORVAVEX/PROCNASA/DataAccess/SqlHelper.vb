@@ -114,13 +114,17 @@ Namespace LORVAVEX.PROCNASA.DataAccess
 #End Region
 
 #Region "Conexión"
-        ''' <summary>A SQL Server login connection string.</summary>
+        ''' <summary>A SQL Server login connection string; with no user, the Windows account.</summary>
         Public Shared Function BuildSQLConnectionString(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String) As String
             Dim oBuilder As New SqlConnectionStringBuilder() With {
                 .DataSource = If(Server, String.Empty),
-                .InitialCatalog = If(Database, String.Empty),
-                .UserID = If(User, String.Empty),
-                .Password = If(Password, String.Empty)}
+                .InitialCatalog = If(Database, String.Empty)}
+            If String.IsNullOrEmpty(User) Then
+                oBuilder.IntegratedSecurity = True
+            Else
+                oBuilder.UserID = User
+                oBuilder.Password = If(Password, String.Empty)
+            End If
             Return oBuilder.ConnectionString
         End Function
 
@@ -137,18 +141,17 @@ Namespace LORVAVEX.PROCNASA.DataAccess
             End Try
         End Function
 
-        ''' <summary>True when the database can be opened on the server with this login.</summary>
+        ''' <summary>True when the database opens on the server with this login; otherwise the connection's error is thrown.</summary>
         Public Shared Function VerifyDatabaseConnection(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String) As Boolean
-            Return VerifyDatabaseConnection(BuildSQLConnectionString(Server, User, Password, Database))
+            Using oConnection As New SqlConnection(BuildSQLConnectionString(Server, User, Password, Database))
+                oConnection.Open()
+            End Using
+            Return True
         End Function
 
-        ''' <summary>True when the database can be opened on the server with the Windows account.</summary>
+        ''' <summary>True when the database opens on the server with the Windows account; otherwise the connection's error is thrown.</summary>
         Public Shared Function VerifyDatabaseConnectionWithWindowsAuth(ByVal Server As String, ByVal Database As String) As Boolean
-            Dim oBuilder As New SqlConnectionStringBuilder() With {
-                .DataSource = If(Server, String.Empty),
-                .InitialCatalog = If(Database, String.Empty),
-                .IntegratedSecurity = True}
-            Return VerifyDatabaseConnection(oBuilder.ConnectionString)
+            Return VerifyDatabaseConnection(Server, Nothing, Nothing, Database)
         End Function
 
         ''' <summary>
