@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 
@@ -54,6 +55,22 @@ Namespace Framework
             Assert.False(New CLS_Project().ConfigurationIsValid(Project, False))
             Project.EbookDatabase = String.Empty
             Assert.False(New CLS_Project().ConfigurationIsValid(Project, True))
+        End Sub
+
+        <Fact>
+        Public Sub DbMinetraScriptsCreateOnlyTheTablesThatAreMissing()
+            For Each Script As String In {LORVAVEX.PROCNASA.Classes.UsersSchema.DBMINETRA_DATABASE, CLS_ProjectSchema.MinetraSchema}
+                Assert.Equal(Regex.Matches(Script, "CREATE TABLE").Count, Regex.Matches(Script, "IF OBJECT_ID\(N'([\w.]+)', N'U'\) IS NULL\s+CREATE TABLE \1 ").Count)
+            Next
+        End Sub
+
+        <Fact>
+        Public Sub PassDatabaseAdministratorHasTheGroupPuestoAndAdditionalDataTheMigrationReads()
+            Dim Script As String = LORVAVEX.PROCNASA.Classes.UsersSchema.PASS_DATABASE
+            Assert.Contains("INSERT INTO BOTS.GRUPOS (NombreGrupo) VALUES ('ADMINISTRADORES');", Script)
+            Assert.Contains("INSERT INTO BOTS.PUESTOS (NombrePuesto) VALUES ('ADMINISTRADOR');", Script)
+            Assert.Contains("IDGRUPO, IDPUESTO) VALUES ('admin', '', 'ADM', 1, 1);", Script)
+            Assert.Contains("(IdUsuario, Documento, Firma, Clave) VALUES (SCOPE_IDENTITY(), '', '', '');", Script)
         End Sub
 
     End Class

@@ -49,10 +49,10 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             Return New CHK_NET.EntityObjects.CLS_SQLConnectionInfo(Server, User, Password, Database).GetConnectionString()
         End Function
 
-        ''' <summary>Creates an empty database on the server (the name travels as a parameter).</summary>
+        ''' <summary>Creates an empty database on the server when it has none by that name (the name travels as a parameter).</summary>
         Friend Sub CreateDatabase(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String)
             ExecuteNonQuery(BuildConnectionString(Server, User, Password, "master"),
-                            "DECLARE @Sql NVARCHAR(MAX) = N'CREATE DATABASE ' + QUOTENAME(@Database); EXEC (@Sql);",
+                            "DECLARE @Sql NVARCHAR(MAX) = N'CREATE DATABASE ' + QUOTENAME(@Database); IF DB_ID(@Database) IS NULL EXEC (@Sql);",
                             "@Database", Database)
         End Sub
 
