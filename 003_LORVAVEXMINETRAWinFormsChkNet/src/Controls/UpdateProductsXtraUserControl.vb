@@ -105,6 +105,7 @@ Partial Public Class UpdateProductsXtraUserControl
 
             ' The tables are swapped for freshly fetched ones, so the columns and tables set up in
             ' Load do not survive the first load.
+            _dataSet.Relations.Clear()
             _dataSet.Tables.Clear()
 
             _dtSourceData = GetProject()

@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net.Forms
+Imports LORVAVEX.PROCNASA.BackgroundTask
 
 Namespace App
 
@@ -84,6 +85,28 @@ Namespace App
                         End Sub)
             Assert.Equal(ProjectManagerTests.Licence.SerialKey, serial)
             Assert.DoesNotContain("Object reference", Screens.Seen.First(Function(s) s.StartsWith("No fue posible consultar la informacion.")))
+        End Sub
+
+        <Fact>
+        Public Sub ProductUpdatesLoadAgainWhenThePageIsEnteredAgain()
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC300010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            wizard.WizardControl1.SelectedPage = wizard.WizardPage8
+                            Dim update = wizard.UpdateProductsXtraUserControl1, field = Function(name As String) update.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+                            Dim callBack = DirectCast(field("_backgroundCallBack").GetValue(update), CLS_BackgroundCallBack)
+                            Screens.PumpUntil(Function() Not callBack.ThreadToRun.IsAlive)
+                            ' Without SQL Server the load stops at the projects: the test gives it the tables it fetches, and its Draw joins them.
+                            Dim data = DirectCast(field("_dataSet").GetValue(update), DataSet)
+                            field("_dtSourceData").SetValue(update, data.Tables.Add("dtSource"))
+                            field("_dtSourceDetail").SetValue(update, data.Tables.Add("dtDetail"))
+                            data.Tables(0).Columns.Add("Serial") : data.Tables(1).Columns.Add("SerialProduct")
+                            callBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "Draw"})
+                            Screens.Seen.Clear()
+                            wizard.WizardControl1.SelectedPage = wizard.CompletionWizardPage2
+                            wizard.WizardControl1.SelectedPage = wizard.WizardPage8
+                            Screens.PumpUntil(Function() Not callBack.ThreadToRun.IsAlive)
+                        End Sub)
+            Assert.True(Screens.SawText("No fue posible consultar la informacion."), String.Join(" | ", Screens.Seen))
         End Sub
 
     End Class
