@@ -1,6 +1,7 @@
 // The AuditaNET satellite as Chk_Net installs it into a project: 002's CLS_AppExtAssemblyInfo lists this class and
 // creates it to install or uninstall the satellite; the books it creates are the ones its business classes describe,
-// and those of the SAT request, verification, download and daily CFDI DALs with the fields those DALs write and read.
+// and those of the SAT request, verification, download and daily CFDI, stored e.firma and ERP payment DALs with the fields
+// those DALs write and read.
 using System.Collections.Generic;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects;
@@ -41,7 +42,34 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core
                 Book(name, "LOC_REC_SAT", "Paquetes descargados del SAT", "IDSOLICITUD:TEXT", "RFCSOLICITANTE:TEXT", "IDPAQUETE:TEXT", "CODESTATUS:TEXT",
                     "MENSAJE:TEXT", "ESTATUSSATWS:INTEGER", "NOMBREZIP:TEXT", "RUTAZIP:TEXT"),
                 Book(name, CLS_SatCfdiDiario_DAL.BookName, "Diario de CFDI del SAT", "Fecha:TYPE_DATE", "TipoComprobante:INTEGER", "Cantidad:INTEGER",
-                    "MasQuinientos:BOOLEAN", "Estatus:INTEGER", "IdSolicitud:INTEGER", "Actualizado:TYPE_DATE")
+                    "MasQuinientos:BOOLEAN", "Estatus:INTEGER", "IdSolicitud:INTEGER", "Actualizado:TYPE_DATE"),
+                Book(name, DataLayer.CLS_FielTemporal_DAL.BookName, "e.firma guardada", "RutaCertificado:TEXT", "RutaKey:TEXT", "RFC:TEXT",
+                    "ClavePrivada:TYPE_PASSWORD", "ValidoDe:TYPE_DATE", "ValidoHasta:TYPE_DATE", "CertificadoSat:TYPE_ATTACHEDFILE", "LlavePrivadaSat:TYPE_ATTACHEDFILE"),
+                Book(name, DataLayer.ERP.CLS_PagosERP_DAL.BookName, "Pagos del ERP", "Version:TEXT", "RFCEmisor:TEXT", "OrigenComprobante:TEXT",
+                    "TipoComprobante:TEXT", "NoDocumentoPago:TEXT", "SeriePago:TEXT", "FolioPago:TEXT", "UUIDPago:TEXT", "ClaveProveedor:TEXT", "RFCProveedor:TEXT",
+                    "RazonSocialProveedor:TEXT", "FechaPago:TYPE_DATE", "FormaPago:TEXT", "Moneda:TEXT", "TipoCambio:TYPE_NUMBER", "MontoPago:TYPE_NUMBER",
+                    "FechaRegistro:TYPE_DATE", "SerieFactura:TEXT", "FolioFactura:TEXT", "UUIDFactura:TEXT", "FechaFacturacion:TYPE_DATE", "MonedaDR:TEXT",
+                    "TipoCambioDR:TYPE_NUMBER", "Parcialidad:TEXT", "ImporteFactura:TYPE_NUMBER", "ImportePagado:TYPE_NUMBER", "SaldoFactura:TYPE_NUMBER",
+                    "Departamento:TEXT", "ReferenciaERP:TEXT", "has_error:BOOLEAN", "MetodoPago:TEXT", "Comentarios:TEXT", "IDBOOK:INTEGER",
+                    "LastEditedDate:TEXT", "LastEditedBy:TEXT", "Deleted:INTEGER", "Captured:INTEGER", "Activo:INTEGER"),
+                Book(name, DataLayer.ERP.CLS_PagoConciliado_DAL.BookName, "Pagos del ERP conciliados con el SAT", "IdPago:INTEGER", "NoDocumentoPago:TEXT",
+                    "RFCEmpresa:TEXT", "RFCEmpresaSAT:TEXT", "Clave:TEXT", "RFC:TEXT", "RazonSocial:TEXT", "FechaPago:TYPE_DATE", "FormaPago:TEXT", "Moneda:TEXT",
+                    "TipoComprobante:TEXT", "OrigenComprobante:TEXT", "TipoCambio:TYPE_NUMBER", "MontoPago:TYPE_NUMBER", "SeriePago:TEXT", "FolioPago:TEXT",
+                    "UUIDPago:TEXT", "RFCReceptorSAT:TEXT", "RFCEmisorSAT:TEXT", "NombreEmisorSAT:TEXT", "UUIDPagoSAT:TEXT", "FechaPagoSAT:TEXT",
+                    "FechaFacturacionSAT:TEXT", "FechaTimbradoSAT:TEXT", "MonedaSAT:TEXT", "TipoCambioSAT:TYPE_NUMBER", "MontoPagoSAT:TYPE_NUMBER",
+                    "ExisteSAT:BOOLEAN", "DatosCorrectos:BOOLEAN", "ExisteEmpresa:BOOLEAN", "Notificar:BOOLEAN", "CorreoProveedor:TEXT", "Plantillas:TEXT",
+                    "Mensajes:TEXT", "ErroresPago:TEXT", "Obligatorio:BOOLEAN", "EstatusPagoSAT:BOOLEAN", "EstatuspagoERPEnSAT:BOOLEAN", "SustitucionPago:BOOLEAN",
+                    "CambioEstatus:BOOLEAN", "PagoConciliadoManual:BOOLEAN", "IdPago:INTEGER:D", "NoDocumentoPago:TEXT:D", "IdCabecero:INTEGER:D",
+                    "SerieFactura:TEXT:D", "FolioFactura:TEXT:D", "UUIDFactura:TEXT:D", "MonedaDR:TEXT:D", "TipoCambioDR:TYPE_NUMBER:D", "MetodoPago:TEXT:D",
+                    "Parcialidad:TEXT:D", "Departamento:TEXT:D", "ReferenciaERP:TEXT:D", "FechaRegistro:TYPE_DATE:D", "FechaFacturacion:TYPE_DATE:D",
+                    "ImporteFactura:TYPE_NUMBER:D", "ImportePagado:TYPE_NUMBER:D", "SaldoFactura:TYPE_NUMBER:D", "Comentarios:TEXT:D", "UUIDFacturaSAT:TEXT:D",
+                    "MetodoPagoSAT:TEXT:D", "MonedaDRSAT:TEXT:D", "TipoCambioDRSAT:TYPE_NUMBER:D", "ImportePagadoSAT:TYPE_NUMBER:D",
+                    "ImporteFacturaSAT:TYPE_NUMBER:D", "DiferenciaFactura:TYPE_NUMBER:D", "DiferenciaPago:TYPE_NUMBER:D", "ExisteSAT:BOOLEAN:D",
+                    "DatosCorrectos:BOOLEAN:D", "ExisteEmpresa:BOOLEAN:D", "Existe:BOOLEAN:D", "Notificado:BOOLEAN:D", "Mensajes:TEXT:D", "Errores:TEXT:D",
+                    "MensajesDetalle:TEXT:D", "Obligatorio:BOOLEAN:D", "EstatusFacturaSAT:BOOLEAN:D", "EstatusFacturaERPEnSAT:BOOLEAN:D",
+                    "SustitucionFactura:BOOLEAN:D", "TipoError:TEXT:D", "FacturaConciliadoManual:BOOLEAN:D"),
+                Book(name, DataLayer.ERP.CLS_ConciliacionManualREP_DAL.BookName, "Conciliaciones manuales de complementos de pago", "NoDocumentoPago:TEXT",
+                    "UUID:TEXT", "Descripcion:TEXT", "MensajeAnterior:TEXT", "ErrorAnterior:TEXT", "Accion:TEXT", "Mensaje:TEXT:D", "Error:TEXT:D", "FacturaUUID:TEXT:D")
             };
         }
 

@@ -1,10 +1,19 @@
 // Test support for the jobs of 001: finds the test data, starts the SAT and Article 69 stand-ins (stubs/Servers)
-// in this process, and runs code in an application domain configured like the host (Data/Jobs.config).
+// in this process, runs code in an application domain configured like the host (Data/Jobs.config), and gives the books that
+// the satellite's install creates.
 using System;
+using System.Collections.Generic;
+using System.Data;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Reflection;
 using System.Threading;
+using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core;
+using LORVAVEX.PROCNASA;
+using LORVAVEX.PROCNASA.BusinessLayer;
+using LORVAVEX.PROCNASA.Classes;
 
 namespace AuditaNET.Tests.Jobs
 {
@@ -63,6 +72,26 @@ namespace AuditaNET.Tests.Jobs
             var domain = AppDomain.CreateDomain("AuditaNET.Jobs", null, setup);
             domain.SetData("DataFolder", DataFolder);
             return domain;
+        }
+
+        /// <summary>The book of that name in the list that the satellite's install (CLS_AuditaNETAssemblyStructure) creates.</summary>
+        public static CLS_BookStructure InstalledBook(string name)
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            GLOBAL.gUsuario = new CLS_USUARIO { Login = "admin" };
+            var books = (List<CLS_BookStructure>)typeof(CLS_AuditaNETAssemblyStructure).GetMethod("GetBooksStructure", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(new CLS_AuditaNETAssemblyStructure(), null);
+            return books.Single(b => b.Book.Name == name);
+        }
+
+        /// <summary>An empty table with the columns of the book's header table as the eBook engine creates it: its key, then its header fields.</summary>
+        public static DataTable HeaderTable(CLS_BookStructure book)
+        {
+            var table = new DataTable(book.Book.HeaderTableName);
+            table.Columns.Add(LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.FieldNames.ID);
+            foreach (var field in book.Template.Fields.Where(f => f.SectionType != 'D'))
+                table.Columns.Add(field.FieldName);
+            return table;
         }
     }
 }

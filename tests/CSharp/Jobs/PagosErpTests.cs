@@ -1,7 +1,12 @@
 // ERP payment reconciliation: CLS_PagosERP_DAL.ConciliarPagos runs the reconciliation of CLS_PagoConciliado_DAL,
-// whose steps reach the callback; with no SQL Server here the stored procedure's call is where it stops.
+// whose steps reach the callback; with no SQL Server here the stored procedure's call is where it stops. A payment is
+// stored in the book PagosERP that the install creates, under the columns the DAL writes, reads and queries.
 using System;
 using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Text.RegularExpressions;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP;
 using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.BackgroundTask;
@@ -24,6 +29,27 @@ namespace AuditaNET.Tests.Jobs
 
             Assert.Equal(new[] { "Iniciando el proceso de conciliación...", "Verificar Datos Pagos SAT", "Conciliar Base de datos DATASET" }, steps);
             Assert.StartsWith("Hubo problemas al conciliar los pagos: Ocurrió un error al intentar conciliar pagos", error.Message);
+        }
+
+        [Fact]
+        public void APaymentIsReadAndQueriedByTheColumnsOfTheBookTheInstallCreates()
+        {
+            var table = JobsEnvironment.HeaderTable(JobsEnvironment.InstalledBook(CLS_PagosERP_DAL.BookName));
+            var row = table.Rows.Add(9);
+            row["NoDocumentoPago"] = "PAGO-1";
+            row["UUIDPago"] = "6f1c2a34-1b2c-4d5e-8f90-0a1b2c3d4e02";
+            row["MontoPago"] = "1160.5";
+            row["FechaPago"] = "2024-12-02";
+            row["has_error"] = "True";
+
+            var pago = new CLS_PagosERP_DAL().GetEntityObject(row);
+
+            Assert.Equal(new object[] { 9, "PAGO-1", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02", 1160.5, new DateTime(2024, 12, 2), true },
+                new object[] { pago.Id, pago.NoDocumentoPago, pago.UUIDPago, pago.MontoPago, pago.FechaPago, pago.HasError });
+            var queries = string.Join(" ", typeof(Resources).GetProperties(BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly)
+                .Where(p => p.Name.StartsWith("CLS_PagosERP_")).Select(p => (string)p.GetValue(null, null)));
+            Assert.Contains("FROM " + CLS_PagosERP_DAL.BookName + " P", queries);
+            Assert.All(Regex.Matches(queries, @"\b[PE]\.(\w+)").Cast<Match>(), column => Assert.True(table.Columns.Contains(column.Groups[1].Value), column.Value));
         }
     }
 }

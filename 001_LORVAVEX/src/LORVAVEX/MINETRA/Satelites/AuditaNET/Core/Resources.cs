@@ -104,7 +104,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core
 
         public static string CLS_PagosERP_Query_PagosERP_getAll_very_contains_err { get { return "AND (E.UUIDFactura = P.UUIDFactura"; } }
 
-        public static string CLS_PagosERP_Query_PagosERP_getAll_very_errors { get { return "OR ISNULL(P.HasError, 0) = 1)"; } }
+        public static string CLS_PagosERP_Query_PagosERP_getAll_very_errors { get { return "OR ISNULL(P.has_error, 0) = 1)"; } }
 
         public static string CLS_PagosERP_Query_PagosERP_getAll_very_errors_rows { get { return "OR (E.SerieFactura = P.SerieFactura AND E.FolioFactura = P.FolioFactura)"; } }
 

@@ -40,7 +40,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
         public const string CLS_PagosERP_SaldoFactura = CLS_PagosERPInfo.FieldNames.SaldoFactura;
         public const string CLS_PagosERP_Departamento = CLS_PagosERPInfo.FieldNames.Departamento;
         public const string CLS_PagosERP_ReferenciaERP = CLS_PagosERPInfo.FieldNames.ReferenciaERP;
-        public const string CLS_PagosERP_Error = CLS_PagosERPInfo.FieldNames.HasError;
+        public const string CLS_PagosERP_Error = "has_error";
         public const string CLS_PagosERP_MetodoPago = CLS_PagosERPInfo.FieldNames.MetodoPago;
         public const string CLS_PagosERP_Comentarios = CLS_PagosERPInfo.FieldNames.Comentarios;
 
