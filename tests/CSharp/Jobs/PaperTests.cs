@@ -7,14 +7,11 @@ using System.Linq;
 using System.Reflection;
 using LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer;
 using LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer;
-using LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer;
-using LORVAVEX.MINETRA.Satelites.AuditaNET.Core;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Paper;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.Paper;
 using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.BusinessLayer;
-using LORVAVEX.PROCNASA.Classes;
 using Xunit;
 
 namespace AuditaNET.Tests.Jobs
@@ -54,11 +51,7 @@ namespace AuditaNET.Tests.Jobs
         [Fact]
         public void InsertNamesTheInstalledMaestraSapTableAndColumnsWithTypesThatFit()
         {
-            GLOBAL.CONFIG = new CLS_Config99();
-            GLOBAL.gUsuario = new CLS_USUARIO { Login = "admin" };
-            var books = (List<CLS_BookStructure>)typeof(CLS_AuditaNETAssemblyStructure).GetMethod("GetBooksStructure", BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(new CLS_AuditaNETAssemblyStructure(), null);
-            var book = books.Single(b => b.Book.Name == CLS_Paper_DAL.BookName);
+            var book = JobsEnvironment.InstalledBook(CLS_Paper_DAL.BookName);
             var info = new CLS_Paper_Info { DocumentCode = "5100000123", ReceptionDate = new DateTime(2024, 12, 2), VendorNumber = "100234", VendorName = "Proveedor SA de CV",
                 VendorRFC = "BBB010101BBB", CfdiUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01", CfdiMontoTotal = 1160.50m, CfdiPaymentTerms = "Contado",
                 CfdiNumRegistroSAP = "1900000456", CfdiFechaRegistroSAP = new DateTime(2024, 12, 2), PaymentUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02",
