@@ -49,8 +49,8 @@ Namespace App
         End Sub
 
         <Fact>
-        Public Sub SuggestNamesReportsThatTheServerCannotBeReached()
-            Dim reachable As Boolean
+        Public Sub SuggestNamesAndCopyReportThatTheServerCannotBeReached()
+            Dim reachable As Boolean, suggested As String = Nothing
             Screens.Run(Sub()
                             Dim dialog As New xCNC210010 With {.LicenseInfo = ProjectManagerTests.Licence, .SourceProjectInfo = ProjectManagerTests.Project(), .LicenseServiceProxy = New CLS_LicenseServiceProxy}
                             dialog.GetNewProjectDefaultDatabase()
@@ -63,10 +63,16 @@ Namespace App
                             dialog.ctrlCreateProject.PasswordTextEdit.Text = "clave"
                             dialog.btnCopyDatabases.PerformClick()
                             Screens.Pump()
+                            suggested = String.Join(" | ", Screens.Seen) : Screens.Seen.Clear()
+                            Screens.Reply = DialogResult.Yes
+                            dialog.btnCopy.PerformClick()
+                            Screens.Pump()
                         End Sub)
             Assert.True(reachable)
+            Assert.Contains("Ocurrió un error: Snix_Connect", suggested)
+            Assert.DoesNotContain("es correcta", suggested)
             Assert.True(Screens.SawText("Ocurrió un error: Snix_Connect"), String.Join(" | ", Screens.Seen))
-            Assert.False(Screens.SawText("es correcta"))
+            Assert.DoesNotContain("xFrmProgress", Screens.Seen)
         End Sub
 
         <Fact>
