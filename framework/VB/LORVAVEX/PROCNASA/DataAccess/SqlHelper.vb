@@ -141,9 +141,12 @@ Namespace LORVAVEX.PROCNASA.DataAccess
             End Try
         End Function
 
-        ''' <summary>True when the database opens on the server with this login; otherwise the connection's error is thrown.</summary>
+        ''' <summary>
+        ''' True when the database opens on the server with this login; otherwise the connection's error is thrown.
+        ''' The check's connection is not pooled, so its failure does not fail the opens of the same string that follow.
+        ''' </summary>
         Public Shared Function VerifyDatabaseConnection(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String) As Boolean
-            Using oConnection As New SqlConnection(BuildSQLConnectionString(Server, User, Password, Database))
+            Using oConnection As New SqlConnection(New SqlConnectionStringBuilder(BuildSQLConnectionString(Server, User, Password, Database)) With {.Pooling = False}.ConnectionString)
                 oConnection.Open()
             End Using
             Return True
