@@ -1,5 +1,6 @@
 // Paper: a row of the MaestraSAP book, with the columns CLS_Paper_BAL defines for it, is read into CLS_Paper_Info;
-// the install creates that book, and a row's insert names its table and columns, with values that fit their types.
+// the install creates that book, and a row's insert names its table and columns, with values that fit their types;
+// a date the row does not have (a payment not made yet) goes as NULL.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -56,7 +57,7 @@ namespace AuditaNET.Tests.Jobs
                 VendorRFC = "BBB010101BBB", CfdiUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01", CfdiMontoTotal = 1160.50m, CfdiPaymentTerms = "Contado",
                 CfdiNumRegistroSAP = "1900000456", CfdiFechaRegistroSAP = new DateTime(2024, 12, 2), PaymentUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02",
                 PaymentMontoTotal = 1160.50m, PaymentNumRegistroSAP = "1500000789", PaymentFechaRegistroSAP = new DateTime(2024, 12, 9), InvoiceDocNum = "4711" };
-            var values = (List<CLS_FieldValues>)typeof(CLS_Paper_DAL).GetMethod("GetFieldValues", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(new CLS_Paper_DAL(), new object[] { info });
+            var values = FieldValues(info);
             var types = new Dictionary<SqlDbType, string> { { SqlDbType.NVarChar, "varchar" }, { SqlDbType.Decimal, "numeric" }, { SqlDbType.DateTime, "datetime" } };
 
             using (var command = CLS_BookSql.BuildInsert(book.Book.HeaderTableName, values, FieldNames.ID, true))
@@ -70,6 +71,28 @@ namespace AuditaNET.Tests.Jobs
                     Assert.True(!(value.Value is string) || ((string)value.Value).Length <= field.Length, field.FieldName);
                 }
             }
+        }
+
+        [Fact]
+        public void InsertOfAnInvoiceWithNoPaymentYetStoresNoPaymentDate()
+        {
+            var book = JobsEnvironment.InstalledBook(CLS_Paper_DAL.BookName);
+            var info = new CLS_Paper_Info { DocumentCode = "5100000124", ReceptionDate = new DateTime(2024, 12, 2), VendorRFC = "BBB010101BBB",
+                CfdiUUID = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E03", CfdiMontoTotal = 1160.50m, CfdiNumRegistroSAP = "1900000457", CfdiFechaRegistroSAP = new DateTime(2024, 12, 3) };
+            var values = FieldValues(info);
+
+            using (var command = CLS_BookSql.BuildInsert(book.Book.HeaderTableName, values, FieldNames.ID, true))
+            {
+                Func<string, object> value = name => command.Parameters["@p" + values.FindIndex(f => f.FieldName == name)].Value;
+                Assert.Equal(DBNull.Value, value(CLS_Paper_Info.FielNames.PaymentFechaRegistroSAP));
+                Assert.Equal(new DateTime(2024, 12, 3), value(CLS_Paper_Info.FielNames.CfdiFechaRegistroSAP));
+                Assert.Equal(1160.50m, value(CLS_Paper_Info.FielNames.CfdiMontoTotal));
+            }
+        }
+
+        private static List<CLS_FieldValues> FieldValues(CLS_Paper_Info info)
+        {
+            return (List<CLS_FieldValues>)typeof(CLS_Paper_DAL).GetMethod("GetFieldValues", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(new CLS_Paper_DAL(), new object[] { info });
         }
     }
 }

@@ -53,6 +53,12 @@ Namespace Framework
         End Sub
 
         <Fact>
+        Public Sub ADateValueOfDateTimeMinValueGoesAsNullAndAnyOtherAsItIs()
+            Assert.Equal(DBNull.Value, CLS_BookSql.ToParameter("@p", New CLS_FieldValues("c", DateTime.MinValue, ModEnums.FieldType.DateTime)).Value)
+            Assert.Equal(New DateTime(1753, 1, 1), CLS_BookSql.ToParameter("@p", New CLS_FieldValues("c", New DateTime(1753, 1, 1), ModEnums.FieldType.DateTime)).Value)
+        End Sub
+
+        <Fact>
         Public Sub ColumnNamesCannotBreakOutOfTheirBrackets()
             Assert.Equal("[a]]; DROP TABLE x;--]", CLS_BookSql.QuoteName("a]; DROP TABLE x;--"))
         End Sub

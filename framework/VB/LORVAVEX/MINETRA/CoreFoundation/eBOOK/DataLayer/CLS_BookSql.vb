@@ -18,7 +18,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
             Return "[" & Name.Trim().Trim("["c, "]"c).Replace("]", "]]") & "]"
         End Function
 
-        ''' <summary>El valor convertido al tipo SQL que indica su FieldType.</summary>
+        ''' <summary>El valor convertido al tipo SQL que indica su FieldType; una fecha DateTime.MinValue (sin fecha) va como NULL.</summary>
         Public Shared Function ToParameter(ByVal Name As String, ByVal Field As CLS_FieldValues) As SqlParameter
             Dim p As New SqlParameter(Name, DBNull.Value)
             Dim v As Object = Field.Value
@@ -34,6 +34,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer
                 Case ModEnums.FieldType.Date, ModEnums.FieldType.DateTime
                     p.SqlDbType = SqlDbType.DateTime
                     If Not String.IsNullOrWhiteSpace(s) Then p.Value = If(TypeOf v Is DateTime, v, DateTime.Parse(s, Globalization.CultureInfo.CurrentCulture))
+                    If DateTime.MinValue.Equals(p.Value) Then p.Value = DBNull.Value
                 Case ModEnums.FieldType.TrueFalse
                     p.SqlDbType = SqlDbType.Bit
                     If Not String.IsNullOrWhiteSpace(s) Then
