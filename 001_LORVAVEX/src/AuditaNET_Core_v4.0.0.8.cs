@@ -251,7 +251,7 @@ internal sealed class UserBranchStore {
                 fields.Add(new LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_FieldValues(idField, info.Id.ToString(), LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.Numeric));
                 fields.Add(new LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_FieldValues(StringLookup.wk(996496538), info.Usuario, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.String));
                 fields.Add(new LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.CLS_FieldValues(StringLookup.wk(996436373), info.Sucursal, LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.String));
-                return LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.UpdateinBook(StringLookup.wk(996496838), fields, details, info.Id);
+                return LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.Functions.UpdateinBook(StringLookup.wk(996496838), fields, details, info.Id, GetConnectionString());
             }
             throw new System.Exception(StringLookup.wk(996657080));
         } catch (System.Exception ex) {
