@@ -137,6 +137,7 @@ internal sealed class BalanzaRepository {
                         itemValues.Add(new CLS_FieldValues("[373]", item.Haber, ModEnums.FieldType.INT));
                         itemValues.Add(new CLS_FieldValues("[384]", item.Debe, ModEnums.FieldType.INT));
                         itemValues.Add(new CLS_FieldValues("[843]", item.NumCta, ModEnums.FieldType.RFC));
+                        _itemInfo.Add(itemValues);
                     }
                 }
 
