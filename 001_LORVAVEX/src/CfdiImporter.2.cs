@@ -332,6 +332,7 @@ internal sealed partial class CfdiImporter
                             }
 
                             logInfo = new LogInfo();
+                            master = null;
                             IoXmlBAL ioXml = new IoXmlBAL { FacturakInfo = companyInfo, GralConfig = generalConfig, AgrupacionesList = groupings, CompanyList = companies };
 
                             if (ioXml.IsValid(file))
@@ -614,6 +615,10 @@ internal sealed partial class CfdiImporter
                                         utilImport.ReadXML(master.XML, 0);
                                     }
                                 }
+                            }
+                            else
+                            {
+                                throw new Exception("El archivo XML no es válido");
                             }
                         }
                         catch (Exception ex)
