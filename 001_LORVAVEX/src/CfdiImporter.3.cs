@@ -90,8 +90,8 @@ internal sealed partial class CfdiImporter {
                 List<string> invoiceList = new List<string>();
                 downloadList = new List<string[]>();
                 DataTable courtesyRows = satProcessDAL.GetDownloadedCFDIs(this.companyId, (int)tipoCFDI, this.downloadBatch);
-                recordCount = courtesyRows.Rows.Count;
-                if (courtesyRows.Rows.Count > 0) {
+                recordCount = courtesyRows != null ? courtesyRows.Rows.Count : 0;
+                if (courtesyRows != null && courtesyRows.Rows.Count > 0) {
                     foreach (DataRow courtesyInvoice in courtesyRows.Rows) {
                         invoiceList.Add(string.Format("{0}\\{1}.xml", directoryInfo.FullName, courtesyInvoice["UUID"].ToString()));
                         if ((bool)courtesyInvoice["IsCourtesy"]) {
@@ -114,6 +114,7 @@ internal sealed partial class CfdiImporter {
                             throw new Exception("Archivo no encontrado");
                         }
                         objBitacoraINFO = new CLS_BitacoraInfo();
+                        gMaestraINFO = null;
                         CLS_IoXML_BAL = new CLS_IoXML_BAL {
                             FacturakInfo = companiaInfo,
                             GralConfig = generalConfig,
@@ -300,6 +301,8 @@ internal sealed partial class CfdiImporter {
                                     this.utilImport.ReadXML(gMaestraINFO.XML, 0);
                                 }
                             }
+                        } else {
+                            throw new Exception("Archivo XML no válido");
                         }
                     } catch (Exception exc) {
                         errorMessage = Funciones.sqlEscape(Funciones.StringLimit(exc.Message, 100, "..."));
