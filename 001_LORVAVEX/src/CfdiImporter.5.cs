@@ -226,6 +226,7 @@ internal sealed partial class CfdiImporter
 				satProcess.BooksList.Add(CreateSatBooks(addendaNum_Table, StringLookup.wk(996426103)));
 				satProcess.BooksList.Add(CreateSatBooks(ValesDespensa_Table, StringLookup.wk(996416179)));
 				satProcess.BooksList.Add(CreateSatBooks(ValesDespensa_Det_Table, StringLookup.wk(996498795)));
+				satProcess.BooksList.Add(CreateSatBooks(EstadoDeCuentaCombustible_Table, StringLookup.wk(996498683)));
 
 				satProcess.IdMaestra = 0;
 				satProcess.IdComprobante = 0;
@@ -280,6 +281,7 @@ internal sealed partial class CfdiImporter
 							throw new Exception(StringLookup.wk(996499151));
 						}
 						bitacora_Info = new CLS_BitacoraInfo();
+						maestra_Info = null;
 
 						CLS_IoXML_BAL xml = new CLS_IoXML_BAL
 						{
@@ -691,6 +693,10 @@ internal sealed partial class CfdiImporter
 							{
 							}
 						}
+						else
+						{
+							throw new Exception("El archivo XML no es válido");
+						}
 					}
 					catch (Exception ex)
 					{
@@ -777,6 +783,11 @@ internal sealed partial class CfdiImporter
 				}
 
 				msm = xmlsNames.Count > 0 ? satProcess.InsertBooksSAT() : string.Empty;
+				if (!string.IsNullOrEmpty(msm))
+				{
+					errorMessage = msm;
+					msm = string.Empty;
+				}
 
 				#region Actualiza Libros Adicionales
 				try
