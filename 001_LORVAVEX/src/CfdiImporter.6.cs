@@ -31,7 +31,6 @@ internal sealed partial class CfdiImporter
         string paymentSaveResult, payroll12SaveResult, payrollSaveResult, errorFolder;
         string xmlPath = filePath;
         options = this.PromptForImportOptions(StringLookup.wk(996483466));
-        options = this.PromptForImportOptions(string.Empty);
         if (string.IsNullOrEmpty(options))
         {
             return;
@@ -144,6 +143,7 @@ internal sealed partial class CfdiImporter
                                 }
                                 catch
                                 {
+                                    throw;
                                 }
                                 masterInfo = xmlBal.GetXMLInfo(masterInfo, comprobante32, logEntry);
                                 xmlBal.SetImpuestoISH(ref masterInfo, comprobante32);
