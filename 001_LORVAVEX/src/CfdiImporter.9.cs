@@ -162,6 +162,7 @@ internal sealed partial class CfdiImporter
                         AdvanceProgress();
 
                         bitacoraInfo = new CLS_BitacoraInfo();
+                        gMaestraInfo = null;
 
                         CLS_IoXML_BAL IoXML_BAL = new CLS_IoXML_BAL()
                         {
@@ -424,6 +425,10 @@ internal sealed partial class CfdiImporter
                             //Registrar en la bitacora General de facturas timbradas
                             UpsertRow(currentUuid, "Leido con Éxito", true);
                         }
+                        else
+                        {
+                            throw new Exception("El archivo XML no es válido.");
+                        }
                     }
                     catch (Exception ex)
                     {
@@ -467,7 +472,7 @@ internal sealed partial class CfdiImporter
 
                             if (!string.IsNullOrEmpty(error))
                             {
-                                UpsertRow(currentUuid, errorMessage, error == "noerror");
+                                UpsertRow(currentUuid, error, error == "noerror");
                             }
                         }
                         else
