@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects;
 using System.Data;
@@ -115,6 +116,7 @@ internal sealed class ErpCsvImporter
                 DataRow localRow;
                 DT = SqlHelper.ExecuteDatatable(string.Format("SELECT TOP 0  * FROM {0}", _TableName), GetConnectionString());
                 String nameFile = "";
+                List<string> loadedFiles = new List<string>();
                 foreach (var item in Directory.GetFiles(Funciones.mod_path_(path), "*.csv"))
                 {
                     try
@@ -150,15 +152,7 @@ internal sealed class ErpCsvImporter
                             }
                         }
 
-                        nameFile = System.IO.Path.GetFileName(item);
-
-                        if (!Directory.Exists(loadedFolder))
-                        {
-                            Directory.CreateDirectory(loadedFolder);
-                        }
-
-                        if (File.Exists(System.IO.Path.Combine(loadedFolder, nameFile))) { File.Delete(System.IO.Path.Combine(loadedFolder, nameFile)); }
-                        File.Move(item, System.IO.Path.Combine(loadedFolder, nameFile));
+                        loadedFiles.Add(item);
                     }
                     catch
                     {
@@ -182,6 +176,23 @@ internal sealed class ErpCsvImporter
                     if (DT.Rows.Count > 0)
                     {
                         BulkCopy(DT, _TableName);
+                    }
+
+                    foreach (var loaded in loadedFiles)
+                    {
+                        nameFile = System.IO.Path.GetFileName(loaded);
+
+                        if (!Directory.Exists(loadedFolder))
+                        {
+                            Directory.CreateDirectory(loadedFolder);
+                        }
+
+                        if (File.Exists(System.IO.Path.Combine(loadedFolder, nameFile))) { File.Delete(System.IO.Path.Combine(loadedFolder, nameFile)); }
+                        File.Move(loaded, System.IO.Path.Combine(loadedFolder, nameFile));
+                    }
+
+                    if (DT.Rows.Count > 0)
+                    {
                         ActualizaColumnasSat();
 
                     }
