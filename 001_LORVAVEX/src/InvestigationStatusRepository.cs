@@ -228,7 +228,7 @@ sealed internal class InvestigationStatusRepository
 
             if (!string.IsNullOrEmpty(vfHistorialEstatusInvestigacionArticulo69_TableName))
             {
-                return Convert.ToInt32(LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(String.Format("SELECT Count(*) FROM {0} WHERE RFC ='{1}'", vfHistorialEstatusInvestigacionArticulo69_TableName, id), GetConnectionString()));
+                return Convert.ToInt32(LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(String.Format("SELECT Count(*) FROM {0} WHERE NUM_DOC = {1}", vfHistorialEstatusInvestigacionArticulo69_TableName, id), GetConnectionString()));
             }
 
             return int.MinValue;
