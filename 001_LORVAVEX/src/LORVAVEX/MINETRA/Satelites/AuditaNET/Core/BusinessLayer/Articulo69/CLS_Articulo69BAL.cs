@@ -363,6 +363,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Articulo69
 
             dtListaRFCs = CreateListaRFCsSucursalesTableStructure();
             CreateSucursalesTableStructure();
+            dsListaRFCxlsMail.Tables.Clear();
+            dsListaRFCs2019XLSMail.Tables.Clear();
+            dtListaRFCsSucursales.Clear();
             try
             {
                 //Read Previus Secondary company 
@@ -551,7 +554,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Articulo69
                     throw new Exception(String.Format(StringLookup.wk(996436532), StringLookup.wk(996436491)));
 
                 DataSet dsResult = new DataSet();
-                dsResult.Tables.Add(dtResult);
+                dsResult.Tables.Add(dtResult.Copy());
 
                 String sTempPath = Path.Combine(Environment.CurrentDirectory, StringLookup.wk(996436931));
                 if (!Directory.Exists(sTempPath))
@@ -755,6 +758,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Articulo69
                     if (ListaNegraFull.Tables.Contains(StringLookup.wk(996439041)))
                     {
                         ListaNegraFull.Tables.Remove(StringLookup.wk(996439041));
+                    }
+                    if (ListaNegraFull.Tables.Contains(StringLookup.wk(996439072)))
+                    {
+                        ListaNegraFull.Tables.Remove(StringLookup.wk(996439072));
                     }
 
                     dtListaRFCsPdfMail.TableName = StringLookup.wk(996439090);
