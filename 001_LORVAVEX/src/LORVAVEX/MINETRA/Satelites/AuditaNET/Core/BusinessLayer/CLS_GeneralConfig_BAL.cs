@@ -423,7 +423,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
             field.Description = "Subtipo de Póliza";
             field.FieldName = "SUBTIPO_POLIZA_P";
             field.FieldType = "List";
-            field.isPassword = true;
             field.Hide = false;
             field.Length = 250;
             field.Letter = string.Empty;
@@ -469,6 +468,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
             field.Description = "email_pass";
             field.FieldName = "email_pass";
             field.FieldType = "Text";
+            field.isPassword = true;
             field.Hide = false;
             field.Length = 250;
             field.Letter = string.Empty;
