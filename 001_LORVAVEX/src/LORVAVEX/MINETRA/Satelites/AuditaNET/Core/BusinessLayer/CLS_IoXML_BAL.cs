@@ -252,7 +252,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Emisor"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cce:Emisor"))
                             {
                                 var emisor = new CLS_EmisorSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
@@ -772,7 +772,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                     foreach (XmlElement element in comprobante.Complemento.Any)
                     {
                         compNom = element.Prefix;
-                        if (!compnamespaces.Contains(compNom))
+                        if (compnamespaces.Contains(compNom) || compNom == string.Empty)
                         {
                             if (compNom != string.Empty)
                             {
@@ -931,7 +931,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                             impuestoInfo.Retenciones = new List<MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_Retencion>();
                                             foreach (XmlNode nodeRetenciones in nodeImpuestos.ChildNodes)
                                             {
-                                                if (nodeImpuestos.Name == compNom + "RetencionesP")
+                                                if (nodeRetenciones.Name == compNom + "RetencionesP")
                                                 {
                                                     CLS_RetencionSATInfo retencionInfo = new CLS_RetencionSATInfo();
                                                     foreach (XmlAttribute retencionDatos in nodeRetenciones.Attributes)
@@ -973,7 +973,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                             impuestoInfo.Traslados = new List<MINETRA.Satelites.Zalrevik.Core.EntityObjects.CLS_Traslado>();
                                             foreach (XmlNode nodeTraslados in nodeImpuestos.ChildNodes)
                                             {
-                                                if (nodeImpuestos.Name == compNom + "TrasladosP")
+                                                if (nodeTraslados.Name == compNom + "TrasladosP")
                                                 {
                                                     CLS_TrasladoSATInfo trasladoInfo = new CLS_TrasladoSATInfo();
                                                     foreach (XmlAttribute trasladoDatos in nodeTraslados.Attributes)
@@ -1658,7 +1658,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                 comProb.IdgMaestra = 0;
                 if (Comprobante.Impuestos.Traslados.Count > 0)
                 {
-                    comProb.Iva = Convert.ToDouble(Comprobante.Impuestos.Traslados[0].Importe);
+                    comProb.Iva = 0;
+                    foreach (var impuestoTras in Comprobante.Impuestos.Traslados)
+                    {
+                        if (impuestoTras.Impuesto.ToString() == EVRERA.ContabilidadElectronica.Core.Resources.ContabilidadElectronica._11.CatalogoSAT.ComprobanteImpuestosTraslado.Iva)
+                        {
+                            comProb.Iva += Convert.ToDouble(impuestoTras.Importe);
+                        }
+                    }
                 }
                 comProb.NoCertificadoSAT = ds.Tables[Resources.Language.TFD].Rows[0][Resources.Language.TFD_NO_CERTIFICADO_SAT].ToString();
                 comProb.Confirmacion = Comprobante.Confirmacion;
@@ -1935,7 +1942,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                 comProb.IdgMaestra = 0;
                 if (Comprobante.Impuestos.Traslados.Count > 0)
                 {
-                    comProb.Iva = Convert.ToDouble(Comprobante.Impuestos.Traslados[0].importe);
+                    comProb.Iva = 0;
+                    foreach (var impuestoTras in Comprobante.Impuestos.Traslados)
+                    {
+                        if (impuestoTras.impuesto == MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2.ComprobanteImpuestosTrasladoImpuesto.IVA)
+                        {
+                            comProb.Iva += Convert.ToDouble(impuestoTras.importe);
+                        }
+                    }
                 }
                 comProb.NoCertificadoSAT = ds.Tables[Resources.Language.TFD].Rows[0][Resources.Language.TFD_NO_CERTIFICADO_SAT].ToString();
                 comProb.ReceptorCalle = Comprobante.Receptor.Domicilio.calle;
