@@ -71,7 +71,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                         SectionType = 'I',
                         VariableName = "RC15a"
                     });
-                    aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "RC15a");
+                    aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "=");
                     aux.ModifiedQuery = true;
                     IntParaRetorno = aux.Save();
                 }
@@ -431,7 +431,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                         SectionType = 'I',
                         VariableName = "RC15a"
                     });
-                    aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "RC15a");
+                    aux.FilterSelection = string.Format("({0} {2} 1 AND ({1} {2} 1))", "C38i", "RCN37", "=");
                     aux.ModifiedQuery = true;
                     IntParaRetorno = aux.Save();
                 }
