@@ -1671,7 +1671,7 @@ order by [Monto] desc";
                 "FACT02_COM_0");
 
             query = query.Replace(
-                "from PrefixAuditoria", "from " + fact02SS);
+                "from " + fact02, "from " + fact02SS);
 
             #region Reporte
             CLS_ReportBAL bll_Report = new CLS_ReportBAL();
@@ -2184,8 +2184,8 @@ order by [Monto] desc";
             x = x.Replace(@"NOC_FACT_0", noc_fact_0);
             x = x.Replace(@"FACT02_COM_0", fact02_COM_0);
             x = x.Replace(@"FACT02_0", fact02_0);
-            x = x.Replace(@"FACT01_0", fact01_0);
             x = x.Replace(@"NOC_FACT01_0", noc_fact01_0);
+            x = x.Replace(@"FACT01_0", fact01_0);
             x = x.Replace(@"NCRED01_0", ncred01_0);
             x = x.Replace(@"RET01_0", retPaper01_0);
             x = x.Replace(@"NCREDPAG01_0", ncred02_0);
@@ -2601,7 +2601,7 @@ order by [Monto] desc";
             var fact02_0 = dal_Maestra.GetHeaderTableName(CLS_Fact02_0_Info.NameEntity);
             var noc_fact_0 = dal_Maestra.GetHeaderTableName(CLS_Noc_Fact_0_Info.NameEntity);
 
-            string query = Resources.rpt_aud_DevolucionIVASAT.Replace("Ret01_0", ret01_0).Replace("Fact01_0", fact01_0).Replace("Noc_Fact01_0", noc_fact01_0).Replace("Fact02_0", fact02_0).Replace("Noc_Fact_0", noc_fact_0);
+            string query = Resources.rpt_aud_DevolucionIVASAT.Replace("Ret01_0", ret01_0).Replace("Noc_Fact01_0", noc_fact01_0).Replace("Fact01_0", fact01_0).Replace("Fact02_0", fact02_0).Replace("Noc_Fact_0", noc_fact_0);
             #region Reporte
             CLS_ReportBAL bll_Report = new CLS_ReportBAL();
             var reportKey = "AuditaNet_Reporte_Devolucion_IVA_SAT";
