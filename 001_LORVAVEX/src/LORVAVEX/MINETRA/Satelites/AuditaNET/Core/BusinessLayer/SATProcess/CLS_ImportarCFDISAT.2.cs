@@ -277,7 +277,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                     else
                         IndicadorTerminado = 0;
 
-                    if (FilesList.Rows.Count > 0)
+                    if (FilesList != null && FilesList.Rows.Count > 0)
                     {
 
                         foreach (DataRow FilesRow in FilesList.Rows)
@@ -739,6 +739,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                     UtilImport.ImportEmployeeConcept))
                                     UtilImport.ReadXML(MaestraInfoSAT.XML, 0);
                             }
+                            else
+                                throw new Exception("El archivo XML no es válido");
                         }
                         catch (Exception ex)
                         {
