@@ -138,7 +138,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
             {
                 string FecField = string.Empty;
                 string nomTable = gMaestraDAl.GetHeaderTableName("gMaestraSAT");
-                if (ConfGeneralInfo.TipoFecha == "Fecha de Facturacion")
+                if (ConfGeneralInfo.TipoFecha == "Fecha de Facturación")
                     FecField = "FechaFacturacionSAT";
                 else
                     FecField = "FechaTimbradoSAT";
@@ -247,7 +247,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
             }
             catch (Exception ex)
             {
-
+                throw new Exception(String.Format("UpdatagMaestraCancelado: {0}", ex.Message));
             }
         }
 
