@@ -211,6 +211,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess {
                     SATProcess.BooksList.Add(AddDTToProcess(myOverwriteSchema_CFDIAddenda, "AddendaNumOrdenSAT"));
                     SATProcess.BooksList.Add(AddDTToProcess(myOverwriteSchema_ValeAddenda, "ValesDeDespensaSAT"));
                     SATProcess.BooksList.Add(AddDTToProcess(myOverwriteSchema_ValeDETAddenda, "ValesDeDespensaSATDET"));
+                    SATProcess.BooksList.Add(AddDTToProcess(myOverwriteSchema_EstadoCuentaAddenda, "EstadoDeCuentaCombustibleSAT"));
 
                     SATProcess.IdMaestra = 0;
                     SATProcess.IdComprobante = 0;
@@ -607,6 +608,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess {
                                 }
                                 catch (Exception) { }
                             }
+                            else
+                                throw new Exception("El archivo XML no es válido");
                         }
                         #region errorshandling
                         catch (Exception iexc)
@@ -701,6 +704,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess {
 
                     if (dbMessage == "")
                     {
+                        break;
+                    }
+                    else
+                    {
+                        ErrorMssg = string.Format("ImportXMLSAT_Overwrite:{0}", dbMessage);
                         break;
                     }
                 }
