@@ -306,6 +306,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                             IncrementProgress();
 
                             bitacoraInfo = new CLS_BitacoraInfo();
+                            gMaestraInfo = null;
                             CLS_IoXML_BAL oCLS_IoXML_BAL = new CLS_IoXML_BAL();
                             oCLS_IoXML_BAL.FacturakInfo = facturakInfo;
                             oCLS_IoXML_BAL.GralConfig = ConfGeneralInfo;
@@ -688,6 +689,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                 if (!string.IsNullOrEmpty(gMaestraInfo.XML) && (UtilImport.ImportClient || UtilImport.ImportProduct || UtilImport.ImportSupplier || UtilImport.ImportSupplierProduct || UtilImport.ImportEmployee || UtilImport.ImportEmployeeConcept)) UtilImport.ReadXML(gMaestraInfo.XML, 0);
 
                                 importattionResultOk.Add(UUIDActivo);
+                            }
+                            else
+                            {
+                                throw new Exception("El XML no es válido.");
                             }
 
                             #endregion
