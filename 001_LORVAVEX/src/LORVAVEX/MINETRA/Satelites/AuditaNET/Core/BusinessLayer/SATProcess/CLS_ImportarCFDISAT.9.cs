@@ -186,6 +186,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                             this.IncrementProgress();
 
                             Bitacora = new Zalrevik.Core.EntityObjects.CLS_BitacoraInfo();
+                            MaestraInfo = null;
 
                             //  CFDI valido
                             CLS_IoXML_BAL ioFactura = new CLS_IoXML_BAL() { FacturakInfo = DatosEmisor, GralConfig = ConfGeneralInfo, AgrupacionesList = agrupaciones, CompanyList = CompeComercialList };
@@ -490,6 +491,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
 
                                 SetResultToImported(UUIDActivo, "OK", true);
                             }
+                            else
+                            {
+                                throw new Exception("El XML no es válido.");
+                            }
                         }
                         catch (Exception ex)
                         {
@@ -523,7 +528,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                     ErrorMssg = string.Format("{0} [{1}]", ErrorMssg, newFile);
 
                                 if (!string.IsNullOrEmpty(ErrorMssg))
-                                    SetResultToImported(this.UUIDActivo, this.ErrorMssg, ErrorMssg == "El comprobante ya existe");
+                                    SetResultToImported(this.UUIDActivo, ErrorMssg, ErrorMssg == "El comprobante ya existe");
                             }
                             else
                                 SetResultToImported(UUIDActivo, ErrorMssg, false);
