@@ -123,7 +123,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
             try
             {
                 CLS_gMaestraSAT_BAL mFacturaEmitidaBAL = new CLS_gMaestraSAT_BAL();
-                var mFacturaEmitidaDAL = new CLS_gMaestraSAT_DAL();
+                var mFacturaEmitidaDAL = new CLS_gMaestraSAT_DAL { ConnectionString = _ConnectionString };
                 var Config = _configBAL.GetGeneralConfigInfo();
                 var Path1 = Config.FolderFacturasEmitidas == StringLookup.wk(996496258) ? System.Environment.CurrentDirectory + StringLookup.wk(996496219) + Config.FolderFacturasEmitidas + StringLookup.wk(996496219) + SesionId + StringLookup.wk(996496219) :
                 Config.FolderFacturasEmitidas + StringLookup.wk(996496219) + SesionId + StringLookup.wk(996496219);
@@ -167,7 +167,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                     {
                         cfdis = 0;
                     }
-                    if (CFDIsLocal.Rows.Count > 0)
+                    if (CFDIsLocal != null && CFDIsLocal.Rows.Count > 0)
                     {
                         foreach (DataRow item in CFDIsLocal.Rows)
                         {
@@ -734,9 +734,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
         }
         public string ImportBooksAdicionales(DataSet _dsAditionals, string ConnectionString)
         {
+            string _strError = string.Empty;
             try
             {
-                string _strError = string.Empty;
 
                 if (_dsAditionals != null && _dsAditionals.Tables != null && _dsAditionals.Tables.Count > 0 && _dsAditionals.Tables[StringLookup.wk(996486111)] != null)
                 {
@@ -781,12 +781,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
 
                 return _strError;
             }
-            catch
+            catch (Exception ex)
             {
-
+                _strError += string.Format(StringLookup.wk(996486013), ex.Message);
             }
 
-            return string.Empty;
+            return _strError;
         }
 
         private void MapeaCamposPersonalizados(string Book, string TableName, ref DataSet _dsImport, ref SqlConnection Connection)
