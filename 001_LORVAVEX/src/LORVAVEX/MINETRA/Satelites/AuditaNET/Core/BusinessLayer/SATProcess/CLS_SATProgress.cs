@@ -246,6 +246,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
         {
             try
             {
+                if (mvarTimer == null)
+                {
+                    mvarTimer_Tick(null, null);
+                }
                 if (mvarTotalCounter > 0)
                 {
 
@@ -297,6 +301,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
         {
             try
             {
+                if (mvarTimer == null)
+                {
+                    mvarTimer_Tick(null, null);
+                }
                 if (mvarTotalCounter > 0 && mvarTOTALPercent < 100)
                 {
                     mvarTOTALPercent += 100 / mvarTotalCounter;
