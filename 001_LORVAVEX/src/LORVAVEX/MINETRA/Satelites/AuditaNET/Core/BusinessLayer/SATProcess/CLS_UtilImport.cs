@@ -301,7 +301,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                         /**SE CREA ESTRUCTURA PARA INSERT DE DATOS A LA TABLA**/
                         GetTemplateFields(cfdi["Book"].ToString(), cfdi["Table_Name"].ToString(), ref tratsaction);
                         /**SE PROCEDE A INSERTAR LOS DATOS OBTENIDOS EN EL CFDI**/
-                        string start = CLS_SATProcess_DAL.InsertTable(GetTemplateFields(cfdi["Book"].ToString()), cfdi["Table_Name"].ToString(), ref tratsaction);
+                        string start = CLS_SATProcess_DAL.InsertTable(GetTemplateFields(cfdi["Book"].ToString()), string.Format("[{0}]", cfdi["Table_Name"].ToString()), ref tratsaction);
                         if (string.IsNullOrEmpty(start))
                         {
                             dt = SqlHelper.ExecuteDatatable(string.Format(@"EXEC [csp_UTILIDADES_IMPORTAR_DATOS] '{0}','{1}','{2}','{3}','{4}','{5}','{6}'"
@@ -1109,7 +1109,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                 }
             }
 
-            SqlHelper.ExecuteNonQuery(string.Format(@"CREATE TABLE {0}({1})"
+            SqlHelper.ExecuteNonQuery(string.Format(@"CREATE TABLE [{0}]({1})"
                                         , Table_Name
                                         , string.Join(",", strinsertSQL)
                                         ), _strConnection, null, 0);
