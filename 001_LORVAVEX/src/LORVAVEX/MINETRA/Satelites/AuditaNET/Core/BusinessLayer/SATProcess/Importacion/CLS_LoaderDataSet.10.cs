@@ -34,16 +34,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             rowComplemento[nameof(DataBase.CLN.FORMAPAGO)] = Comprobante.formaDePago;
             rowComplemento[nameof(DataBase.CLN.TAXID)] = Comprobante.Receptor.rfc;
             rowComplemento[nameof(DataBase.CLN.BUSINESSNAME)] = Comprobante.Receptor.nombre;
-            rowComplemento[nameof(DataBase.CLN.STREET)] = Comprobante.Receptor.Domicilio.calle;
-            rowComplemento[nameof(DataBase.CLN.EXTERIORNUMBER)] = Comprobante.Receptor.Domicilio.noExterior;
-            rowComplemento[nameof(DataBase.CLN.INTERIORNUMBER)] = Comprobante.Receptor.Domicilio.noInterior;
-            rowComplemento[nameof(DataBase.CLN.REFERENCNUMBER)] = Comprobante.Receptor.Domicilio.referencia;
-            rowComplemento[nameof(DataBase.CLN.COLONY)] = Comprobante.Receptor.Domicilio.colonia;
-            rowComplemento[nameof(DataBase.CLN.LOCALITY)] = Comprobante.Receptor.Domicilio.localidad;
-            rowComplemento[nameof(DataBase.CLN.CITY)] = Comprobante.Receptor.Domicilio.municipio;
-            rowComplemento[nameof(DataBase.CLN.STATE)] = Comprobante.Receptor.Domicilio.estado;
-            rowComplemento[nameof(DataBase.CLN.COUNTRY)] = Comprobante.Receptor.Domicilio.pais;
-            rowComplemento[nameof(DataBase.CLN.POSTALCODE)] = Comprobante.Receptor.Domicilio.codigoPostal;
+            rowComplemento[nameof(DataBase.CLN.STREET)] = Comprobante.Receptor.Domicilio?.calle;
+            rowComplemento[nameof(DataBase.CLN.EXTERIORNUMBER)] = Comprobante.Receptor.Domicilio?.noExterior;
+            rowComplemento[nameof(DataBase.CLN.INTERIORNUMBER)] = Comprobante.Receptor.Domicilio?.noInterior;
+            rowComplemento[nameof(DataBase.CLN.REFERENCNUMBER)] = Comprobante.Receptor.Domicilio?.referencia;
+            rowComplemento[nameof(DataBase.CLN.COLONY)] = Comprobante.Receptor.Domicilio?.colonia;
+            rowComplemento[nameof(DataBase.CLN.LOCALITY)] = Comprobante.Receptor.Domicilio?.localidad;
+            rowComplemento[nameof(DataBase.CLN.CITY)] = Comprobante.Receptor.Domicilio?.municipio;
+            rowComplemento[nameof(DataBase.CLN.STATE)] = Comprobante.Receptor.Domicilio?.estado;
+            rowComplemento[nameof(DataBase.CLN.COUNTRY)] = Comprobante.Receptor.Domicilio?.pais;
+            rowComplemento[nameof(DataBase.CLN.POSTALCODE)] = Comprobante.Receptor.Domicilio?.codigoPostal;
             rowComplemento[nameof(DataBase.CLN.OUTGOING)] = DBNull.Value;
             rowComplemento[nameof(DataBase.CLN.AMOUNT)] = totalPercepcionesExentas + totalPercepcionesGravadas;
             rowComplemento[nameof(DataBase.CLN.PERCENTAGENR)] = DBNull.Value;
@@ -447,9 +447,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                                     dt.Rows.Add(_dtRow);
                                 }
                             }
+                        }
                             if (row.Percepciones.JubilacionPensionRetiro != null)
                             {
-                                _dtRow = dt.NewRow();
+                                DataRow _dtRow = dt.NewRow();
                                 _dtRow = this.FillPayrollDataRow(Comprobante, row, dt.NewRow(), UUID);
                                 _dtRow[nameof(DataBase.CLN.BOOK)] = CResources.JubilacionPensionRetiro;
                                 _dtRow[nameof(DataBase.CLN.TOTALUNAEXHIBICION)] = row.Percepciones.JubilacionPensionRetiro.TotalUnaExhibicion == decimal.Zero ? decimal.Zero : row.Percepciones.JubilacionPensionRetiro.TotalUnaExhibicion;
@@ -461,7 +462,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             }
                             if (row.Percepciones.SeparacionIndemnizacion != null)
                             {
-                                _dtRow = dt.NewRow();
+                                DataRow _dtRow = dt.NewRow();
                                 _dtRow = this.FillPayrollDataRow(Comprobante, row, dt.NewRow(), UUID);
                                 _dtRow[nameof(DataBase.CLN.BOOK)] = CResources.SeparacionIndemnizacion;
                                 _dtRow[nameof(DataBase.CLN.TOTALPAGADO)] = row.Percepciones.SeparacionIndemnizacion.TotalPagado == decimal.Zero ? decimal.Zero : row.Percepciones.SeparacionIndemnizacion.TotalPagado;
@@ -471,7 +472,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                                 _dtRow[nameof(DataBase.CLN.INGRESONOACUMULABLE)] = row.Percepciones.SeparacionIndemnizacion.IngresoNoAcumulable == decimal.Zero ? decimal.Zero : row.Percepciones.SeparacionIndemnizacion.IngresoNoAcumulable;
                                 dt.Rows.Add(_dtRow);
                             }
-                        }
                     }
                     if (row.OtrosPagos != null && row.OtrosPagos.Count > 0)
                     {
