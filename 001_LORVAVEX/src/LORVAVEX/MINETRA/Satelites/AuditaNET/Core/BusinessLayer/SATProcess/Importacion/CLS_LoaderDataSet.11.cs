@@ -136,19 +136,22 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             filaNomina[_SatRecursosResource_.RfcRazonSocial] = cFD.Receptor.rfc;       //obj.Receptor.Rfc
             filaNomina[_SatRecursosResource_.RazonNombre] = cFD.Receptor.nombre;       //obj.Receptor.RazonNombre   
 
-            filaNomina[_SatRecursosResource_.DomFiscNombreCalle] = cFD.Receptor.Domicilio.calle;                //obj.Receptor.DomFiscNombreCalle
-            filaNomina[_SatRecursosResource_.DomFiscNumExterior] = cFD.Receptor.Domicilio.noExterior;           //obj.Receptor.DomFiscNumExterior
-            filaNomina[_SatRecursosResource_.DomFiscNumInterior] = cFD.Receptor.Domicilio.noInterior;           //obj.Receptor.DomFiscNumInterior
-            filaNomina[_SatRecursosResource_.DomFiscCodPostal] = cFD.Receptor.Domicilio.referencia;             //obj.Receptor.DomFiscCodPostal
+            if (cFD.Receptor.Domicilio != null)
+            {
+                filaNomina[_SatRecursosResource_.DomFiscNombreCalle] = cFD.Receptor.Domicilio.calle;                //obj.Receptor.DomFiscNombreCalle
+                filaNomina[_SatRecursosResource_.DomFiscNumExterior] = cFD.Receptor.Domicilio.noExterior;           //obj.Receptor.DomFiscNumExterior
+                filaNomina[_SatRecursosResource_.DomFiscNumInterior] = cFD.Receptor.Domicilio.noInterior;           //obj.Receptor.DomFiscNumInterior
+                filaNomina[_SatRecursosResource_.DomFiscCodPostal] = cFD.Receptor.Domicilio.referencia;             //obj.Receptor.DomFiscCodPostal
 
-            filaNomina[_SatRecursosResource_.DomFiscColonia] = cFD.Receptor.Domicilio.colonia;                 //obj.Receptor.DomFiscColonia  
-            filaNomina[_SatRecursosResource_.DomFiscLocalidadId] = cFD.Receptor.Domicilio.localidad;           //obj.Receptor.DomFiscLocalidadID
-            filaNomina[_SatRecursosResource_.DomFiscMunicipioId] = cFD.Receptor.Domicilio.municipio;           //obj.Receptor.DomFiscMunicipioID
+                filaNomina[_SatRecursosResource_.DomFiscColonia] = cFD.Receptor.Domicilio.colonia;                 //obj.Receptor.DomFiscColonia  
+                filaNomina[_SatRecursosResource_.DomFiscLocalidadId] = cFD.Receptor.Domicilio.localidad;           //obj.Receptor.DomFiscLocalidadID
+                filaNomina[_SatRecursosResource_.DomFiscMunicipioId] = cFD.Receptor.Domicilio.municipio;           //obj.Receptor.DomFiscMunicipioID
 
-            filaNomina[_SatRecursosResource_.DomFiscEstadoId] = cFD.Receptor.Domicilio.estado;                 //obj.Receptor.DomFiscEstadoID
-            filaNomina[_SatRecursosResource_.DomFiscPaisId] = cFD.Receptor.Domicilio.pais;                     //obj.Receptor.DomFiscPaisID
+                filaNomina[_SatRecursosResource_.DomFiscEstadoId] = cFD.Receptor.Domicilio.estado;                 //obj.Receptor.DomFiscEstadoID
+                filaNomina[_SatRecursosResource_.DomFiscPaisId] = cFD.Receptor.Domicilio.pais;                     //obj.Receptor.DomFiscPaisID
 
-            filaNomina[_SatRecursosResource_.DomFiscCodPost] = cFD.Receptor.Domicilio.codigoPostal;            //obj.Receptor.DomFiscCodPost
+                filaNomina[_SatRecursosResource_.DomFiscCodPost] = cFD.Receptor.Domicilio.codigoPostal;            //obj.Receptor.DomFiscCodPost
+            }
 
             filaNomina[_SatRecursosResource_.RefUsoCfdiId] = DBNull.Value;
 
