@@ -95,7 +95,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     #endregion
 
                     #region Otros pagos
-                    if (Ds.Tables.Contains("OTROS_PAGOS ") && Ds.Tables.Contains("OTRO_PAGO") && Ds.Tables["OTRO_PAGO"].Rows.Count > 0)
+                    if (Ds.Tables.Contains("OTROS_PAGOS") && Ds.Tables.Contains("OTRO_PAGO") && Ds.Tables["OTRO_PAGO"].Rows.Count > 0)
                     {
                         n12Object.OtrosPagos = new List<OtroPagoEntity>();
                         foreach (DataRow otro in Ds.Tables["OTRO_PAGO"].Rows)
@@ -113,7 +113,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             #region Subsidio para el employeeo
                             if (Ds.Tables.Contains("SUBSIDIO_A_EMPLOYEEO") && Ds.Tables.Contains("SUBSIDIO_A_EMPLOYEEO") && Ds.Tables["SUBSIDIO_A_EMPLOYEEO"].Rows.Count > 0)
                             {
-                                foreach (DataRow subs in Ds.Tables["SUBSIDIO_A_EMPLOYEEO"].Rows)
+                                foreach (DataRow subs in GetChildRowsOf(otro, "SUBSIDIO_A_EMPLOYEEO"))
                                 {
                                     var subs_new = new SubsidioAlEmpleoEntity();
                                     if (Ds.Tables["SUBSIDIO_A_EMPLOYEEO"].Columns.Contains("SubsidioCausado") && subs["SubsidioCausado"] != DBNull.Value)
@@ -126,7 +126,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             #region Compensación
                             if (Ds.Tables.Contains("COMPENSACION_SALDOS_A_FAVOR") && Ds.Tables.Contains("COMPENSACION_SALDOS_A_FAVOR") && Ds.Tables["COMPENSACION_SALDOS_A_FAVOR"].Rows.Count > 0)
                             {
-                                foreach (DataRow comp in Ds.Tables["COMPENSACION_SALDOS_A_FAVOR"].Rows)
+                                foreach (DataRow comp in GetChildRowsOf(otro, "COMPENSACION_SALDOS_A_FAVOR"))
                                 {
                                     var comp_new = new CompensacionSaldosAFavorEntity();
                                     if (Ds.Tables["COMPENSACION_SALDOS_A_FAVOR"].Columns.Contains("SaldoAFavor") && comp["SaldoAFavor"] != DBNull.Value)
@@ -457,6 +457,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             }
 
             return n12ObjectEntity;
+        }
+
+        private static DataRow[] GetChildRowsOf(DataRow parent, string childTableName)
+        {
+            foreach (DataRelation relation in parent.Table.ChildRelations)
+            {
+                if (relation.ChildTable.TableName == childTableName)
+                    return parent.GetChildRows(relation);
+            }
+            return parent.Table.DataSet.Tables[childTableName].Select();
         }
 
         #endregion
