@@ -107,6 +107,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             {
                                 foreach (DataRow dr3 in ds.Tables["SubsidioAlEmpleo"].Rows)
                                 {
+                                    if (!IsChildRowOf(dr3, dr2))
+                                        continue;
                                     SubsidioAlEmpleoEntity _subsidio = new SubsidioAlEmpleoEntity();
                                     if (ds.Tables["SubsidioAlEmpleo"].Columns.Contains("SubsidioCausado") && dr3["SubsidioCausado"] != DBNull.Value)
                                         _subsidio.SubsidioCausado = Convert.ToDecimal(dr3["SubsidioCausado"].ToString());
@@ -117,6 +119,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             {
                                 foreach (DataRow dr4 in ds.Tables["CompensacionSaldosAFavor"].Rows)
                                 {
+                                    if (!IsChildRowOf(dr4, dr2))
+                                        continue;
                                     CompensacionSaldosAFavorEntity _compensacion = new CompensacionSaldosAFavorEntity();
                                     if (ds.Tables["CompensacionSaldosAFavor"].Columns.Contains("SaldoAFavor") && dr4["SaldoAFavor"] != DBNull.Value)
                                         _compensacion.SaldoAFavor = Convert.ToDecimal(dr4["SaldoAFavor"].ToString());
@@ -157,15 +161,15 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                                                 datosGlobales.Emisor.RegistroPatronal = _registro["RegistroPatronal"].ToString();
                                         }
                                     }
-                                    if (dsEmisor.Tables.Contains("NominaEmisorEntidadSNCF"))
+                                    if (dsEmisor.Tables.Contains("EntidadSNCF"))
                                     {
                                         datosGlobales.Emisor.EntidadSNCF = new EntidadSNCFEntity();
-                                        foreach (DataRow dr5 in dsEmisor.Tables["NominaEmisorEntidadSNCF"].Rows)
+                                        foreach (DataRow dr5 in dsEmisor.Tables["EntidadSNCF"].Rows)
                                         {
                                             EntidadSNCFEntity _entidadSNCF = new EntidadSNCFEntity();
-                                            if (dsEmisor.Tables["NominaEmisorEntidadSNCF"].Columns.Contains("OrigenRecurso"))
+                                            if (dsEmisor.Tables["EntidadSNCF"].Columns.Contains("OrigenRecurso"))
                                                 _entidadSNCF.OrigenRecurso = dr5["OrigenRecurso"].ToString();
-                                            if (dsEmisor.Tables["NominaEmisorEntidadSNCF"].Columns.Contains("MontoRecursoPropio") && dr5["MontoRecursoPropio"] != DBNull.Value)
+                                            if (dsEmisor.Tables["EntidadSNCF"].Columns.Contains("MontoRecursoPropio") && dr5["MontoRecursoPropio"] != DBNull.Value)
                                                 _entidadSNCF.MontoRecursoPropio = Convert.ToDecimal(dr5["MontoRecursoPropio"].ToString());
                                             datosGlobales.Emisor.EntidadSNCF = _entidadSNCF;
                                         }
@@ -218,15 +222,15 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                                         if (dtReceptor.Columns.Contains("CuentaBancaria"))
                                             datosGlobales.Receptor.CuentaBancaria = _registro["CuentaBancaria"].ToString();
                                     }
-                                    if (dsReceptor.Tables.Contains("NominaReceptorSubContratacion"))
+                                    if (dsReceptor.Tables.Contains("SubContratacion"))
                                     {
                                         datosGlobales.Receptor.SubContrataciones = new List<SubContratacionEntity>();
-                                        foreach (DataRow dr6 in dsReceptor.Tables["NominaReceptorSubContratacion"].Rows)
+                                        foreach (DataRow dr6 in dsReceptor.Tables["SubContratacion"].Rows)
                                         {
                                             SubContratacionEntity _subcontratacion = new SubContratacionEntity();
-                                            if (dsReceptor.Tables["NominaReceptorSubContratacion"].Columns.Contains("RfcLabora"))
+                                            if (dsReceptor.Tables["SubContratacion"].Columns.Contains("RfcLabora"))
                                                 _subcontratacion.RfcLabora = dr6["RfcLabora"].ToString();
-                                            if (dsReceptor.Tables["NominaReceptorSubContratacion"].Columns.Contains("PorcentajeTiempo") && dr6["PorcentajeTiempo"] != DBNull.Value)
+                                            if (dsReceptor.Tables["SubContratacion"].Columns.Contains("PorcentajeTiempo") && dr6["PorcentajeTiempo"] != DBNull.Value)
                                                 _subcontratacion.PorcentajeTiempo = Convert.ToDecimal(dr6["PorcentajeTiempo"].ToString());
                                             datosGlobales.Receptor.SubContrataciones.Add(_subcontratacion);
                                         }
@@ -396,6 +400,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             {
                 throw new Exception(ex.Message + "\n\nTraza: " + ex.StackTrace);
             }
+        }
+
+        private static bool IsChildRowOf(DataRow child, DataRow parent)
+        {
+            foreach (DataRelation rel in child.Table.ParentRelations)
+            {
+                if (rel.ParentTable == parent.Table)
+                    return child.GetParentRow(rel) == parent;
+            }
+            return true;
         }
 
         private string NormalizeCode(string clave)
