@@ -79,6 +79,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
             }
             catch (Exception)
             {
+                throw;
             }
         }
 
