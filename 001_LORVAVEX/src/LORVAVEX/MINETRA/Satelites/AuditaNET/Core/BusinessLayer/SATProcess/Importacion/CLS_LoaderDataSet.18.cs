@@ -236,7 +236,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 }
 
 
-                dataControlDoct.Add("D_EXPRSN05", UUIDGeneric);
+                dataControlDoct["D_EXPRSN05"] = UUIDGeneric;
                 dataControlDoct.Add("D_IDDOC", iIdMaestra.ToString());
 
                 //DOCUMENTOS HEREDADOS DE MAESTRO
@@ -270,14 +270,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         Guid nCFD = System.Guid.NewGuid();
                         UUIDREl = Row["PK_IDCFDREL"].ToString();
 
-                        dataControlCfdi.Add("D_IDDOC", iIdComprobante.ToString());
-                        dataControlCfdi.Add("PK_IDCFDREL", nCFD.ToString());
+                        dataControlCfdi["D_IDDOC"] = iIdComprobante.ToString();
+                        dataControlCfdi["PK_IDCFDREL"] = nCFD.ToString();
                         CopyRowsWithValues("CFDcfdmxr", 0, string.Empty, dataControlCfdi, "PK_IDCFDREL", UUIDREl, "<>");
 
                         C = this.dataSet.Tables["IGCO_CFDIRLCD"].Rows.Count;
 
-                        dataControlCCDI.Add("PK_IDCFDREL", nCFD.ToString());
-                        CopyRowsWithValues("IGCO_CFDIRLCD", C, "D_IDDOC", dataControlCCDI, "PK_IDCFDREL", nCFD.ToString(), "<>");
+                        dataControlCCDI["PK_IDCFDREL"] = nCFD.ToString();
+                        CopyRowsWithValues("IGCO_CFDIRLCD", C, "D_IDDOC", dataControlCCDI, "PK_IDCFDREL", UUIDREl, "<>");
                     }
 
                 }
@@ -307,11 +307,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     {
                         d = d + 1;
                         IdMaestroRelacionado = System.Convert.ToInt32(Row["D_IDDOC"]);
-                        IGCM_CNTRCN.Add("D_IDDOC", d.ToString());
-                        IGCM_CNTRCN.Add("D_EXPRSN05", UUIDGeneric);
+                        IGCM_CNTRCN["D_IDDOC"] = d.ToString();
+                        IGCM_CNTRCN["D_EXPRSN05"] = UUIDGeneric;
                         CopyRowsWithValues("GCM_CNTRCN", 0, string.Empty, IGCM_CNTRCN, "D_IDDOC", IdMaestroRelacionado.ToString(), "=");
 
-                        IGCM_CADMNTGEN.Add("D_IDDOC", d.ToString());
+                        IGCM_CADMNTGEN["D_IDDOC"] = d.ToString();
                         CopyRowsWithValues("GCM_CADMNTGEN", 0, string.Empty, IGCM_CADMNTGEN, "D_IDDOC", IdMaestroRelacionado.ToString(), "=");
                     }
                 }
@@ -329,8 +329,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     {
                         CX = CX + 1;
                         Z = System.Convert.ToInt32(Row["D_IDDOC"]);
-                        IGCM_TERIM.Add("D_IDDOC", CX.ToString());
-                        IGCM_TERIM.Add("D_IDCNTRNMN", iIdMaestra.ToString());
+                        IGCM_TERIM["D_IDDOC"] = CX.ToString();
+                        IGCM_TERIM["D_IDCNTRNMN"] = iIdMaestra.ToString();
                         CopyRowsWithValues("GCM_TERIM", 0, string.Empty, IGCM_TERIM, "D_IDDOC", Z.ToString(), "=");
 
                         Cmps = this.dataSet.Tables["GCM_CNTRDT"].Select(string.Format("{0}={1}", "D_IDCNTRNMN", Z));
@@ -342,12 +342,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             {
                                 IDC = IDC + 1;
                                 int IdDetalle = System.Convert.ToInt32(RowDetalle["D_IDDOC"]);
-                                IGCM_CNTRDT.Add("D_IDDOC", IDC.ToString());
-                                IGCM_CNTRDT.Add("D_IDCNTRNMN", CX.ToString());
+                                IGCM_CNTRDT["D_IDDOC"] = IDC.ToString();
+                                IGCM_CNTRDT["D_IDCNTRNMN"] = CX.ToString();
                                 CopyRowsWithValues("GCM_CNTRDT", 0, string.Empty, IGCM_CNTRDT, "D_IDDOC", IdDetalle.ToString(), "=");
 
                                 TR = this.dataSet.Tables["GCM_CFDMNT"].Rows.Count;
-                                IGCM_CFDMNT.Add("D_IDCNTRNMN", IDC.ToString());
+                                IGCM_CFDMNT["D_IDCNTRNMN"] = IDC.ToString();
                                 CopyRowsWithValues("GCM_CFDMNT", TR, "D_IDDOC", IGCM_CFDMNT, "D_IDCNTRNMN", IdDetalle.ToString(), "=");
                             }
                         }
