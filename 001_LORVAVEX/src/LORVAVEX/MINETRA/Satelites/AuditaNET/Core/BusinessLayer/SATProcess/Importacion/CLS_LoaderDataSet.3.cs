@@ -113,7 +113,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     foreach (XmlElement element in comprobante.Complemento.Any)
                     {
                         complemento = element.Prefix;
-                        if (nomina.Equals(complemento))
+                        if (nomina.Equals(element.NamespaceURI))
                         {
                             if (complemento != string.Empty)
                                 complemento = complemento + ":";
