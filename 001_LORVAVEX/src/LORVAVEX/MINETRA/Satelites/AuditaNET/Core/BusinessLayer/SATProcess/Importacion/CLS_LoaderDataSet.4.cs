@@ -472,7 +472,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 				rowCabecero["CCO_NO_CERTIFICADO_SAT"] = xmlFileName;
 
 				double montoIva = 0;
-				if (e.Impuestos.Traslados.Count > 0)
+				if (e.Impuestos != null && e.Impuestos.Traslados.Count > 0)
 				{
 					foreach (ComprobanteImpuestosTraslado satTran in e.Impuestos.Traslados)
 					{
