@@ -135,7 +135,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     _Row["ClaveUnidad"] = Concepto.ClaveUnidad;
                     _Row["Relacion"] = MiGuid.ToString();
 
-                    if (Concepto.Impuestos.Traslados != null && Concepto.Impuestos.Traslados.Count > 0)
+                    if (Concepto.Impuestos != null && Concepto.Impuestos.Traslados != null && Concepto.Impuestos.Traslados.Count > 0)
                     {
                         _ImpuestosTraslado = Concepto.Impuestos.Traslados.ElementAt(0);
 
@@ -146,7 +146,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         _Row["ImporteP"] = _ImpuestosTraslado.Importe;
                     }
 
-                    if (Concepto.Impuestos.Retenciones != null && Concepto.Impuestos.Retenciones.Count > 0)
+                    if (Concepto.Impuestos != null && Concepto.Impuestos.Retenciones != null && Concepto.Impuestos.Retenciones.Count > 0)
                     {
                         _ImpuestosRetenciones = Concepto.Impuestos.Retenciones.ElementAt(0);
 
@@ -164,6 +164,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 
                     _TrasladoIVA = 0;
 
+                    if (Concepto.Impuestos != null && Concepto.Impuestos.Traslados != null)
                     foreach (CFDlibSerializer.Entities.Cfd33.ComprobanteConceptoImpuestosTraslado itrc in Concepto.Impuestos.Traslados)
                     {
                         if (itrc.Impuesto == "002")
@@ -181,9 +182,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     }
                     _RetencionIVA = 0;
 
-                    foreach (CFDlibSerializer.Entities.Cfd33.ComprobanteConceptoImpuestosTraslado itt in Concepto.Impuestos.Traslados)
+                    if (Concepto.Impuestos != null && Concepto.Impuestos.Retenciones != null)
+                    foreach (CFDlibSerializer.Entities.Cfd33.ComprobanteConceptoImpuestosRetencion itt in Concepto.Impuestos.Retenciones)
                     {
-                        if (itt.Impuesto == "003")
+                        if (itt.Impuesto == "002")
                         {
                             _RetencionIVA = _RetencionIVA + Convert.ToDouble(itt.Importe);
                         }
@@ -482,8 +484,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         _Row1["Impuesto"] = Translado.Impuesto;
                         _Row1["TipoFactorP"] = Translado.TipoFactor;
                         _Row1["BaseP"] = Translado.Base;
-                        _Row1["TasaP"] = Translado.Importe;
-                        _Row1["ImporteP"] = Translado.TasaOCuota;
+                        _Row1["TasaP"] = Translado.TasaOCuota;
+                        _Row1["ImporteP"] = Translado.Importe;
                         _Row1["Relacion"] = _Uuid;
 
                         _Row1.Table.Rows.Add(_Row1);
@@ -515,8 +517,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         _Row1["Impuesto"] = Retencion.Impuesto;
                         _Row1["TipoFactorP"] = Retencion.TipoFactor;
                         _Row1["BaseP"] = Retencion.Base;
-                        _Row1["TasaP"] = Retencion.Importe;
-                        _Row1["ImporteP"] = Retencion.TasaOCuota;
+                        _Row1["TasaP"] = Retencion.TasaOCuota;
+                        _Row1["ImporteP"] = Retencion.Importe;
                         _Row1["Relacion"] = _Uuid;
 
                         _Row1.Table.Rows.Add(_Row1);
