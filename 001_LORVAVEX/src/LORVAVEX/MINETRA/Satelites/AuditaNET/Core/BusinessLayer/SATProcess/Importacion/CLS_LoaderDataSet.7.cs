@@ -459,7 +459,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 drCFD["XML"] = this.XmlContent;
 
                 var fechaCreated = DateTime.Parse(data.Tables["Comprobante"].Rows[0]["Fecha"].ToString());
-                if (!string.IsNullOrEmpty(fechaCreated.ToString("zzz")))
+                if (fechaCreated.Kind != DateTimeKind.Unspecified)
                 {
                     var convertToDateTimeOffset = DateTimeOffset.Parse(data.Tables["Comprobante"].Rows[0]["Fecha"].ToString());
                     drCFD["Fecha"] = convertToDateTimeOffset.UtcDateTime;
@@ -470,7 +470,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 }
 
                 fechaCreated = DateTime.Parse(data.Tables[StringLookup.wk(996417884)].Rows[0][StringLookup.wk(996417866)].ToString());
-                if (!string.IsNullOrEmpty(fechaCreated.ToString("zzz")))
+                if (fechaCreated.Kind != DateTimeKind.Unspecified)
                 {
                     var convertToDateTimeOffset = DateTimeOffset.Parse(data.Tables[StringLookup.wk(996417884)].Rows[0][StringLookup.wk(996417866)].ToString());
                     drCFD["FechaTimbrado"] = convertToDateTimeOffset.UtcDateTime;
