@@ -50,8 +50,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 band[Const.CampoDomicilioReceptor] = DBNull.Value;
                 band[Const.CampoNombreReceptor] = e.Receptor.Nombre;
                 band[Const.CampoRFCReceptor] = e.Receptor.Rfc;
-                band[Const.CampoFolio] = e.Serie;
-                band[Const.CampoSerie] = e.Folio;
+                band[Const.CampoFolio] = e.Folio;
+                band[Const.CampoSerie] = e.Serie;
                 band[Const.CampoConfirmacion] = e.Confirmacion;
                 if (e.CfdiRelacionados.Count > 0)
                 {
