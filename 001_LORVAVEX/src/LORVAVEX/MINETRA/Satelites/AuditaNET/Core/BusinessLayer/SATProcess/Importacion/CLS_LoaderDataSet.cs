@@ -39,13 +39,13 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                                 sL = oComprobanteAttribute.Name.ToLower();
                                 switch (sL)
                                 {
-                                    case "totaltrasladosbaseiva16": dRow["dbltttranivabse16"] = Convert.ToInt32(oComprobanteAttribute.Value); break;
+                                    case "totaltrasladosbaseiva16": dRow["dbltttranivabse16"] = Convert.ToDecimal(oComprobanteAttribute.Value); break;
                                     case "totaltrasladosiva16": dRow["dbltttraniva16"] = oComprobanteAttribute.Value; break;
                                     case "totaltrasladosbaseiva0": dRow["dbltttranivabse0"] = oComprobanteAttribute.Value; break;
                                     case "totaltrasladosbaseiva": dRow["dbltttranivabse"] = oComprobanteAttribute.Value; break;
                                     case "totaltrasladosiva0": dRow["dbltttraniva0"] = oComprobanteAttribute.Value; break;
                                     case "totaltrasladosiva": dRow["dbltttraniva"] = oComprobanteAttribute.Value; break;
-                                    case "totaltrasladosbaseieps": dRow["dbltttraniepsbse"] = Convert.ToInt32(oComprobanteAttribute.Value); break;
+                                    case "totaltrasladosbaseieps": dRow["dbltttraniepsbse"] = Convert.ToDecimal(oComprobanteAttribute.Value); break;
                                     case "totaltrasladosbasen": dRow["dbltttranbse"] = Convert.ToDecimal(oComprobanteAttribute.Value); break;
                                     case "totaltrasladosn": dRow["dbltttran"] = oComprobanteAttribute.Value; break;
                                     case "totaltrasladosbaseisr": dRow["dbltttranisrbse"] = Convert.ToDecimal(oComprobanteAttribute.Value); break;
