@@ -141,7 +141,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 
                         new DataColumn("TipoRelacion", typeof(string)),
                         new DataColumn("UUIDRelacionado", typeof(string)),
-                        new DataColumn("RFC", typeof(decimal))
+                        new DataColumn("RFC", typeof(string))
                     }
                 };
             }
@@ -171,7 +171,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         new DataColumn("IdEjercicio", typeof(decimal)),
                         new DataColumn("Importacion", typeof(int)),
 
-                        new DataColumn("Fecha", typeof(decimal)),
+                        new DataColumn("Fecha", typeof(System.DateTime)),
                         new DataColumn("UUID", typeof(string)),
                         new DataColumn("RFC", typeof(string)),
                         new DataColumn("Subtotal", typeof(decimal)),
@@ -630,7 +630,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         new DataColumn("TipoFactor", typeof(string)),
                         new DataColumn("TasaOCuota", typeof(string)),
                         new DataColumn("Importe", typeof(string)),
-                        new DataColumn("Serie", typeof(decimal)),
+                        new DataColumn("Serie", typeof(string)),
                         new DataColumn("Folio", typeof(string)),
                         new DataColumn("TipoCambio", typeof(double))
                     }
@@ -666,7 +666,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                         new DataColumn("Impuesto", typeof(string)),
                         new DataColumn("ImporteP", typeof(string)),
                         new DataColumn("TipoCambio", typeof(double)),
-                        new DataColumn("Serie", typeof(decimal)),
+                        new DataColumn("Serie", typeof(string)),
                         new DataColumn("Folio", typeof(string)),
                         new DataColumn("TasaOCuotaP", typeof(decimal)),
                         new DataColumn("Importacion_Moneda", typeof(string))
