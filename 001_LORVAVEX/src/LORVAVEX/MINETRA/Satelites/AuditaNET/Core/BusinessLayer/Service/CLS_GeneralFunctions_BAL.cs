@@ -66,7 +66,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                     //Servicio ya registrado
                 }
 
-                string servicePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AuditaNETservice");
+                string servicePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AuditaNETservice.exe");
                 if (!File.Exists(servicePath))
                 {
                     throw new Exception("service_executable_not_found");
@@ -76,7 +76,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 Process process = new Process();
                 process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden;
                 process.StartInfo.FileName = "sc.exe";
-                process.StartInfo.Arguments = $"create \"{serviceDisplayName}\" binpath= \"{servicePath}\" DisplayName=\"{CONFIG.ProjectName}Service\" start= auto";
+                process.StartInfo.Arguments = $"create \"{serviceDisplayName}\" binpath= \"{servicePath}\" DisplayName= \"{CONFIG.ProjectName}Service\" start= auto";
                 process.StartInfo.Verb = "runas";
                 process.Start();
                 process.WaitForExit();
