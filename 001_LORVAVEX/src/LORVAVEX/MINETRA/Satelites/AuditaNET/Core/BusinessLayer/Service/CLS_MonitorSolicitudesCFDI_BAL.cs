@@ -69,6 +69,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         /// </summary>
         private Timer _tmrWaitSelector = new Timer();
 
+        /// <summary>
+        /// Sincroniza el acceso al monitor y a su archivo de configuracion
+        /// </summary>
+        private readonly object _monitorLock = new object();
+
         #endregion "Variables"
 
         public CLS_MonitorSolicitudesCFDI_BAL()
@@ -218,6 +223,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         /// </summary>
         private void tmrWaitSelector_Elapsed(object sender, EventArgs e)
         {
+            lock (_monitorLock)
             try
             {
                 // Detiene el selector mientras se procesan las colas
@@ -665,6 +671,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         /// </summary>
         private void AddQueue(CLS_SolicitudInfo _solicitud)
         {
+            lock (_monitorLock)
             try
             {
                 // Obtiene el archivo de monitoreo
@@ -685,7 +692,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 // Guarda el archivo
                 _monitor.SaveToFile(_monitorConfigFile);
             }
-            catch { }
+            catch (Exception ex)
+            {
+                Log(string.Format("Proyecto: {0} Solicitud: {1} error al añadir a la cola de descarga: {2}", _solicitud.ProjectId, _solicitud.IdSolicitud, ex.Message));
+            }
         }
 
         /// <summary>
