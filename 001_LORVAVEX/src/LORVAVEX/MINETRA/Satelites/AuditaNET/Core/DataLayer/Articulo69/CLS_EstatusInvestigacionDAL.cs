@@ -442,6 +442,31 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Articulo69
                     _oCls.Descripcion = "Corresponde a los expedientes que han sido recaudados por la autoridad";
                     lista.Add(_oCls);
 
+                    _oCls = new CLS_EstatusInvestigacionInfo();
+                    _oCls.Estatus = "Liberado";
+                    _oCls.Descripcion = "Corresponde a los expedientes que se han liberado de cuestionamiento";
+                    lista.Add(_oCls);
+
+                    _oCls = new CLS_EstatusInvestigacionInfo();
+                    _oCls.Estatus = "No Liberado";
+                    _oCls.Descripcion = "Corresponde a los expedientes que no se han liberado de cuestionamiento";
+                    lista.Add(_oCls);
+
+                    _oCls = new CLS_EstatusInvestigacionInfo();
+                    _oCls.Estatus = "Desechado";
+                    _oCls.Descripcion = "Corresponde a los expedientes que por algún motivo se han desechado por SAT";
+                    lista.Add(_oCls);
+
+                    _oCls = new CLS_EstatusInvestigacionInfo();
+                    _oCls.Estatus = "Autodeterminado";
+                    _oCls.Descripcion = "Corresponde a los expedientes donde el contribuyente se ha autodeterminado";
+                    lista.Add(_oCls);
+
+                    _oCls = new CLS_EstatusInvestigacionInfo();
+                    _oCls.Estatus = "Sin EDO CTA";
+                    _oCls.Descripcion = "Corresponde a los expedientes donde no se han entregado estados de cuenta y no se han revisado";
+                    lista.Add(_oCls);
+
                     foreach (CLS_EstatusInvestigacionInfo item in lista)
                     {
                         Insert(item);
