@@ -253,6 +253,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
 							}
 						}
 					}
+					if (tabla_impuestosProducto.Rows.Count > 0)
+					{
+						LastIdInserted = j;
+						gMaestraSAT_DAL.GetFolio(this.BookName, LastIdInserted);
+						InsertBulkImpuestosProductos(tabla_impuestosProducto, headerTableName);
+					}
 				}
 
 				CallBack.FireEvent(new CLS_BackgroundResponseInfo() { StepCustom = "End" });
@@ -393,7 +399,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                                                 {
                                                     if (string.Compare(comprobanteConcepto.NoIdentificacion, Book.dtDet.Rows[count][Enumerators.CLS_Enumerators.CLS_gMaestraSAT.NoIdentificacio.ToString()].ToString().Trim(), true) != 0)
                                                     {
-                                                        i++;
                                                         continue;
                                                     }
 
@@ -519,6 +524,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                                 CallBack.FireEvent(new CLS_BackgroundResponseInfo() { StepCustom = "BarCount", IntValue = i });
                             }
                         }
+                    }
+                    if (sw.Length > 0)
+                    {
+                        EjecutarQueryBulkImpuestos_D_MIMO(sw);
                     }
                 }
 
@@ -884,6 +893,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                             EjecutarQueryBulkImpuestos_D_MIMO(reten);
                             sw = new StringBuilder();
                             borrados = new StringBuilder();
+                            auxiliares = new StringBuilder();
+                            percepciones = new StringBuilder();
+                            tras = new StringBuilder();
+                            reten = new StringBuilder();
                             j = 0;
                         }
                         #endregion
@@ -1234,6 +1247,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                             CallBack.FireEvent(new CLS_BackgroundResponseInfo() { StepCustom = "BarStatus", BoolValue = true, Obj = null, MssgGral = mensaje });
                             CallBack.FireEvent(new CLS_BackgroundResponseInfo() { StepCustom = "BarCount", IntValue = i });
                         }
+                    }
+                    if (tabla_impuestosProducto.Rows.Count > 0)
+                    {
+                        LastIdInserted = j;
+                        gMaestraSAT_DAL.GetFolio(this.BookName, LastIdInserted);
+                        InsertBulkImpuestosProductos(tabla_impuestosProducto, headerTableName);
                     }
                 }
 
@@ -1659,6 +1678,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                             EjecutarQueryBulkImpuestos_D_MIMO(reten);
                             sw = new StringBuilder();
                             borrados = new StringBuilder();
+                            auxiliares = new StringBuilder();
+                            percepciones = new StringBuilder();
+                            tras = new StringBuilder();
+                            reten = new StringBuilder();
                             j = 0;
                         }
                         #endregion
