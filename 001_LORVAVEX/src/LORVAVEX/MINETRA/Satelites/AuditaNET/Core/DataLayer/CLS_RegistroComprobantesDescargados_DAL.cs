@@ -128,7 +128,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                 string bookName = new CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA() { ConnectionString = ConnectionString }.GetHeaderTableName(BookName);
 
                 #region BuildQuery
-                string query = string.Format("Select * From {0} Where [{1}] = CONVERT(DATE,'{2}' , 103) and [{1}] = CONVERT(DATE,'{3}' , 103) and Descargado = {4} and TipoComprobante = '{5}';", bookName, ModEnums.Fields.Id, fhaInicio.ToString(PROCNASA.GLOBAL.FORMATS.DATE), fhaFin.ToString(PROCNASA.GLOBAL.FORMATS.DATE), int.Parse(emitidos, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture), recibidos == null ? recibidos : recibidos.Replace("'", "''"));
+                string query = string.Format("Select * From {0} Where CONVERT(DATE, CAST([{1}] * 10000 + [{6}] * 100 + [{7}] AS CHAR(8)), 112) BETWEEN CONVERT(DATE,'{2}' , 103) and CONVERT(DATE,'{3}' , 103) and Descargado = {4} and TipoComprobante = '{5}';", bookName, ModEnums.Fields.Año, fhaInicio.ToString(PROCNASA.GLOBAL.FORMATS.DATE), fhaFin.ToString(PROCNASA.GLOBAL.FORMATS.DATE), int.Parse(emitidos, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture), recibidos == null ? recibidos : recibidos.Replace("'", "''"), ModEnums.Fields.Mes, ModEnums.Fields.Dia);
                 #endregion
                 DataTable dt = SqlHelper.ExecuteDatatable(query, ConnectionString);
                 if (dt != null && dt.Rows.Count > 0)
@@ -293,7 +293,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
             try
             {
                 string bookName = _maestra.GetHeaderTableName(_cLS_gMaestraSAT_DAL.BookName);
-                string uids = string.IsNullOrEmpty(UUIDs) ? String.Empty : string.Format("and D.[{0}] in ({1})");
+                string uids = string.IsNullOrEmpty(UUIDs) ? String.Empty : string.Format("and D.[{0}] in ({1})", "UUID", UUIDs);
                 string date_start = string.Format("'{0}-{1}-{2}'", StartDate.Year, StartDate.Month,StartDate.Day);
                 string date_end = string.Format("'{0}-{1}-{2}'", EndDate.Year, EndDate.Month, EndDate.Day);
                 string query = string.Format("Select GUID, RFC, FechaEmision, [Status], Total, Emisor_RFC, Emisor_Nombre, Receptor_RFC, Receptor_Nombre From {0} G Left Join [Timbrados] D on D.[UUID] = Substring(G.GUID,1,8) + '-' + Substring(G.GUID,9,4) + '-' + Substring(G.GUID,13,4) + '-' + Substring(G.GUID,17,4) + '-' + Substring(G.GUID,21,12) Where G.FechaEmision BETWEEN {1} and {2}  {3}", bookName, date_start, date_end, uids);
