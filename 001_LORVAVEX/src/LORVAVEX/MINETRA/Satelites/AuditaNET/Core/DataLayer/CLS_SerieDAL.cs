@@ -46,14 +46,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         {
                             Id = info["num_doc"] != null ? Convert.ToInt32(info["num_doc"]) : 0,
                             RFC = info["rfc"] != null ? info["rfc"].ToString() : "",
-                            OperationType = info["operationtype"] != null ? Convert.ToInt32(info["operationtype"]) : 1,
+                            OperationType = !info.IsNull("operationtype") ? Convert.ToInt32(info["operationtype"]) : 1,
                             Serie = info["series"] != null ? info["series"].ToString().Trim() : "",
-                            Active = info["active"] != null ? Convert.ToBoolean(info["active"]) : false,
-                            NextFolio = info["nextFolio"] != null ? Convert.ToInt64(info["nextFolio"]) : 1,
-                            BookId = info["BookId"] != null ? Convert.ToInt32(info["BookId"]) : 0,
-                            IsRetencion = info["IsRetencion"] != null ? Convert.ToBoolean(info["IsRetencion"]) : false,
+                            Active = !info.IsNull("active") ? Convert.ToBoolean(info["active"]) : false,
+                            NextFolio = !info.IsNull("nextFolio") ? Convert.ToInt64(info["nextFolio"]) : 1,
+                            BookId = !info.IsNull("BookId") ? Convert.ToInt32(info["BookId"]) : 0,
+                            IsRetencion = !info.IsNull("IsRetencion") ? Convert.ToBoolean(info["IsRetencion"]) : false,
                             TimbraFactura = info["TimbraFactura"] != null ? info["TimbraFactura"].ToString() : "",
-                            OmitirFactura = info["OmitirFactura"] != null ? Convert.ToBoolean(info["OmitirFactura"]) : true
+                            OmitirFactura = !info.IsNull("OmitirFactura") ? Convert.ToBoolean(info["OmitirFactura"]) : true
                         });
                     }
                 }
