@@ -145,7 +145,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         }
                     }
 
-                    if (Nomina12.Percepciones.JubilacionPensionRetiro != null)
+                    if (Nomina12.Percepciones.JubilacionPensionRetiro != null && ReferenceEquals(percepcion, Nomina12.Percepciones.Percepciones.First()))
                     {
                         var jubilacion = Nomina12.Percepciones.JubilacionPensionRetiro;
                         if (percepcion.TipoPercepcion == null)
@@ -176,7 +176,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         _finalScript.AppendLine(StringLookup.wk(996580150));
                     }
 
-                    if (Nomina12.Percepciones.SeparacionIndemnizacion != null)
+                    if (Nomina12.Percepciones.SeparacionIndemnizacion != null && ReferenceEquals(percepcion, Nomina12.Percepciones.Percepciones.First()))
                     {
                         var separacion = Nomina12.Percepciones.SeparacionIndemnizacion;
                         if (percepcion.TipoPercepcion == null)
