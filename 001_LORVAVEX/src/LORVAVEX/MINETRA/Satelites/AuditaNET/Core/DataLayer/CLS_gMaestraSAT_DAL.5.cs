@@ -89,7 +89,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         Buffer.Append(string.Format(StringLookup.wk(996580299), Nomina11GeneralRow[StringLookup.wk(996473089)], Nomina11GeneralRow[StringLookup.wk(996473125)], 0, 0, 0, 0));
                         Buffer.Append(string.Format(StringLookup.wk(996580299), 0, 0, 0, 0, 0, 0));
                         Buffer.Append(string.Format(StringLookup.wk(996580299), 0, 0, 0, 0, 0, 0));
-                        Buffer.Append(string.Format(StringLookup.wk(996574010), 0, 0, 0));
+                        Buffer.AppendLine(string.Format(StringLookup.wk(996574010), 0, 0, 0));
                         Buffer.AppendLine("GO");
                     }
                 }
@@ -125,7 +125,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     Buffer.Append(string.Format(StringLookup.wk(996580299), Nomina11GeneralRow[StringLookup.wk(996473089)], Nomina11GeneralRow[StringLookup.wk(996473125)], 0, 0, 0, 0));
                     Buffer.Append(string.Format(StringLookup.wk(996580299), 0, 0, 0, 0, 0, 0));
                     Buffer.Append(string.Format(StringLookup.wk(996580299), 0, 0, 0, 0, 0, 0));
-                    Buffer.Append(string.Format(StringLookup.wk(996574010), 0, 0, 0));
+                    Buffer.AppendLine(string.Format(StringLookup.wk(996574010), 0, 0, 0));
                     Buffer.AppendLine("GO");
 
                 }
