@@ -82,48 +82,48 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         String.Format(@"SELECT X.*, :frmdetail_fld_book_id, NULL, :frmdetail_fld_cmxDesc_GenericID, '{0}' FROM (SELECT ", EscapeSqlLiteral(LORVAVEX.PROCNASA.GLOBAL.gUsuario.Iniciales)));
             vSQLInsertStatment.Append(
                         String.Format(@"{0}, '{1}', '{2}', '{3}', {4}, '{5}', ",
-                          FormatSqlNumber(ComplementoComercioExteriorList[0].Version), EscapeSqlLiteral(ComplementoComercioExteriorList[0].MotivoTraslado), EscapeSqlLiteral(ComplementoComercioExteriorList[0].TipoOperacion),
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].ClaveDePedimento), ComplementoComercioExteriorList[0].CertificadoOrigen ?? 0, EscapeSqlLiteral(ComplementoComercioExteriorList[0].NumCertificadoOrigen)));
+                          FormatSqlNumber(vComercioExteriorRowSATInfo.Version), EscapeSqlLiteral(vComercioExteriorRowSATInfo.MotivoTraslado), EscapeSqlLiteral(vComercioExteriorRowSATInfo.TipoOperacion),
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.ClaveDePedimento), vComercioExteriorRowSATInfo.CertificadoOrigen ?? 0, EscapeSqlLiteral(vComercioExteriorRowSATInfo.NumCertificadoOrigen)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', {2}, '{3}', {4}, {5}, ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].NumeroExportadorConfiable), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Incoterm), ComplementoComercioExteriorList[0].Subdivision ?? 0,
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Observaciones), FormatSqlNumber(ComplementoComercioExteriorList[0].TipoCambioUSD), FormatSqlNumber(ComplementoComercioExteriorList[0].TotalUSD)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.NumeroExportadorConfiable), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Incoterm), vComercioExteriorRowSATInfo.Subdivision ?? 0,
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Observaciones), FormatSqlNumber(vComercioExteriorRowSATInfo.TipoCambioUSD), FormatSqlNumber(vComercioExteriorRowSATInfo.TotalUSD)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Propietario.NumRegIdTrib), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Propietario.ResidenciaFiscal)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Propietario.NumRegIdTrib), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Propietario.ResidenciaFiscal)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.NumRegIdTrib), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Rfc), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Curp), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Nombre)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.NumRegIdTrib), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Rfc), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Curp), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Nombre)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Calle), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.NumeroExterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.NumeroInterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Colonia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Localidad)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Calle), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.NumeroExterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.NumeroInterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Colonia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Localidad)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Referencia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Municipio), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Estado), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.Pais), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Destinatario.Domicilio.CodigoPostal)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Referencia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Municipio), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Estado), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.Pais), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Destinatario.Domicilio.CodigoPostal)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Curp)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Curp)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Calle), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.NumeroExterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.NumeroInterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Colonia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Localidad)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Calle), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.NumeroExterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.NumeroInterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Colonia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Localidad)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Referencia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Municipio), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Estado), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.Pais), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Emisor.Domicilio.CodigoPostal)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Referencia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Municipio), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Estado), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.Pais), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Emisor.Domicilio.CodigoPostal)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.NumRegIdTrib)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.NumRegIdTrib)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Calle), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.NumeroExterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.NumeroInterior), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Colonia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Localidad)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Calle), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.NumeroExterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.NumeroInterior), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Colonia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Localidad)));
             vSQLInsertStatment.Append(
                         String.Format(@"'{0}', '{1}', '{2}', '{3}', '{4}', ",
-                          EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Referencia), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Municipio), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Estado), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.Pais), EscapeSqlLiteral(ComplementoComercioExteriorList[0].Receptor.Domicilio.CodigoPostal)));
+                          EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Referencia), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Municipio), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Estado), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.Pais), EscapeSqlLiteral(vComercioExteriorRowSATInfo.Receptor.Domicilio.CodigoPostal)));
             vSQLInsertStatment.Append(String.Format(@"'{0}', {1}, {2}", "CHINA", 0, 0));
             vSQLInsertStatment.AppendLine(@" FROM DUAL) X;");
             #endregion
             #region COMERCIOOUTMERCANCIAS TABLE (INSERT)
-            // For Loop process of detail atribute for mercancia row 0
-            if (ComplementoComercioExteriorList[0].Mercancias.Count > 0)
+            // For Loop process of detail atribute for mercancia of the current row
+            if (vComercioExteriorRowSATInfo.Mercancias.Count > 0)
             {
 
               vSQLInsertStatmentMercancias.AppendLine(
@@ -133,9 +133,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
               vSQLInsertStatmentMercancias.AppendLine(
                       @"  FOR item IN (SELECT  DESCRIPCION FROM   NIVELES");
               vSQLInsertStatmentMercancias.AppendLine(
-                      @"                        WHERE   TIPO LIKE 'UNIDADMEDIDACOMERCIOEXT') LOOP");
+                      @"                        WHERE   TIPO LIKE 'UNIDADMEDIDACOMERCIOEXT' AND ROWNUM = 1) LOOP");
               #region MERCANCIAS TABLE (INSERT ROW)
-              foreach (EntityObjects.Complementos.ComercioExterior.CLS_MercanciaSATInfo vMercanciaRowSATInfo in ComplementoComercioExteriorList[0].Mercancias)
+              foreach (EntityObjects.Complementos.ComercioExterior.CLS_MercanciaSATInfo vMercanciaRowSATInfo in vComercioExteriorRowSATInfo.Mercancias)
               {
 
                 vSQLInsertStatmentMercancias.AppendLine(
@@ -180,15 +180,17 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
               throw new Exception("El complemento de comercio exterior no contiene mercancias");
             }
             #endregion
+            vSQLInsertStatment.AppendLine(String.Format(@"{0}  END LOOP;" + "\r\n" + @"END;" + "\r\n" + @"END;", vSQLInsertStatmentMercancias.ToString()));
+            vSQLInsertStatmentMercancias.Clear();
           }
           #endregion
-          vSQLInsertStatment.AppendLine(String.Format(@"{0}  END LOOP;" + "\r\n" + @"END;" + "\r\n" + @"END;", vSQLInsertStatmentMercancias.ToString()));
         }
         #endregion
       }
       catch (Exception vException)
       {
-
+        vSQLInsertStatment.Clear();
+        vSQLInsertStatment.AppendLine(@"--Error en BuildComplementoComercioExterior: " + vException.Message.Replace("\r", " ").Replace("\n", " "));
       }
       return vSQLInsertStatment.ToString();
     }
