@@ -261,8 +261,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     {
                         if ((entity.Receptor != null) && (entity.Version == StringLookup.wk(996471435)))
                         {
-                            ComprobanteNomina.total = entity.TotalPercepciones - entity.TotalDeducciones;
-                            ComprobanteNomina.subTotal = entity.TotalPercepciones;
+                            ComprobanteNomina.total = (entity.TotalPercepciones + entity.TotalOtrosPagos) - entity.TotalDeducciones;
+                            ComprobanteNomina.subTotal = entity.TotalPercepciones + entity.TotalOtrosPagos;
                             string query = BuildNomina12String(MaestraInfo, ComprobanteHeaderTableName, entity, gReciboSATTablename, ComprobanteNomina);
                             sQuery.AppendLine(query);
                         }
