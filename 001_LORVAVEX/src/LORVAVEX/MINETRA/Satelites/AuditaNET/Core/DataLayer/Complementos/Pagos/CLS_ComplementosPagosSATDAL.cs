@@ -216,6 +216,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 						{
 							string error = Funciones.sqlEscape(Funciones.StringLimit(ex3.Message, 400, "..."));
 							lstUUIDSAT.Add(UUIDSAT);
+							CallBack.FireEvent(new CLS_BackgroundResponseInfo { StepCustom = "Error", MssgDet = string.Format("UUIDSAT {0}: {1}", UUIDSAT, error) });
 							continue;
 						}
 
@@ -279,7 +280,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 							{
 								objPrefix = string.Empty;
 							}
-							lstParcialidades = new List<CLS_PagoSATInfo>();
 							XmlNodeList listPagos = null;
 							listPagos = objElemento.GetElementsByTagName(objPrefix + TimbradoXML.Pagos);
 							if (listPagos.Count == 0)
@@ -436,7 +436,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 										objImpuestosSATInfo.Retenciones = new List<CLS_Retencion>();
 										foreach (XmlNode objRetenciones in objImpuestos.ChildNodes)
 										{
-											if (objImpuestos.Name != objPrefix + TimbradoXML.Retencion)
+											if (objRetenciones.Name != objPrefix + TimbradoXML.Retencion)
 											{
 												continue;
 											}
@@ -475,7 +475,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 										objImpuestosSATInfo.Traslados = new List<CLS_Traslado>();
 										foreach (XmlNode objTraslados in objImpuestos.ChildNodes)
 										{
-											if (objImpuestos.Name != objPrefix + TimbradoXML.Traslado)
+											if (objTraslados.Name != objPrefix + TimbradoXML.Traslado)
 											{
 												continue;
 											}
@@ -651,8 +651,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 				{
 					System.Text.StringBuilder strEXEC = new System.Text.StringBuilder();
 					strEXEC.AppendLine("BEGIN" + Environment.NewLine + "Begin Transaction" + Environment.NewLine + "BEGIN TRY" + Environment.NewLine + "alter table " + tableName + " drop column " + FieldName + Environment.NewLine);
-					strEXEC.AppendLine("drop table " + tableName);
-					strEXEC.AppendLine(string.Format("alter table DEL ADD {0} nvarchar({1})", FieldName, FieldSize) + Environment.NewLine);
+					strEXEC.AppendLine(string.Format("alter table {0} ADD {1} nvarchar({2})", tableName, FieldName, FieldSize) + Environment.NewLine);
 					strEXEC.AppendLine("commit" + Environment.NewLine + "END TRY" + Environment.NewLine + "BEGIN CATCH" + Environment.NewLine + "ROLLBACK" + Environment.NewLine + "SELECT ERROR_MESSAGE() AS ERRORDESCRIPTION" + Environment.NewLine + "END CATCH" + Environment.NewLine + "ENd");
 					strEXEC.AppendLine();
 					SqlHelper.ExecuteNonQuery(strEXEC.ToString(), ConnectionString, 99);
@@ -897,7 +896,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 						#region Rename
 						CLS_MAESTRA objMaestra = new CLS_MAESTRA { ConnectionString = ConnectionString };
 						string tableNameS = objMaestra.GetHeaderTableName(BookName);
-						strSQL = "exec sp_rename '[' + @schema_name + '].[" + tableNameS + "].[" + TimbradoXML.Impuesto + "]'";
+						strSQL = "exec sp_rename '[" + tableNameS + "].[" + TimbradoXML.Impuesto + "]'";
 						strSQL += ", N'Impuesto', 'COLUMN'";
 						strSQL += ";UPDATE Book_Template_Fields SET FieldName='Impuesto' WHERE FieldName ='" + TimbradoXML.Impuesto + "'";
 						SqlHelper.ExecuteNonQuery(strSQL, ConnectionString, 9999);
@@ -940,7 +939,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Complementos.Pagos
 
 					#region Rename
 					string tableNameTraslado = new CLS_MAESTRA { ConnectionString = ConnectionString }.GetHeaderTableName(BookName);
-					strSQL = "exec sp_rename '[' + @schema_name + '].[" + tableNameTraslado + "].[" + TimbradoXML.Impuesto + "]'";
+					strSQL = "exec sp_rename '[" + tableNameTraslado + "].[" + TimbradoXML.Impuesto + "]'";
 					strSQL += ", N'Impuesto', 'COLUMN'";
 					strSQL += ";UPDATE Book_Template_Fields SET FieldName='Impuesto' WHERE FieldName ='" + sLLave + "'";
 					SqlHelper.ExecuteNonQuery(strSQL, ConnectionString, 9999);
