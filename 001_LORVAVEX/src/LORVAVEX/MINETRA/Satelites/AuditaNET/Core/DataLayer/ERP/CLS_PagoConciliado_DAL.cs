@@ -1182,7 +1182,13 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                     }
                     else//comprobante no existe en el sat
                     {
-                        DateTime fechaRegistro = Convert.ToDateTime(dr["FechaFacturacion"].ToString());
+                        DateTime fechaRegistro;
+
+                        if (!DateTime.TryParse(dr["FechaFacturacion"].ToString(), out fechaRegistro))
+                        {
+                            dr["FechaFacturacion"] = Convert.ToDateTime("2000-01-01 00:00:00");
+                            fechaRegistro = Convert.ToDateTime("2000-01-01 00:00:00");
+                        }
 
                         if (fechaEntradaVigor == DateTime.MinValue || fechaRegistro >= fechaEntradaVigor)
                         {
@@ -1373,7 +1379,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                 ExisteEmpresa = myRow["ExisteEmpresa"],
                 Notificar = myRow["Notificar"],
                 CorreoProveedor = myRow["CorreoProveedor"],
-                NoDocumentoPago = myRow["NoDocumentoPago"]
+                NoDocumentoPago = myRow["NoDocumentoPago"],
+                UUIDPagoSAT = myRow["UUIDPagoSAT"],
+                Llave = Convert.ToString(myRow[StringLookup.wk(996619678)])
             }
             into myGroup
             select new
@@ -1405,10 +1413,15 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                 ExisteEmpresa = myGroup.Key.ExisteEmpresa,
                 Notificar = myGroup.Key.Notificar,
                 CorreoProveedor = myGroup.Key.CorreoProveedor,
-                NoDocumentoPago = myGroup.Key.NoDocumentoPago
+                NoDocumentoPago = myGroup.Key.NoDocumentoPago,
+                UUIDPagoSAT = myGroup.Key.UUIDPagoSAT,
+                Llave = myGroup.Key.Llave,
+                IdPago = myGroup.Min(r => Convert.ToInt32(r["IdPago"]))
             };
 
-                return GenerateDataTable(results);
+                DataTable agrupados = GenerateDataTable(results);
+                agrupados.Columns["Llave"].ColumnName = StringLookup.wk(996619678);
+                return agrupados;
             }
             catch (Exception ex)
             {
