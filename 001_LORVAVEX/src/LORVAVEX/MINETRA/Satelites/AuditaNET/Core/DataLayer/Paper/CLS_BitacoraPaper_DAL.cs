@@ -305,7 +305,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 
                 if (!string.IsNullOrEmpty(HeaderTableName))
                 {
-                    return SqlHelper.ExecuteDatatable(string.Format("SELECT A.ID, A.FileName, A.[FECHAIMPORTACION] DATE, A.UsuarioPaper, CASE WHEN A.Procesado < 1 THEN 'Importado' ELSE 'No Importado' END AS Procesado , A.ErrorImportacion FROM {0} A LEFT JOIN {1} B ON A.ID = B.ID WHERE FileName LIKE '{2}%'", HeaderTableName, TabDetails, (FileName ?? string.Empty).Replace("'", "''")), ConnectionString);
+                    return SqlHelper.ExecuteDatatable(string.Format("SELECT A.ID, A.FileName, A.[FECHAIMPORTACION] DATE, A.UsuarioPaper, CASE WHEN A.Procesado >= 1 THEN 'Importado' ELSE 'No Importado' END AS Procesado , A.ErrorImportacion FROM {0} A LEFT JOIN (SELECT DISTINCT ID FROM {1}) B ON A.ID = B.ID WHERE A.FileName LIKE '{2}%'", HeaderTableName, TabDetails, (FileName ?? string.Empty).Replace("'", "''")), ConnectionString);
 
                 }
             }
@@ -328,7 +328,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper
 
                 if (!string.IsNullOrEmpty(HeaderTableName))
                 {
-                    return SqlHelper.ExecuteDatatable(string.Format("SELECT ID, FileName, [FECHAIMPORTACION] DATE, UsuarioPaper, CASE WHEN Procesado < 1 THEN 'Importado' ELSE 'No Importado' END AS Procesado, ErrorImportacion FROM {0}", HeaderTableName), ConnectionString);
+                    return SqlHelper.ExecuteDatatable(string.Format("SELECT ID, FileName, [FECHAIMPORTACION] DATE, UsuarioPaper, CASE WHEN Procesado >= 1 THEN 'Importado' ELSE 'No Importado' END AS Procesado, ErrorImportacion FROM {0}", HeaderTableName), ConnectionString);
 
                 }
             }
