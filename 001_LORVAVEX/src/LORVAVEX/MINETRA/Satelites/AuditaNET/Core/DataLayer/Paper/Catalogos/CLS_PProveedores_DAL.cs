@@ -207,7 +207,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Paper.Catalogos
                 HeaderTableName = objMaestra_DAL.GetHeaderTableName(BookName);
                 if (!string.IsNullOrEmpty(HeaderTableName))
                 {
-                    string strSql = string.Format("SELECT * FROM {0} WHERE RFCProveedor='{1}' AND NombreVendor='{2}' and NumerodeProveedor='{3}';", HeaderTableName, EscapeSql(RFC), EscapeSql(NombreProveedor), EscapeSql(NumeroProveedor));
+                    string strSql = string.Format("SELECT * FROM {0} WHERE TaxNumber1='{1}' AND Name='{2}' and Vendor='{3}';", HeaderTableName, EscapeSql(RFC), EscapeSql(NombreProveedor), EscapeSql(NumeroProveedor));
                     return Convert.ToInt32(PROCNASA.DataAccess.SqlHelper.ExecuteScalar(strSql, ConnectionString));
                 }
                 return int.MinValue;
