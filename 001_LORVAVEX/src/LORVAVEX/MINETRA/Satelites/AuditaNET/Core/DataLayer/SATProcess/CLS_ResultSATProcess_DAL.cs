@@ -386,24 +386,24 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA objBook = new LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.CLS_MAESTRA { ConnectionString = LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK };
                 string ENC = objBook.GetHeaderTableName("ResultSATProcessENC");
                 string query = string.Empty;
-                query += string.Format("UPDATE [{0}] SET pc.[NumConsultas] = (SELECT SUM(p.[NumConsultas]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", "ResultSATProcessENC", "ResultSATProcessENC");
-                query += string.Format("FROM [{0}] AS pc ", "ResultSATProcessENC");
+                query += string.Format("UPDATE [{0}] SET pc.[NumConsultas] = (SELECT SUM(p.[NumConsultas]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", ENC, ENC);
+                query += string.Format("FROM [{0}] AS pc ", ENC);
                 query += string.Format("WHERE pc.[SessionId] = {0} ", SessionId, ENC);
 
-                query += string.Format("UPDATE [{0}] SET pc.[NumDescargas] = (SELECT SUM(p.[NumDescargas]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", "ResultSATProcessENC", "ResultSATProcessENC");
-                query += string.Format("FROM [{0}] AS pc ", "ResultSATProcessENC");
+                query += string.Format("UPDATE [{0}] SET pc.[NumDescargas] = (SELECT SUM(p.[NumDescargas]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", ENC, ENC);
+                query += string.Format("FROM [{0}] AS pc ", ENC);
                 query += string.Format("WHERE pc.[SessionId] = {0} ", SessionId, ENC);
 
-                query += string.Format("UPDATE [{0}] SET pc.[NumImportados] = (SELECT Case when pc.NumImportados is null then SUM(p.[NumImportados]) else SUM(p.[NumImportados]) + isnull(pc.NumImportados,0) End FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", "ResultSATProcessENC", "ResultSATProcessENC");
-                query += string.Format("FROM [{0}] AS pc ", "ResultSATProcessENC");
+                query += string.Format("UPDATE [{0}] SET pc.[NumImportados] = (SELECT Case when pc.NumImportados is null then SUM(p.[NumImportados]) else SUM(p.[NumImportados]) + isnull(pc.NumImportados,0) End FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", ENC, ENC);
+                query += string.Format("FROM [{0}] AS pc ", ENC);
                 query += string.Format("WHERE pc.[SessionId] = {0} ", SessionId, ENC);
 
-                query += string.Format("UPDATE [{0}] SET pc.[CancIssued] = (SELECT SUM(p.[CancIssued]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", "ResultSATProcessENC", "ResultSATProcessENC");
-                query += string.Format("FROM [{0}] AS pc ", "ResultSATProcessENC");
+                query += string.Format("UPDATE [{0}] SET pc.[CancIssued] = (SELECT SUM(p.[CancIssued]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", ENC, ENC);
+                query += string.Format("FROM [{0}] AS pc ", ENC);
                 query += string.Format("WHERE pc.[SessionId] = {0} ", SessionId, ENC);
 
-                query += string.Format("UPDATE [{0}] SET pc.[CancReceived] = (SELECT SUM(p.[CancReceived]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", "ResultSATProcessENC", "ResultSATProcessENC");
-                query += string.Format("FROM [{0}] AS pc ", "ResultSATProcessENC");
+                query += string.Format("UPDATE [{0}] SET pc.[CancReceived] = (SELECT SUM(p.[CancReceived]) FROM [{1}] AS p WHERE pc.[SessionId] = p.[SessionId]) ", ENC, ENC);
+                query += string.Format("FROM [{0}] AS pc ", ENC);
                 query += string.Format("WHERE pc.[SessionId] = {0} ", SessionId, ENC);
 
                 LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(query, LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK);
