@@ -968,9 +968,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 MaestraRow["TipodeComprobante"] = Funciones.sqlEscape(MaestraInfo.TipoComprobante);
                 MaestraRow["AgrupacionID"] = MaestraInfo.AgrupacionId;
                 MaestraRow["RFCEmisor"] = StringLimit(Funciones.sqlEscape(MaestraInfo.RFCEmisor), 300);
-                MaestraRow["RazonSocialEmisor"] = StringLimit(Funciones.sqlEscape(MaestraInfo.RazonSocialEmisor.Replace("'", @"''")), 500);
+                MaestraRow["RazonSocialEmisor"] = StringLimit(MaestraInfo.RazonSocialEmisor, 500);
                 MaestraRow["RFCReceptor"] = StringLimit(Funciones.sqlEscape(MaestraInfo.RFCReceptor), 300);
-                MaestraRow["RazonSocialReceptor"] = StringLimit(Funciones.sqlEscape(MaestraInfo.RazonSocialReceptor.Replace("'", @"''")), 500);
+                MaestraRow["RazonSocialReceptor"] = StringLimit(MaestraInfo.RazonSocialReceptor, 500);
                 MaestraRow["Subtotal"] = MaestraInfo.Subtotal;
                 MaestraRow["Descuento"] = MaestraInfo.Descuento;
                 MaestraRow["Iva"] = MaestraInfo.Iva;
@@ -991,10 +991,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 MaestraRow["Cancelado1"] = (MaestraInfo.Cancelado) ? "1" : "0";
                 MaestraRow["Informacion"] = Funciones.sqlEscape(MaestraInfo.Informacion);
                 MaestraRow["Valido"] = (MaestraInfo.IsValid) ? "1" : "0";
-                //Evitamos problemas de insercion con comilla sencilla
+                //Guardamos el XML cuando el UUID tiene la longitud completa
                 if (MaestraInfo.uuid.Length == 36)
                 {
-                    MaestraRow["XML"] = Funciones.sqlEscape(MaestraInfo.XML.Replace("'", @"''"));
+                    MaestraRow["XML"] = MaestraInfo.XML;
                 }
                 MaestraRow["IdPDF"] = MaestraInfo.IdPDF;
                 MaestraRow["CanceladoContabilizado"] = (MaestraInfo.CanceladoContabilizado) ? "1" : "0";
@@ -1674,12 +1674,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                     }
                 }
 
-                foreach (DataRow dRow in _BookList.Find(p => p.BookName == "valesdedespensa").DataContent.Rows)
+                foreach (DataRow dRow in _BookList.Find(p => p.BookName == "ValesDeDespensa").DataContent.Rows)
                 {
                     dRow["IdValesDeDespensa"] = IdValesDeDespensa + Convert.ToInt32(dRow["IdValesDeDespensa"].ToString());
                 }
 
-                foreach (DataRow dRow in _BookList.Find(p => p.BookName == "valesdedespensaDET").DataContent.Rows)
+                foreach (DataRow dRow in _BookList.Find(p => p.BookName == "ValesDeDespensaDET").DataContent.Rows)
                 {
                     dRow["IdValesDeDespensaDET"] = IdValesDeDespensaDET + Convert.ToInt32(dRow["IdValesDeDespensaDET"].ToString());
                 }
@@ -1720,8 +1720,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 }
 
                 //Vales de Despensa si es que tiene
-                this.BulkIns(ValesDeDespensaTableName, _BookList.Find(p => p.BookName == "valesdedespensa").DataContent);
-                this.BulkIns(ValesDeDespensaTableNameDET, _BookList.Find(p => p.BookName == "valesdedespensaDET").DataContent);
+                this.BulkIns(ValesDeDespensaTableName, _BookList.Find(p => p.BookName == "ValesDeDespensa").DataContent);
+                this.BulkIns(ValesDeDespensaTableNameDET, _BookList.Find(p => p.BookName == "ValesDeDespensaDET").DataContent);
 
                 if (mGeneralConfig.EstadoDeCuentaCombustible && !IsNullEstadoDeCuentaCombustible)
                 {
@@ -2054,8 +2054,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 foreach (DataRow dr in dt.Rows)
                 {
                     SQLString += String.Format(@" UPDATE {0} SET 
-                                                            Fecha_Confirmacion = '{2}', 
-                                                            Fecha_Cancelacion = '{3}',
+                                                            Fecha_Confirmacion = '{3}', 
+                                                            Fecha_Cancelacion = '{2}',
                                                             kValidarCFDI = 0, [Status] = 'Proceso Terminado', Cancelado = 1, Valido = 1
                                                             WHERE 
                                                             UUID = '{1}'",
@@ -2186,7 +2186,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                 fieldstr = fieldstr.Substring(0, fieldstr.Length - 1);
                 valuesstr = valuesstr.Substring(0, valuesstr.Length - 1);
 
-                LastId = Convert.ToInt32(SqlHelper.ExecuteDatatable(String.Format(@"INSERT INTO {0} ( {1} ) VALUES ( {2} ); ", ProcessTableName, fieldstr, valuesstr) + String.Format(@"SELECT LAST_INSERT_ID();", ProcessTableName, fieldstr, valuesstr), CONFIG.CONN_STRING_BOOK).Rows[0][0].ToString());
+                LastId = Convert.ToInt32(SqlHelper.ExecuteDatatable(String.Format(@"INSERT INTO {0} ( {1} ) VALUES ( {2} ); ", ProcessTableName, fieldstr, valuesstr) + String.Format(@"SELECT CAST(SCOPE_IDENTITY() AS INT);", ProcessTableName, fieldstr, valuesstr), CONFIG.CONN_STRING_BOOK).Rows[0][0].ToString());
             }
             catch
             {
@@ -2327,7 +2327,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                                                 , CFDITableName
                                                 , GlobalClass.DBZeroDate
                                 )
-                                + String.Format(@"SELECT EndOn FROM {0} WHERE Id = '{2}'", ProcessTableName, "Status", ProccesId)
+                                + String.Format(@"SELECT COUNT(1) FROM {0} WHERE Id = '{2}' AND EndOn IS NOT NULL", ProcessTableName, "Status", ProccesId)
                                 + GlobalClass.CFSQL_RESET_DATEFORMAT
                                 + GlobalClass.CFSQL_RESET_DATEFIRST
                                 , CONFIG.CONN_STRING_BOOK));
@@ -2352,7 +2352,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
                             GlobalClass.CFSQL_SET_DATEFORMAT
                           + GlobalClass.CFSQL_SET_DATEFIRST
                           + String.Format(@"UPDATE {0} SET Comments = '{2}' WHERE Id = '{3}'", ProcessTableName, "Status", EscapeSql(Funciones.StringLimit(Mssg, 400, "...")), ProccesId)
-                          + String.Format(@"SELECT Comments FROM {0} WHERE Id = '{2}'", ProcessTableName, "Status", ProccesId)
+                          + String.Format(@"SELECT COUNT(1) FROM {0} WHERE Id = '{2}'", ProcessTableName, "Status", ProccesId)
                           + GlobalClass.CFSQL_RESET_DATEFORMAT
                           + GlobalClass.CFSQL_RESET_DATEFIRST
                           , CONFIG.CONN_STRING_BOOK));
