@@ -549,6 +549,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATWSProcess
                 if (aux)
                 {
                     FechaBusqueda = new DateTime(anioinicio - 1, 10, 1);
+                    NumeroDias = (new DateTime(anioinicio, 1, 1) - FechaBusqueda).Days;
                 }
                 else
                 {
