@@ -211,11 +211,15 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects
                                 i.TableName = CLS_Encryption.Encrypt(i.TableName);
                             }
 
+                    try
+                    {
                     string xml = this.Serialize(encoding);
                     streamWriter = new System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8);
                     streamWriter.WriteLine(xml);
                     streamWriter.Close();
-
+                    }
+                    finally
+                    {
                     // Desencriptamos la informacón para continuar trabajando con la clase instanciada:
                     if (this.ServerConfig != null)
                         foreach (var i in this.ServerConfig)
@@ -227,6 +231,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects
                                 i.DataBaseName = CLS_Encryption.Decrypt(i.DataBaseName);
                                 i.TableName = CLS_Encryption.Decrypt(i.TableName);
                             }
+                    }
             }
             finally
                 {
