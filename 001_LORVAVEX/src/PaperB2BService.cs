@@ -316,7 +316,7 @@ internal sealed class PaperB2BService {
             CLS_MAESTRA _MAESTRA = new CLS_MAESTRA { ConnectionString = this.ConnectionString() };
             this.tableName = _MAESTRA.GetHeaderTableName("B2B");
             if (!string.IsNullOrEmpty(this.tableName)) {
-                string cmdText = string.Format("DELETE FROM {0} WHERE AEBT_PK = {1}", this.tableName, p_RowId);
+                string cmdText = string.Format("SELECT COUNT(1) AS Total FROM {0} WHERE AEBT_PK = {1}", this.tableName, p_RowId);
                 return Convert.ToInt32(SqlHelper.ExecuteScalar(cmdText, this.ConnectionString()));
             }
             else {
