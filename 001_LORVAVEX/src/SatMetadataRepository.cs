@@ -112,7 +112,7 @@ internal sealed class SatMetadataRepository
         {
             if (!string.IsNullOrEmpty(_tableName))
             {
-                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT * FROM {0} WITH(NOLOCK) WHERE ID = {1}", _tableName, id), GetConnectionString());
+                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT * FROM [{0}] WITH(NOLOCK) WHERE ID = {1}", _tableName, id), GetConnectionString());
 
                 if (dt != null && dt.Rows.Count > 0)
                 {
@@ -141,7 +141,7 @@ internal sealed class SatMetadataRepository
             if (!string.IsNullOrEmpty(_tableName))
             {
                 List<LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess.CLS_MetadatosInfo> metas = new List<LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess.CLS_MetadatosInfo>();
-                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT [ID],[UUID],[NombreEmisor],[NombreReceptor] FROM [{0}] WITH(NOLOCK) WHERE [UUID] = '{1}'", _tableName, (uuid ?? string.Empty).Replace("'", "''")), GetConnectionString());
+                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT [ID],[UUID],[NombreEmisor],[RFCEmisor],[NombreReceptor],[RFCReceptor],[RFCProvCertif] FROM [{0}] WITH(NOLOCK) WHERE [UUID] = '{1}'", _tableName, (uuid ?? string.Empty).Replace("'", "''")), GetConnectionString());
 
                 if (dt != null && dt.Rows.Count > 0)
                 {
