@@ -40,16 +40,16 @@ internal sealed class SeriesRepository
                 foreach (DataRow dr in dtLimites.Rows)
                 {
                     serieInfo = new CLS_SerieInfo();
-                    serieInfo.Id = dr["ID"] != null ? Convert.ToInt32(dr["ID"]) : 0;
-                    serieInfo.RFC = dr["RFC"] != null ? dr["RFC"].ToString() : string.Empty;
-                    serieInfo.OperationType = dr["OperationType"] != null ? Convert.ToInt32(dr["OperationType"]) : 1;
-                    serieInfo.Serie = dr["Serie"] != null ? dr["Serie"].ToString().Trim() : string.Empty;
-                    serieInfo.Active = dr["Activo"] != null ? Convert.ToBoolean(dr["Activo"]) : false;
-                    serieInfo.NextFolio = dr["NextFolio"] != null ? Convert.ToInt64(dr["NextFolio"]) : (long)1;
-                    serieInfo.BookId = dr["BookId"] != null ? Convert.ToInt32(dr["BookId"]) : 0;
-                    serieInfo.IsRetencion = dr["IsRetencion"] != null ? Convert.ToBoolean(dr["IsRetencion"]) : false;
-                    serieInfo.TimbraFactura = dr["TimbraFactura"] != null ? dr["TimbraFactura"].ToString() : string.Empty;
-                    serieInfo.OmitirFactura = dr["OmitirFactura"] != null ? Convert.ToBoolean(dr["OmitirFactura"]) : true;
+                    serieInfo.Id = dr["ID"] != DBNull.Value ? Convert.ToInt32(dr["ID"]) : 0;
+                    serieInfo.RFC = dr["RFC"] != DBNull.Value ? dr["RFC"].ToString() : string.Empty;
+                    serieInfo.OperationType = dr["OperationType"] != DBNull.Value ? Convert.ToInt32(dr["OperationType"]) : 1;
+                    serieInfo.Serie = dr["Serie"] != DBNull.Value ? dr["Serie"].ToString().Trim() : string.Empty;
+                    serieInfo.Active = dr["Activo"] != DBNull.Value ? Convert.ToBoolean(dr["Activo"]) : false;
+                    serieInfo.NextFolio = dr["NextFolio"] != DBNull.Value ? Convert.ToInt64(dr["NextFolio"]) : (long)1;
+                    serieInfo.BookId = dr["BookId"] != DBNull.Value ? Convert.ToInt32(dr["BookId"]) : 0;
+                    serieInfo.IsRetencion = dr["IsRetencion"] != DBNull.Value ? Convert.ToBoolean(dr["IsRetencion"]) : false;
+                    serieInfo.TimbraFactura = dr["TimbraFactura"] != DBNull.Value ? dr["TimbraFactura"].ToString() : string.Empty;
+                    serieInfo.OmitirFactura = dr["OmitirFactura"] != DBNull.Value ? Convert.ToBoolean(dr["OmitirFactura"]) : true;
 
                     limitesList.Add(serieInfo);
                 }
