@@ -64,10 +64,10 @@ internal sealed class UserSerieRepository
                     {
                         _UserSerieInfo = new CLS_UserSerieInfo();
                         _UserSerieInfo.Id = Convert.ToInt32(item["Id"]);
-                        if (item["[251]"] != DBNull.Value)
-                            _UserSerieInfo.Usuario = item["[251]"].ToString(); ;
-                        if (item["[739]"] != DBNull.Value)
-                            _UserSerieInfo.Serie = item["[739]"].ToString(); ;
+                        if (item["251"] != DBNull.Value)
+                            _UserSerieInfo.Usuario = item["251"].ToString(); ;
+                        if (item["739"] != DBNull.Value)
+                            _UserSerieInfo.Serie = item["739"].ToString(); ;
 
                         resultFunc.Add(_UserSerieInfo);
                     }
@@ -130,7 +130,7 @@ internal sealed class UserSerieRepository
                 _headerInfo.Add(new CLS_FieldValues("[251]", _UserSerieInfo.Usuario, ModEnums.FieldType.STRING));
                 _headerInfo.Add(new CLS_FieldValues("[739]", _UserSerieInfo.Serie, ModEnums.FieldType.STRING));
 
-                return Functions.UpdateinBook("351", _headerInfo, null, _UserSerieInfo.Id);
+                return Functions.UpdateinBook("351", _headerInfo, null, _UserSerieInfo.Id, GetConnectionString());
 
             } else {
                 throw new Exception("No se especificó la llave de filtro para el catálogo a eliminar.");
