@@ -147,7 +147,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Restricciones
                     fvals.Add(new CLS_FieldValues("AsignadoAUsuario", UserSucursalInfo.Usuario, ModEnums.FieldType.TYPE_TEXT));
                     fvals.Add(new CLS_FieldValues("Sucursal", UserSucursalInfo.Sucursal, ModEnums.FieldType.TYPE_TEXT));
 
-                    return Functions.UpdateinBook(m_BookNamePrefix, fvals, null, UserSucursalInfo.Id);
+                    return Functions.UpdateinBook(m_BookNamePrefix, fvals, null, UserSucursalInfo.Id, ConnectionString);
                 }
                 else
                 {
