@@ -113,7 +113,7 @@ internal sealed class CatalogRepository
         {
             if (!string.IsNullOrEmpty(_tableName))
             {
-                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT * FROM {0} WITH(NOLOCK) WHERE ID = {1}", _tableName, id), GetConnectionString());
+                System.Data.DataTable dt = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(string.Format("SELECT * FROM [{0}] WITH(NOLOCK) WHERE ID = {1}", _tableName, id), GetConnectionString());
 
                 if (dt != null && dt.Rows.Count > 0)
                 {
