@@ -145,7 +145,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.Restricciones
                     fvals.Add(new CLS_FieldValues("AsignadoAUsuario", UserSerieInfo.Usuario, ModEnums.FieldType.TYPE_TEXT));
                     fvals.Add(new CLS_FieldValues("Serie", UserSerieInfo.Serie, ModEnums.FieldType.TYPE_TEXT));
 
-                    return Functions.UpdateinBook(m_BookNamePrefix, fvals, null, UserSerieInfo.Id);
+                    return Functions.UpdateinBook(m_BookNamePrefix, fvals, null, UserSerieInfo.Id, ConnectionString);
                 }
                 else
                 {
