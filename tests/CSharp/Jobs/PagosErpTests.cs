@@ -1,8 +1,10 @@
 // ERP payment reconciliation: CLS_PagosERP_DAL.ConciliarPagos runs the reconciliation of CLS_PagoConciliado_DAL,
 // whose steps reach the callback; with no SQL Server here the stored procedure's call is where it stops. A payment is
-// stored in the book PagosERP that the install creates, under the columns the DAL writes, reads and queries.
+// stored in the book PagosERP that the install creates, under the columns the DAL writes, reads and queries. The
+// reconciled rows are grouped by payment with the key, id and payment UUID by which the save step relates their invoices.
 using System;
 using System.Collections.Generic;
+using System.Data;
 using System.Linq;
 using System.Reflection;
 using System.Text.RegularExpressions;
@@ -50,6 +52,49 @@ namespace AuditaNET.Tests.Jobs
                 .Where(p => p.Name.StartsWith("CLS_PagosERP_")).Select(p => (string)p.GetValue(null, null)));
             Assert.Contains("FROM " + CLS_PagosERP_DAL.BookName + " P", queries);
             Assert.All(Regex.Matches(queries, @"\b[PE]\.(\w+)").Cast<Match>(), column => Assert.True(table.Columns.Contains(column.Groups[1].Value), column.Value));
+        }
+
+        [Fact]
+        public void AReconciledPaymentIsGroupedWithTheKeyIdAndUuidThatTheSaveStepRelatesItsInvoicesBy()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            string llave = StringLookup.wk(996619678);
+            var filas = new DataTable();
+            foreach (var columna in new[] { "RFCEmisorSAT", "RFCEmpresa", "RFCReceptorSAT", "RFCEmpresaSAT", "NombreEmisorSAT", "Clave", "RFC", "RazonSocial",
+                "FechaPago", "FormaPago", "Moneda", "TipoComprobante", "TipoCambio", "MontoPago", "SeriePago", "FolioPago", "UUIDPago", "FechaPagoSAT",
+                "FechaFacturacionSAT", "FechaTimbradoSAT", "MonedaSAT", "MontoPagoSAT", "ExisteSAT", "DatosCorrectos", "ExisteEmpresa", "Notificar",
+                "CorreoProveedor", "NoDocumentoPago", "UUIDPagoSAT", "UUIDFactura", "ImportePagado", "Mensajes", "Errores", llave })
+                filas.Columns.Add(columna);
+            filas.Columns.Add("IdPago", typeof(int));
+            string uuidPago = "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02";
+            var facturas = new[] { "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E03" };
+            for (int i = 0; i < facturas.Length; i++)
+            {
+                var fila = filas.Rows.Add();
+                fila["RFC"] = "BBB010101BBB";
+                fila["FechaPago"] = "2024-12-02";
+                fila["Moneda"] = "MXN";
+                fila["MontoPago"] = "1160.50";
+                fila["ExisteSAT"] = "True";
+                fila["DatosCorrectos"] = "True";
+                fila["Notificar"] = "False";
+                fila["NoDocumentoPago"] = "PAGO-1";
+                fila["UUIDPagoSAT"] = uuidPago;
+                fila["UUIDFactura"] = facturas[i];
+                fila["ImportePagado"] = "580.25";
+                fila[llave] = string.Format(StringLookup.wk(996499098), "PAGO-1", uuidPago);
+                fila["IdPago"] = i;
+            }
+
+            var pagos = (DataSet)typeof(CLS_PagoConciliado_DAL).GetMethod("SepararPagosFacturas", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(new CLS_PagoConciliado_DAL(), new object[] { filas });
+            var relacion = new DataRelation("PagosConciliadosDetalle", pagos.Tables[0].Columns[llave], pagos.Tables[1].Columns[llave]);
+            pagos.Relations.Add(relacion);
+
+            var pago = pagos.Tables[0].Rows.Cast<DataRow>().Single();
+            pago["IdPago"] = 41;
+            Assert.Equal(uuidPago, pago["UUIDPagoSAT"]);
+            Assert.Equal(facturas, pago.GetChildRows(relacion).Select(f => (string)f["UUIDFactura"]));
         }
     }
 }
