@@ -338,6 +338,7 @@ internal sealed partial class CfdiImporter
                         AdvanceProgress();
 
                         gBitacoraInfo_temp = new CLS_BitacoraInfo();
+                        gMaestraInfo_temp = null;
 
                         CLS_IoXML_BAL CLS_IoXML_BAL = new CLS_IoXML_BAL { FacturakInfo = eBookCompaniaInfo, GralConfig = generalConfig, AgrupacionesList = listAgrupaciones, CompanyList = listCompañias };
 
@@ -673,6 +674,10 @@ internal sealed partial class CfdiImporter
 
                             lst_Concatenados.Add(currentUuid);
 
+                        }
+                        else
+                        {
+                            throw new Exception("El archivo XML no es válido");
                         }
                     }
                     catch (System.Exception ex)
