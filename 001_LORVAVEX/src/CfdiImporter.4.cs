@@ -160,6 +160,7 @@ internal sealed partial class CfdiImporter
 		}
 		catch (Exception)
 		{
+			throw;
 		}
 	}
 
