@@ -97,9 +97,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                     CanceladoList = new List<string[]>();
                     // Esto es para procesar de 'xx' en 'xx' los registros
                     var dtSatNuevos = objMainSATProcess.GetDownloadedCFDIs(SesionId, (int)CFDIType, MaxFilesByBulk);
-                    x = dtSatNuevos.Rows.Count;
+                    x = dtSatNuevos != null ? dtSatNuevos.Rows.Count : 0;
 
-                    if (dtSatNuevos.Rows.Count > 0)
+                    if (dtSatNuevos != null && dtSatNuevos.Rows.Count > 0)
                     {
                         foreach (DataRow drSatNuevos in dtSatNuevos.Rows)
                         {
@@ -124,6 +124,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                 throw new Exception("Por error del SAT, el archivo no se descargó.");
                             }
                             objBitacora = new CLS_BitacoraInfo();
+                            objgMaestra = null;
                             CLS_IoXML_BAL objIoXML = new CLS_IoXML_BAL
                             {
                                 FacturakInfo = objCompanyInfo,
@@ -403,6 +404,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                      UtilImport.ImportSupplierProduct || UtilImport.ImportEmployee || UtilImport.ImportEmployeeConcept))
                                     UtilImport.ReadXML(objgMaestra.XML, 0); //gMaestraGLOB  
                             }
+                            else
+                                throw new Exception("El archivo XML no es válido");
                         }
                         catch (Exception error)
                         {
