@@ -16,8 +16,6 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
 
             String strXMLFilePath_ = XMLFile_;
             String strValue = ShowFormTest("Overwite");
-
-            strValue = ShowFormTest();
             if (string.IsNullOrEmpty(strValue))
                 return;
 
@@ -167,7 +165,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                 {
                                     comprobante32 = Zalrevik.Core.EntityObjects.cfdv3_2.Comprobante.LoadFromFile(sFilePath);
                                 }
-                                catch (Exception) { }
+                                catch (Exception) { throw; }
 
                                 gMaestraInfo = ioxmlBAL.GetXMLInfo(gMaestraInfo, comprobante32, bitacoraInfo);
                                 ioxmlBAL.SetImpuestoISH(ref gMaestraInfo, comprobante32);
