@@ -220,8 +220,11 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
         {
             try
             {
-                InsertComprobanteTrasladoRows(MyCfdv22, _IdConcepto);
-                InsertComprobanteRetencionRows(MyCfdv22, _IdConcepto);
+                if (MyCfdv22.Impuestos != null)
+                {
+                    InsertComprobanteTrasladoRows(MyCfdv22, _IdConcepto);
+                    InsertComprobanteRetencionRows(MyCfdv22, _IdConcepto);
+                }
             }
 
             catch (Exception Ex)
