@@ -147,6 +147,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             band[Const.CampoImporteImpuestoRetenido] = bandImpuestoRetenido.Importe;
                         }
 
+                        if (dr.Impuestos.Traslados != null)
                         foreach (ComprobanteConceptoImpuestosTraslado rowTraslado in dr.Impuestos.Traslados)
                         {
                             if (rowTraslado.Impuesto.ToString() == Const.StringIVA)
@@ -166,7 +167,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     }
 
                     importe = 0;
-                    if (dr.Impuestos != null)
+                    if (dr.Impuestos != null && dr.Impuestos.Traslados != null)
                     {
                         foreach (ComprobanteConceptoImpuestosTraslado rowTraslado in dr.Impuestos.Traslados)
                         {
