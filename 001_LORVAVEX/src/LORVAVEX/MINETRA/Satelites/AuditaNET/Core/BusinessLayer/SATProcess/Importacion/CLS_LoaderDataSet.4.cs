@@ -446,7 +446,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 				rowCabecero["CCO_FOLIO"] = e.Folio;
 
 				DateTime FechaAux = DateTime.Parse(cdsSchema.Tables["X509Data"].Rows[0]["fechacert"].ToString());
-				if (!string.IsNullOrEmpty(FechaAux.ToString("yyyy-MM-dd")))
+				if (FechaAux.Kind != DateTimeKind.Unspecified)
 				{
 					rowCabecero["fechacert"] = DateTimeOffset.Parse(cdsSchema.Tables["X509Data"].Rows[0]["fechacert"].ToString()).UtcDateTime;
 				}
@@ -455,7 +455,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 					rowCabecero["fechacert"] = DateTime.Parse(cdsSchema.Tables["X509Data"].Rows[0]["fechacert"].ToString());
 				}
 				FechaAux = DateTime.Parse(cdsSchema.Tables["Comprobante"].Rows[0]["Fecha"].ToString());
-				if (!string.IsNullOrEmpty(FechaAux.ToString("yyyy-MM-dd")))
+				if (FechaAux.Kind != DateTimeKind.Unspecified)
 				{
 					rowCabecero["CCO_FECHA"] = DateTimeOffset.Parse(cdsSchema.Tables["Comprobante"].Rows[0]["Fecha"].ToString()).UtcDateTime;
 				}
