@@ -288,13 +288,13 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 dRow["strxml"] = this.XmlContent;
 
                 DateTime oDateTimeFch = DateTime.Parse(oDataSetXml.Tables["proc_mta_cfd"].Rows[0]["datfchemi"].ToString());
-                if (!String.IsNullOrEmpty(oDateTimeFch.ToString("yyyy-MM-dd hh:mm:ss")))
+                if (oDateTimeFch.Kind != DateTimeKind.Unspecified)
                     dRow["datfchemi"] = DateTimeOffset.Parse(oDataSetXml.Tables["proc_mta_cfd"].Rows[0]["datfchemi"].ToString()).UtcDateTime;
                 else
                     dRow["datfchemi"] = DateTime.Parse(oDataSetXml.Tables["proc_mta_cfd"].Rows[0]["datfchemi"].ToString());
 
                 oDateTimeFch = DateTime.Parse(oDataSetXml.Tables["proc_mta_tfd"].Rows[0]["fechatimbrado"].ToString());
-                if (!String.IsNullOrEmpty(oDateTimeFch.ToString("yyyy-MM-dd hh:mm:ss")))
+                if (oDateTimeFch.Kind != DateTimeKind.Unspecified)
                     dRow["datfchtmb"] = DateTimeOffset.Parse(oDataSetXml.Tables["proc_mta_tfd"].Rows[0]["fechatimbrado"].ToString()).UtcDateTime;
                 else
                     dRow["datfchtmb"] = DateTime.Parse(oDataSetXml.Tables["proc_mta_tfd"].Rows[0]["fechatimbrado"].ToString());
