@@ -142,6 +142,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 							{
 								foreach (DataRow subsidioRow in dataSet.Tables["Nomina_OtrosPagos_OtroPago_SubsidioAlEmpleo"].Rows)
 								{
+									if (!IsChildRowOf(subsidioRow, otroPagoRow))
+									{
+										continue;
+									}
 									SubsidioAlEmpleoEntity subsidio = new SubsidioAlEmpleoEntity();
 									if (dataSet.Tables["Nomina_OtrosPagos_OtroPago_SubsidioAlEmpleo"].Columns.Contains("SubsidioCausado") && subsidioRow["SubsidioCausado"] != DBNull.Value)
 									{
@@ -154,6 +158,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 							{
 								foreach (DataRow compensacionRow in dataSet.Tables["Nomina_OtrosPagos_OtroPago_CompensacionSaldosAFavor"].Rows)
 								{
+									if (!IsChildRowOf(compensacionRow, otroPagoRow))
+									{
+										continue;
+									}
 									CompensacionSaldosAFavorEntity compensacion = new CompensacionSaldosAFavorEntity();
 									if (dataSet.Tables["Nomina_OtrosPagos_OtroPago_CompensacionSaldosAFavor"].Columns.Contains("SaldoAFavor") && compensacionRow["SaldoAFavor"] != DBNull.Value)
 									{
@@ -205,17 +213,17 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 											}
 										}
 									}
-									if (emisorSet.Tables.Contains("Nomina_Emisor_EntidadSNCF"))
+									if (emisorSet.Tables.Contains("EntidadSNCF"))
 									{
 										payroll.Emisor.EntidadSNCF = new EntidadSNCFEntity();
-										foreach (DataRow entidadRow in emisorSet.Tables["Nomina_Emisor_EntidadSNCF"].Rows)
+										foreach (DataRow entidadRow in emisorSet.Tables["EntidadSNCF"].Rows)
 										{
 											EntidadSNCFEntity entidad = new EntidadSNCFEntity();
-											if (emisorSet.Tables["Nomina_Emisor_EntidadSNCF"].Columns.Contains("OrigenRecurso"))
+											if (emisorSet.Tables["EntidadSNCF"].Columns.Contains("OrigenRecurso"))
 											{
 												entidad.OrigenRecurso = entidadRow["OrigenRecurso"].ToString();
 											}
-											if (emisorSet.Tables["Nomina_Emisor_EntidadSNCF"].Columns.Contains("MontoRecursoPropio") && entidadRow["MontoRecursoPropio"] != DBNull.Value)
+											if (emisorSet.Tables["EntidadSNCF"].Columns.Contains("MontoRecursoPropio") && entidadRow["MontoRecursoPropio"] != DBNull.Value)
 											{
 												entidad.MontoRecursoPropio = Convert.ToDecimal(entidadRow["MontoRecursoPropio"].ToString());
 											}
@@ -306,17 +314,17 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 											nomina.Receptor.CuentaBancaria = receptorRow["CuentaBancaria"].ToString();
 										}
 									}
-									if (receptorSet.Tables.Contains("Nomina_Receptor_SubContratacion"))
+									if (receptorSet.Tables.Contains("SubContratacion"))
 									{
 										payroll.Receptor.SubContrataciones = new List<SubContratacionEntity>();
-										foreach (DataRow subContratacionRow in receptorSet.Tables["Nomina_Receptor_SubContratacion"].Rows)
+										foreach (DataRow subContratacionRow in receptorSet.Tables["SubContratacion"].Rows)
 										{
 											SubContratacionEntity subContratacion = new SubContratacionEntity();
-											if (receptorSet.Tables["Nomina_Receptor_SubContratacion"].Columns.Contains("RfcLabora"))
+											if (receptorSet.Tables["SubContratacion"].Columns.Contains("RfcLabora"))
 											{
 												subContratacion.RfcLabora = subContratacionRow["RfcLabora"].ToString();
 											}
-											if (receptorSet.Tables["Nomina_Receptor_SubContratacion"].Columns.Contains("PorcentajeTiempo") && subContratacionRow["PorcentajeTiempo"] != DBNull.Value)
+											if (receptorSet.Tables["SubContratacion"].Columns.Contains("PorcentajeTiempo") && subContratacionRow["PorcentajeTiempo"] != DBNull.Value)
 											{
 												subContratacion.PorcentajeTiempo = Convert.ToDecimal(subContratacionRow["PorcentajeTiempo"].ToString());
 											}
