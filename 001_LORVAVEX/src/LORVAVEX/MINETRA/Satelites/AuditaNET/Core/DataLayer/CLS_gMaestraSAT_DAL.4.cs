@@ -89,7 +89,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     _finalScript.Append(FormatLookup(996580299, ReciboColumn(row, 996473089), ReciboColumn(row, 996473125), 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
-                    _finalScript.Append(FormatLookup(996574010, 0, deduccion.Importe, 0));
+                    _finalScript.AppendLine(FormatLookup(996574010, 0, deduccion.Importe, 0));
                     _finalScript.AppendLine(StringLookup.wk(996580150));
                 }
             }
@@ -121,7 +121,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     _finalScript.Append(FormatLookup(996580299, ReciboColumn(row, 996473089), ReciboColumn(row, 996473125), valorMercado, precioAlOtorgarse, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
-                    _finalScript.Append(FormatLookup(996574010, 0, 0, 0));
+                    _finalScript.AppendLine(FormatLookup(996574010, 0, 0, 0));
                     _finalScript.AppendLine(StringLookup.wk(996580150));
 
                     if (percepcion.HorasExtra != null)
