@@ -6,6 +6,9 @@ using System.IO;
 using System.Linq;
 using System.Xml;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
+using LORVAVEX.PROCNASA;
+using LORVAVEX.PROCNASA.BusinessLayer;
 using Xunit;
 using cfdv3_2 = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_2;
 
@@ -70,6 +73,27 @@ namespace AuditaNET.Tests.Jobs
             var nomina = Assert.Single(nominas);
             Assert.Equal("1.2", nomina.Version);
             Assert.Equal(700m, nomina.TotalDeducciones);
+        }
+
+        // The receptor's address is optional and the receipt above has none: the payroll row of the import is still built.
+        [Fact]
+        public void BuildsTheReceiptRowOfAReceptorWithoutAddress()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            var ds = new DataSet();
+            ds.ReadXml(File12);
+            var nomina12 = new CLS_ReciboSAT_BAL().CreateNomina12Object3_3_List(ds, Receipt()).Single();
+            var nomina11 = new CFDLib.Entities.NominaEntity { Version = "1.1", NumEmpleado = "0042" };
+
+            DataRow row12 = new CLS_ReciboSAT_DAL().FillRecibo12SAT(nomina12, Receipt(), Uuid).Rows[0];
+            DataRow row11 = new CLS_ReciboSAT_DAL().FillRecibo11SAT(nomina11, Receipt(), Uuid).Rows[0];
+
+            foreach (DataRow row in new[] { row12, row11 })
+            {
+                Assert.Equal("PEPJ800101AB1", row["ReceptorRfc"]);
+                Assert.Equal(string.Empty, row["ReceptorCalle"]);
+                Assert.True(row.IsNull("ReceptorCodigoPostal"));
+            }
         }
     }
 }
