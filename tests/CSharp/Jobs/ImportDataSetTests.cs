@@ -1,5 +1,5 @@
 // The import job's data set: ImportDataSetFromXMLsBySAT builds it (CLS_SchemaTables) from the CFDI XML files of a group;
-// and the importers' 3.3 branch, chosen by the version GetVersionComprobante answers, reading the master from the CFDI.
+// and the importers' 3.3 branch, chosen by the version GetVersionComprobante answers, reading the master and the payments from the CFDI.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -75,6 +75,33 @@ namespace AuditaNET.Tests.Jobs
             string version = new CLS_gMaestraSAT_BAL().GetVersionComprobante(File.ReadAllText(file));
             CLS_gMaestraInfo maestra = ioXml.GetXMLInfo3_3(new CLS_gMaestraInfo(), LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.Comprobante.LoadFromFile(file), new CLS_BitacoraInfo());
             AppDomain.CurrentDomain.SetData("Maestra", string.Join("|", version, maestra.RFCEmisor, maestra.Total, maestra.FechaFacturacion.ToString("yyyy-MM-dd")));
+        }
+
+        [Fact]
+        public void ReadsThePaymentsOfA33PaymentComplement()
+        {
+            var domain = JobsEnvironment.CreateConfiguredDomain();
+            try
+            {
+                domain.DoCallBack(ReadPagos);
+                Assert.Equal("2024-04-09T12:00:00|580.00|778|6f1c2a34-1b2c-4d5e-8f90-0a1b2c3d4e02=580.00", (string)domain.GetData("Pagos"));
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+            }
+        }
+
+        private static void ReadPagos()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            GLOBAL.gUsuario = new LORVAVEX.PROCNASA.Classes.CLS_USUARIO { Login = "prueba" };
+            string file = Path.Combine((string)AppDomain.CurrentDomain.GetData("DataFolder"), "Pagos", "P1.xml");
+            var ioXml = new CLS_IoXML_BAL { GralConfig = new CLS_GeneralConfig_Info(), AgrupacionesList = new List<CLS_AgrupacionesInfo>() };
+            ioXml.IsValid(file);
+            ioXml.GetXMLInfo3_3(new CLS_gMaestraInfo(), LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.Comprobante.LoadFromFile(file), new CLS_BitacoraInfo());
+            AppDomain.CurrentDomain.SetData("Pagos", string.Join(";", ioXml.GetPagos().Select(p => string.Join("|", p.FechaPago, p.Monto, p.NumOperacion,
+                string.Join(",", p.Documentos.Select(d => d.IdDocumento + "=" + d.ImpPagado))))));
         }
     }
 }
