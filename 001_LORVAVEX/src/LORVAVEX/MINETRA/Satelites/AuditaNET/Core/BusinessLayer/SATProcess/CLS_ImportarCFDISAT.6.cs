@@ -431,6 +431,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                             }
                             catch (Exception) { }
                         }
+                        else
+                            throw new Exception("El archivo XML no es válido");
                     }
                     catch (Exception ex)
                     {
