@@ -89,7 +89,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     _finalScript.Append(FormatLookup(996580299, ReciboColumn(row, 996473089), ReciboColumn(row, 996473125), 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
-                    _finalScript.Append(FormatLookup(996574010, 0, deduccion.Importe, 0));
+                    _finalScript.AppendLine(FormatLookup(996574010, 0, deduccion.Importe, 0));
                     _finalScript.AppendLine(StringLookup.wk(996580150));
                 }
             }
@@ -121,7 +121,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     _finalScript.Append(FormatLookup(996580299, ReciboColumn(row, 996473089), ReciboColumn(row, 996473125), valorMercado, precioAlOtorgarse, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
                     _finalScript.Append(FormatLookup(996580299, 0, 0, 0, 0, 0, 0));
-                    _finalScript.Append(FormatLookup(996574010, 0, 0, 0));
+                    _finalScript.AppendLine(FormatLookup(996574010, 0, 0, 0));
                     _finalScript.AppendLine(StringLookup.wk(996580150));
 
                     if (percepcion.HorasExtra != null)
@@ -145,7 +145,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         }
                     }
 
-                    if (Nomina12.Percepciones.JubilacionPensionRetiro != null)
+                    if (Nomina12.Percepciones.JubilacionPensionRetiro != null && ReferenceEquals(percepcion, Nomina12.Percepciones.Percepciones.First()))
                     {
                         var jubilacion = Nomina12.Percepciones.JubilacionPensionRetiro;
                         if (percepcion.TipoPercepcion == null)
@@ -176,7 +176,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         _finalScript.AppendLine(StringLookup.wk(996580150));
                     }
 
-                    if (Nomina12.Percepciones.SeparacionIndemnizacion != null)
+                    if (Nomina12.Percepciones.SeparacionIndemnizacion != null && ReferenceEquals(percepcion, Nomina12.Percepciones.Percepciones.First()))
                     {
                         var separacion = Nomina12.Percepciones.SeparacionIndemnizacion;
                         if (percepcion.TipoPercepcion == null)

@@ -50,8 +50,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 band[Const.CampoDomicilioReceptor] = DBNull.Value;
                 band[Const.CampoNombreReceptor] = e.Receptor.Nombre;
                 band[Const.CampoRFCReceptor] = e.Receptor.Rfc;
-                band[Const.CampoFolio] = e.Serie;
-                band[Const.CampoSerie] = e.Folio;
+                band[Const.CampoFolio] = e.Folio;
+                band[Const.CampoSerie] = e.Serie;
                 band[Const.CampoConfirmacion] = e.Confirmacion;
                 if (e.CfdiRelacionados.Count > 0)
                 {
@@ -147,6 +147,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                             band[Const.CampoImporteImpuestoRetenido] = bandImpuestoRetenido.Importe;
                         }
 
+                        if (dr.Impuestos.Traslados != null)
                         foreach (ComprobanteConceptoImpuestosTraslado rowTraslado in dr.Impuestos.Traslados)
                         {
                             if (rowTraslado.Impuesto.ToString() == Const.StringIVA)
@@ -166,7 +167,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                     }
 
                     importe = 0;
-                    if (dr.Impuestos != null)
+                    if (dr.Impuestos != null && dr.Impuestos.Traslados != null)
                     {
                         foreach (ComprobanteConceptoImpuestosTraslado rowTraslado in dr.Impuestos.Traslados)
                         {
