@@ -79,21 +79,21 @@ internal sealed partial class CfdiImporter
             MealVoucherInfo mealVoucher = new MealVoucherInfo();
             FuelStatementInfo fuelStatement = new FuelStatementInfo();
 
-            emptyTextA = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258)
+            issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258)
                 ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasEmitidas, separator, companyId, separator })
                 : string.Concat(new object[] { generalConfig.FolderFacturasEmitidas, separator, companyId, separator });
-            emptyTextB = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211)
+            receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211)
                 ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasRecibidas, separator, companyId, separator })
                 : string.Concat(new object[] { generalConfig.FolderFacturasRecibidas, separator, companyId, separator });
-            emptyTextC = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235)
+            issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235)
                 ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesEmitidas, separator, companyId, separator })
                 : string.Concat(new object[] { generalConfig.FolderRetencionesEmitidas, separator, companyId, separator });
-            emptyTextD = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129)
+            receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129)
                 ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesRecibidas, separator, companyId, separator })
                 : string.Concat(new object[] { generalConfig.FolderRetencionesRecibidas, separator, companyId, separator });
 
-            DirectoryInfo issuedFolder = new DirectoryInfo(emptyTextA);
-            DirectoryInfo receivedFolder = new DirectoryInfo(emptyTextB);
+            DirectoryInfo issuedFolder = new DirectoryInfo(issuedInvoicesFolder);
+            DirectoryInfo receivedFolder = new DirectoryInfo(receivedInvoicesFolder);
             DirectoryInfo sourceFolder = type == CFDIType.Issued ? issuedFolder : receivedFolder;
 
             string headerPart = StringLookup.wk(996436818);

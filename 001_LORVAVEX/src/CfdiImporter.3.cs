@@ -56,12 +56,12 @@ internal sealed partial class CfdiImporter {
             List<CLS_AgrupacionesInfo> lsAgrupaciones = new CLS_AgrupacionesSAT_BAL().GetAgreupacionesDefault();
             List<CLS_CompConInfo> lsCompany = new CLS_ComConBAL().GetEntityObjects();
             CLS_EstadoDeCuentaCombustibleInfo estadoCombustibleInfo = new CLS_EstadoDeCuentaCombustibleInfo();
-            this.emptyTextA = generalConfig.FolderFacturasEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\";
-            this.emptyTextB = generalConfig.FolderFacturasRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\";
-            this.emptyTextC = generalConfig.FolderRetencionesEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId;
-            this.emptyTextD = generalConfig.FolderRetencionesRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\";
-            DirectoryInfo emitidasFolderInfo = new DirectoryInfo(this.emptyTextA);
-            DirectoryInfo dirInfoRecibidas = new DirectoryInfo(this.emptyTextB);
+            this.issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\";
+            this.receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\";
+            this.issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId;
+            this.receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\";
+            DirectoryInfo emitidasFolderInfo = new DirectoryInfo(this.issuedInvoicesFolder);
+            DirectoryInfo dirInfoRecibidas = new DirectoryInfo(this.receivedInvoicesFolder);
             DirectoryInfo directoryInfo = tipoCFDI == CLS_SATProcess.CFDIType.Emitted ? emitidasFolderInfo : dirInfoRecibidas;
             DataRow generalSettings = this.GetProcessTable().Rows[0];
             this.importClient = Convert.ToBoolean(generalSettings["ImportClient"]);

@@ -76,13 +76,13 @@ internal sealed partial class CfdiImporter
 
 			generalConfig = generalConfigBal.GetGeneralConfigInfo();
 
-			emptyTextA = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
-			emptyTextB = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
-			emptyTextC = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId);
-			emptyTextD = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
+			issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
+			receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
+			issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId);
+			receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
 
-			var directoryFExt = new DirectoryInfo(emptyTextA);
-			var directoryFRec = new DirectoryInfo(emptyTextB);
+			var directoryFExt = new DirectoryInfo(issuedInvoicesFolder);
+			var directoryFRec = new DirectoryInfo(receivedInvoicesFolder);
 
 			var maestra_Table = maestraBAL.GetTableSchema(StringLookup.wk(996495903), StringLookup.wk(996436818));
 			var comprobante_Table = maestraBAL.GetTableSchema(StringLookup.wk(996428319), StringLookup.wk(996436818));

@@ -46,10 +46,10 @@ internal sealed partial class CfdiImporter
     private CLS_MAESTRA masterData = new CLS_MAESTRA();
     private CLS_GeneralConfig_BAL generalConfigBal = new CLS_GeneralConfig_BAL();
     private CLS_GeneralConfig_Info generalConfig = new CLS_GeneralConfig_Info();
-    private string emptyTextA = string.Empty;
-    private string emptyTextB = string.Empty;
-    private string emptyTextC = string.Empty;
-    private string emptyTextD = string.Empty;
+    private string issuedInvoicesFolder = string.Empty;
+    private string receivedInvoicesFolder = string.Empty;
+    private string issuedRetentionsFolder = string.Empty;
+    private string receivedRetentionsFolder = string.Empty;
     private DataTable scratchTable = new DataTable();
     private string emptyTextE = string.Empty;
     private string currentUuid = string.Empty;
