@@ -187,7 +187,7 @@ internal sealed partial class CfdiImporter
 
             DataRow processRow = GetProcessTable().Rows[0];
             importClient = Convert.ToBoolean(processRow[StringLookup.wk(996498584)]);
-            hasErrors = Convert.ToBoolean(processRow[StringLookup.wk(996498564)]);
+            importSupplier = Convert.ToBoolean(processRow[StringLookup.wk(996498564)]);
             importEmployee = Convert.ToBoolean(processRow[StringLookup.wk(996498606)]);
             importProduct = Convert.ToBoolean(processRow[StringLookup.wk(996498521)]);
             importSupplierProduct = Convert.ToBoolean(processRow[StringLookup.wk(996498500)]);
@@ -731,7 +731,7 @@ internal sealed partial class CfdiImporter
                     masterDal.Save4(masterDal.GetComprobanteCancelado(companyId));
                 }
 
-                if (filesProcessed >= timeoutMs)
+                if (filesProcessed >= maxFilesPerProcess)
                 {
                     SatProcess.CurrentSettings = new SatProcessInfo();
                     SatProcess.CurrentSettings.Id = companyId;
@@ -743,7 +743,7 @@ internal sealed partial class CfdiImporter
                     {
                         SatProcess.LaunchImportReceived();
                     }
-                    throw new Exception(configuredPath);
+                    throw new Exception(newProcessMarker);
                 }
 
                 DataTable processTable = GetProcessTable();
@@ -762,7 +762,7 @@ internal sealed partial class CfdiImporter
         }
         finally
         {
-            if (!errorMessage.Contains(configuredPath))
+            if (!errorMessage.Contains(newProcessMarker))
             {
                 LogChange(companyId, (int)type, errorMessage);
                 if (!string.IsNullOrEmpty(errorMessage))

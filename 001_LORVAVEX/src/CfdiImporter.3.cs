@@ -65,7 +65,7 @@ internal sealed partial class CfdiImporter {
             DirectoryInfo directoryInfo = tipoCFDI == CLS_SATProcess.CFDIType.Emitted ? emitidasFolderInfo : dirInfoRecibidas;
             DataRow generalSettings = this.GetProcessTable().Rows[0];
             this.importClient = Convert.ToBoolean(generalSettings["ImportClient"]);
-            this.hasErrors = Convert.ToBoolean(generalSettings["ImportSupplier"]);
+            this.importSupplier = Convert.ToBoolean(generalSettings["ImportSupplier"]);
             this.importEmployee = Convert.ToBoolean(generalSettings["ImportEmployee"]);
             this.importProduct = Convert.ToBoolean(generalSettings["ImportProduct"]);
             this.importSupplierProduct = Convert.ToBoolean(generalSettings["SupplierProduct"]);
@@ -359,7 +359,7 @@ internal sealed partial class CfdiImporter {
                 if (tipoCFDI == CLS_SATProcess.CFDIType.Received) {
                     methods.Save4(methods.GetComprobanteCancelado(this.companyId));
                 }
-                if (this.filesProcessed >= this.timeoutMs) {
+                if (this.filesProcessed >= this.maxFilesPerProcess) {
                     CLS_SATProcess.CurrentSettings = new CLS_SATProcess_Info();
                     CLS_SATProcess.CurrentSettings.Id = this.companyId;
                     if (tipoCFDI == CLS_SATProcess.CFDIType.Emitted) {                        
@@ -368,7 +368,7 @@ internal sealed partial class CfdiImporter {
                     if (tipoCFDI == CLS_SATProcess.CFDIType.Received) {
                         CLS_SATProcess.LaunchImportReceived();
                     }
-                    throw new Exception(this.configuredPath);
+                    throw new Exception(this.newProcessMarker);
                 }
                 DataTable processTable = this.GetProcessTable();
                 this.importFinished = Convert.ToBoolean(processTable.Rows[0]["IsCloseCompleted"]);
@@ -383,7 +383,7 @@ internal sealed partial class CfdiImporter {
             this.errorMessage = Funciones.sqlEscape(string.Format("Ha ocurrido un error al procesar {0}", exc.Message));
         }
         finally {
-            if (!this.errorMessage.Contains(this.configuredPath)) {
+            if (!this.errorMessage.Contains(this.newProcessMarker)) {
                 this.LogChange(this.companyId, (int)tipoCFDI, this.errorMessage);
                 if (!string.IsNullOrEmpty(this.errorMessage)) {
                     CLS_SATProcess_DAL.AddMssgToProcess(this.companyId, this.errorMessage);

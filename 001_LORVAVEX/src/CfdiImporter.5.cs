@@ -796,7 +796,7 @@ internal sealed partial class CfdiImporter
 					{
 						additionalBook1.Update();
 					}
-					if (hasErrors && additionalBook2 != null && additionalBook2.HeaderTable.Rows.Count > 0)
+					if (importSupplier && additionalBook2 != null && additionalBook2.HeaderTable.Rows.Count > 0)
 					{
 						additionalBook2.Update();
 					}

@@ -397,7 +397,7 @@ internal sealed partial class CfdiImporter
                 {
                     this.additionalBook1.Update();
                 }
-                if (this.hasErrors && this.additionalBook2 != null && this.additionalBook2.HeaderTable.Rows.Count > 0)
+                if (this.importSupplier && this.additionalBook2 != null && this.additionalBook2.HeaderTable.Rows.Count > 0)
                 {
                     this.additionalBook2.Update();
                 }

@@ -199,7 +199,7 @@ internal sealed partial class CfdiImporter
             #endregion llenar IDs Libros
 
             importClient = GetRequestInfo().ImportClients;
-            hasErrors = GetRequestInfo().ImportSuppliers;
+            importSupplier = GetRequestInfo().ImportSuppliers;
             importEmployee = GetRequestInfo().ImportEmployes;
             importProduct = GetRequestInfo().ImportProducts;
             importSupplierProduct = GetRequestInfo().ImportSuplierProduct;

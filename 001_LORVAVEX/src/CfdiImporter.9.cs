@@ -57,7 +57,7 @@ internal sealed partial class CfdiImporter
             List<CLS_CompConInfo> comConVList = new CLS_ComConBAL().GetEntityObjects();
 
             importClient = GetRequestInfo().ImportClients;
-            hasErrors = GetRequestInfo().ImportSuppliers;
+            importSupplier = GetRequestInfo().ImportSuppliers;
             importEmployee = GetRequestInfo().ImportEmployes;
             importProduct = GetRequestInfo().ImportProducts;
             importSupplierProduct = GetRequestInfo().ImportSuplierProduct;

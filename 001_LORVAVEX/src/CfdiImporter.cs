@@ -18,7 +18,7 @@ internal sealed partial class CfdiImporter
     private bool isImporting;
     private bool isCompleted;
     private bool importClient;
-    private bool hasErrors;
+    private bool importSupplier;
     private bool importEmployee;
     private bool importProduct;
     private bool importSupplierProduct;
@@ -57,8 +57,8 @@ internal sealed partial class CfdiImporter
     private string errorMessage = string.Empty;
     private string emptyTextI = string.Empty;
     private int downloadBatch = 300;
-    private int timeoutMs = 1000;
-    private string configuredPath = StringLookup.wk(996495885);
+    private int maxFilesPerProcess = 1000;
+    private string newProcessMarker = StringLookup.wk(996495885);
     private string workingDirectory = Environment.CurrentDirectory;
     private System.Windows.Forms.Timer fileWaitTimer = new System.Windows.Forms.Timer();
 
