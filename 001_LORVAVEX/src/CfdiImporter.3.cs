@@ -393,12 +393,12 @@ internal sealed partial class CfdiImporter {
     }
 
     private void InitializeBookDatasets(CLS_gMaestraSAT_BAL e) {
-        this.additionalBook1 = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
-        this.additionalBook2 = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
-        this.additionalBook3 = new CLS_BookDataset("bok_vwRetencionesComplemento", "bok_vw", null, e.ConnectionString);
-        this.additionalBook4 = new CLS_BookDataset("bok_vwCFDIRetenciones", "bok_vw", null, e.ConnectionString);
-        this.additionalBook5 = new CLS_BookDataset("bok_vwCFDIRetencionesCFDIRelacionado", "bok_vw", null, e.ConnectionString);
-        this.additionalBook6 = new CLS_BookDataset("bok_vwCFDIRetencionesHeader", "bok_vw", null, e.ConnectionString);
+        this.clientsBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
+        this.suppliersBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
+        this.employeesBook = new CLS_BookDataset("bok_vwRetencionesComplemento", "bok_vw", null, e.ConnectionString);
+        this.productsBook = new CLS_BookDataset("bok_vwCFDIRetenciones", "bok_vw", null, e.ConnectionString);
+        this.supplierProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesCFDIRelacionado", "bok_vw", null, e.ConnectionString);
+        this.employeeProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesHeader", "bok_vw", null, e.ConnectionString);
     }
     private DataRow CloneRow(DataTable e, int f) {
         DataRow dataRow = e.NewRow();

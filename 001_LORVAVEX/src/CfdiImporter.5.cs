@@ -685,9 +685,9 @@ internal sealed partial class CfdiImporter
 							try
 							{
 								bookAdiicionalBAL.FillAdditionalBooks(maestra_Info.Origen, file,
-																	  ref additionalBook1, ref additionalBook2,
-																	  ref additionalBook3, ref additionalBook4,
-																	  ref additionalBook5, ref additionalBook6);
+																	  ref clientsBook, ref suppliersBook,
+																	  ref employeesBook, ref productsBook,
+																	  ref supplierProductsBook, ref employeeProductsBook);
 							}
 							catch (Exception)
 							{
@@ -792,29 +792,29 @@ internal sealed partial class CfdiImporter
 				#region Actualiza Libros Adicionales
 				try
 				{
-					if (importClient && additionalBook1 != null && additionalBook1.HeaderTable.Rows.Count > 0)
+					if (importClient && clientsBook != null && clientsBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook1.Update();
+						clientsBook.Update();
 					}
-					if (importSupplier && additionalBook2 != null && additionalBook2.HeaderTable.Rows.Count > 0)
+					if (importSupplier && suppliersBook != null && suppliersBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook2.Update();
+						suppliersBook.Update();
 					}
-					if (importEmployee && additionalBook3 != null && additionalBook3.HeaderTable.Rows.Count > 0)
+					if (importEmployee && employeesBook != null && employeesBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook3.Update();
+						employeesBook.Update();
 					}
-					if (importProduct && additionalBook4 != null && additionalBook4.HeaderTable.Rows.Count > 0)
+					if (importProduct && productsBook != null && productsBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook4.Update();
+						productsBook.Update();
 					}
-					if (importSupplierProduct && additionalBook5 != null && additionalBook5.HeaderTable.Rows.Count > 0)
+					if (importSupplierProduct && supplierProductsBook != null && supplierProductsBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook5.Update();
+						supplierProductsBook.Update();
 					}
-					if (importEmployeeConcept && additionalBook6 != null && additionalBook6.HeaderTable.Rows.Count > 0)
+					if (importEmployeeConcept && employeeProductsBook != null && employeeProductsBook.HeaderTable.Rows.Count > 0)
 					{
-						additionalBook6.Update();
+						employeeProductsBook.Update();
 					}
 				}
 				catch

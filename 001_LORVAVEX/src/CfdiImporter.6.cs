@@ -333,7 +333,7 @@ internal sealed partial class CfdiImporter
                                 additionalComponents = new LORVAVEX.MINETRA.Satelites.Zalrevik.Core.BusinessLayer.CLS_AdditionalComponentsBAL();
                                 try
                                 {
-                                    additionalComponents.FillAdditionalBooks(masterInfo.Origen, xmlFile, ref this.additionalBook1, ref this.additionalBook2, ref this.additionalBook3, ref this.additionalBook4, ref this.additionalBook5, ref this.additionalBook6);
+                                    additionalComponents.FillAdditionalBooks(masterInfo.Origen, xmlFile, ref this.clientsBook, ref this.suppliersBook, ref this.employeesBook, ref this.productsBook, ref this.supplierProductsBook, ref this.employeeProductsBook);
                                 }
                                 catch (System.Exception)
                                 {
@@ -393,29 +393,29 @@ internal sealed partial class CfdiImporter
             }
             try
             {
-                if (this.importClient && this.additionalBook1 != null && this.additionalBook1.HeaderTable.Rows.Count > 0)
+                if (this.importClient && this.clientsBook != null && this.clientsBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook1.Update();
+                    this.clientsBook.Update();
                 }
-                if (this.importSupplier && this.additionalBook2 != null && this.additionalBook2.HeaderTable.Rows.Count > 0)
+                if (this.importSupplier && this.suppliersBook != null && this.suppliersBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook2.Update();
+                    this.suppliersBook.Update();
                 }
-                if (this.importEmployee && this.additionalBook3 != null && this.additionalBook3.HeaderTable.Rows.Count > 0)
+                if (this.importEmployee && this.employeesBook != null && this.employeesBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook3.Update();
+                    this.employeesBook.Update();
                 }
-                if (this.importProduct && this.additionalBook4 != null && this.additionalBook4.HeaderTable.Rows.Count > 0)
+                if (this.importProduct && this.productsBook != null && this.productsBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook4.Update();
+                    this.productsBook.Update();
                 }
-                if (this.importSupplierProduct && this.additionalBook5 != null && this.additionalBook5.HeaderTable.Rows.Count > 0)
+                if (this.importSupplierProduct && this.supplierProductsBook != null && this.supplierProductsBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook5.Update();
+                    this.supplierProductsBook.Update();
                 }
-                if (this.importEmployeeConcept && this.additionalBook6 != null && this.additionalBook6.HeaderTable.Rows.Count > 0)
+                if (this.importEmployeeConcept && this.employeeProductsBook != null && this.employeeProductsBook.HeaderTable.Rows.Count > 0)
                 {
-                    this.additionalBook6.Update();
+                    this.employeeProductsBook.Update();
                 }
             }
             catch

@@ -23,12 +23,12 @@ internal sealed partial class CfdiImporter
     private bool importProduct;
     private bool importSupplierProduct;
     private bool importEmployeeConcept;
-    private CLS_BookDataset additionalBook1;
-    private CLS_BookDataset additionalBook2;
-    private CLS_BookDataset additionalBook3;
-    private CLS_BookDataset additionalBook4;
-    private CLS_BookDataset additionalBook5;
-    private CLS_BookDataset additionalBook6;
+    private CLS_BookDataset clientsBook;
+    private CLS_BookDataset suppliersBook;
+    private CLS_BookDataset employeesBook;
+    private CLS_BookDataset productsBook;
+    private CLS_BookDataset supplierProductsBook;
+    private CLS_BookDataset employeeProductsBook;
     private int filesProcessed;
     private CLS_UtilImport utilImport;
     private string connectionString;
