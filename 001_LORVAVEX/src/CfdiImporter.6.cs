@@ -563,14 +563,14 @@ internal sealed partial class CfdiImporter
         this.resultTable = value;
     }
 
-    public int GetRecordCount()
+    public int GetProgress()
     {
-        return this.recordCount;
+        return this.progress;
     }
 
-    public void SetRecordCount(int value)
+    public void SetProgress(int value)
     {
-        this.recordCount = value;
+        this.progress = value;
     }
 
     public string GetSourceName()

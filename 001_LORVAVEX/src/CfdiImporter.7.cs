@@ -87,11 +87,11 @@ internal sealed partial class CfdiImporter
     /// </summary>
     public void AdvanceProgress()
     {
-        amountTaxed += progressStep;
-        if (((int)Math.Round(amountTaxed) - (int)Math.Round(amountDiscount)) >= 1)
+        progressValue += progressStep;
+        if (((int)Math.Round(progressValue) - (int)Math.Round(reportedProgress)) >= 1)
         {
-            amountDiscount = amountTaxed;
-            SetRecordCount((int)Math.Round(amountTaxed));
+            reportedProgress = progressValue;
+            SetProgress((int)Math.Round(progressValue));
         }
     }
 

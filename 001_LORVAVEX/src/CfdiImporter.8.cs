@@ -247,7 +247,7 @@ internal sealed partial class CfdiImporter
 
             #region inicializar variables
             progressStep = 100.0 / (XMLCount > 0 ? XMLCount : 1);
-            amountDiscount = GetRecordCount();
+            reportedProgress = GetProgress();
             #endregion
 
             List<string> lst_Concatenados = new List<string>();

@@ -130,7 +130,7 @@ internal sealed partial class CfdiImporter
 
             //Calcular el porcentaje de avance.
             progressStep = 100d / (fileCount > 0 ? fileCount : 1d);
-            amountDiscount = GetRecordCount();
+            reportedProgress = GetProgress();
 
             //Recorrer los grupos
             foreach (List<string> files in MultiFiles)

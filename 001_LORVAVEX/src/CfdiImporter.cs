@@ -35,11 +35,11 @@ internal sealed partial class CfdiImporter
     private bool fileWaitCancelled;
     private int pageIndex;
     private double progressStep;
-    private double amountTaxed;
-    private double amountDiscount;
+    private double progressValue;
+    private double reportedProgress;
     private string currentToken;
     private DataTable resultTable;
-    private int recordCount;
+    private int progress;
     private string sourceName;
     private string targetName;
     private CLS_SolicitudInfo requestInfo;

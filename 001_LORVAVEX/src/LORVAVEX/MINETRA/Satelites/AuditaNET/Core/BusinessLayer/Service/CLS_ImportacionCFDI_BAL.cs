@@ -82,8 +82,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                     maxSteps--;
                 }
 
-                UpdateInfo(maxSteps, proccessCFDiImport.GetRecordCount(), null, proccessCFDiImport.GetSourceName());
-                if (proccessCFDiImport.GetRecordCount() == 100)
+                UpdateInfo(maxSteps, proccessCFDiImport.GetProgress(), null, proccessCFDiImport.GetSourceName());
+                if (proccessCFDiImport.GetProgress() == 100)
                 {
                     timer.Stop();
                 }
@@ -447,7 +447,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
             proccessCFDiImport = new CfdiImporter();
             proccessCFDiImport.SetWorkingDirectory(ExecutionPath);
             proccessCFDiImport.SetCurrentToken(xmlFilesPath);
-            proccessCFDiImport.SetRecordCount(0);
+            proccessCFDiImport.SetProgress(0);
             proccessCFDiImport.SetRequestInfo(Solicitud);
             timer.Enabled = true;
             timer.Start();
