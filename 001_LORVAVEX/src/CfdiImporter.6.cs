@@ -543,14 +543,14 @@ internal sealed partial class CfdiImporter
         }
     }
 
-    public string GetCurrentToken()
+    public string GetXmlFolder()
     {
-        return this.currentToken;
+        return this.xmlFolder;
     }
 
-    public void SetCurrentToken(string value)
+    public void SetXmlFolder(string value)
     {
-        this.currentToken = value;
+        this.xmlFolder = value;
     }
 
     public System.Data.DataTable GetResultTable()
@@ -573,24 +573,24 @@ internal sealed partial class CfdiImporter
         this.progress = value;
     }
 
-    public string GetSourceName()
+    public string GetFileMessage()
     {
-        return this.sourceName;
+        return this.fileMessage;
     }
 
-    public void SetSourceName(string value)
+    public void SetFileMessage(string value)
     {
-        this.sourceName = value;
+        this.fileMessage = value;
     }
 
-    public string GetTargetName()
+    public string GetStepMessage()
     {
-        return this.targetName;
+        return this.stepMessage;
     }
 
-    public void SetTargetName(string value)
+    public void SetStepMessage(string value)
     {
-        this.targetName = value;
+        this.stepMessage = value;
     }
 
     public LORVAVEX.MINETRA.Satelites.AuditaNET.Core.EntityObjects.SATWSProcess.CLS_SolicitudInfo GetRequestInfo()

@@ -71,7 +71,7 @@ internal sealed partial class CfdiImporter
             CLS_ValesDeDespensa_Info infoValesDeDespensa = new CLS_ValesDeDespensa_Info();
             CLS_EstadoDeCuentaCombustibleInfo infoEstadoDeCuentaCombustible = new CLS_EstadoDeCuentaCombustibleInfo();
 
-            SetTargetName("Cargando tablas de libros...");
+            SetStepMessage("Cargando tablas de libros...");
 
             CLS_SATProcess_DAL sATProcess_DAL = new CLS_SATProcess_DAL();
             sATProcess_DAL.IsMISATIX = isMisatixClient;
@@ -114,7 +114,7 @@ internal sealed partial class CfdiImporter
             DataTable eBookValeDespensaDETSchema = gMaestraSAT_BAL.GetTableSchema("ValesDeDespensa", StringLookup.wk(996459588));
             DataTable eBookEstadoDeCuentaCombustibleSchema = gMaestraSAT_BAL.GetTableSchema("EstadoDeCuentaCombustible", StringLookup.wk(996436818));
 
-            SetTargetName(StringLookup.wk(996486490));
+            SetStepMessage(StringLookup.wk(996486490));
 
             CLS_Book bookBAL = new CLS_Book();
             CLS_BookInfo bookInfo = new CLS_BookInfo();
@@ -222,9 +222,9 @@ internal sealed partial class CfdiImporter
 
             #endregion
 
-            SetTargetName("Cargando archivos a procesar...");
+            SetStepMessage("Cargando archivos a procesar...");
 
-            DirectoryInfo directoryContentFiles = new DirectoryInfo(GetCurrentToken());
+            DirectoryInfo directoryContentFiles = new DirectoryInfo(GetXmlFolder());
             int XMLCount = directoryContentFiles.GetFiles("*.xml").Count();
 
             List<List<string>> ListaDeListas = new List<List<string>>();
@@ -262,7 +262,7 @@ internal sealed partial class CfdiImporter
                 lst_Concatenados = new List<string>();
                 List_Errores = new List<string>();
 
-                SetTargetName("Cargando BookDataSets...");
+                SetStepMessage("Cargando BookDataSets...");
 
                 sATProcess_DAL.BooksList = new List<CLS_SATProcess_DAL.SATBooks>();
                 sATProcess_DAL.BooksList.Add(CreateSatBooks(eBookMaestraSchema, "Maestra"));
@@ -316,7 +316,7 @@ internal sealed partial class CfdiImporter
                 lst_Concatenados = new List<string>();
                 List_Errores = new List<string>();
 
-                SetTargetName("Recargando configuración...");
+                SetStepMessage("Recargando configuración...");
                 generalConfig = generalConfigBal.GetGeneralConfigInfo();
 
                 foreach (string v in list_string)
@@ -334,7 +334,7 @@ internal sealed partial class CfdiImporter
                         /* Validar que el archivo exista en la ruta reportada */
                         if (!File.Exists(v)) { fileValido = false; throw new Exception(StringLookup.wk(996496351)); }
                         /* Validación concluida. */
-                        SetSourceName(string.Format(StringLookup.wk(996486901), currentFileName.ToUpper(), filesProcessed, XMLCount));
+                        SetFileMessage(string.Format(StringLookup.wk(996486901), currentFileName.ToUpper(), filesProcessed, XMLCount));
                         AdvanceProgress();
 
                         gBitacoraInfo_temp = new CLS_BitacoraInfo();
@@ -689,7 +689,7 @@ internal sealed partial class CfdiImporter
                     {
                         if (fileValido)
                         {
-                            string dirBitacoras = String.Format("{0}Bitacoras", GetCurrentToken());
+                            string dirBitacoras = String.Format("{0}Bitacoras", GetXmlFolder());
                             if (!System.IO.Directory.Exists(dirBitacoras))
                             {
                                 System.IO.Directory.CreateDirectory(dirBitacoras);
@@ -758,9 +758,9 @@ internal sealed partial class CfdiImporter
                 }
 
                 #region Insertar Registros - Importar XML
-                SetTargetName("Importando registros...");
+                SetStepMessage("Importando registros...");
                 string resultInsert = lst_Concatenados.Count > 0 ? sATProcess_DAL.InsertBooksSAT() : string.Empty;
-                SetTargetName(StringLookup.wk(996486826));
+                SetStepMessage(StringLookup.wk(996486826));
                 #endregion
 
                 if (lst_Concatenados.Count > 0 && string.IsNullOrEmpty(resultInsert))
@@ -782,7 +782,7 @@ internal sealed partial class CfdiImporter
             }
             #endregion load XML
 
-            SetTargetName(StringLookup.wk(996486734));
+            SetStepMessage(StringLookup.wk(996486734));
             utilImport.ImportData();
             retMsg = string.Empty;
         }

@@ -36,7 +36,7 @@ internal sealed partial class CfdiImporter
             CLS_ValesDeDespensa_Info valeDespensa = new CLS_ValesDeDespensa_Info();
             CLS_EstadoDeCuentaCombustibleInfo edoCte = new CLS_EstadoDeCuentaCombustibleInfo();
 
-            SetTargetName("Inicializando configuraciones");
+            SetStepMessage("Inicializando configuraciones");
             CLS_Bitacora_BAL bitacora = new CLS_Bitacora_BAL();
             bitacora.ConnectionString = CONFIG.CONN_STRING_BOOK;
 
@@ -101,9 +101,9 @@ internal sealed partial class CfdiImporter
             string cfdiEstadosDetalle = masterData.GetDetailTableName(StringLookup.wk(996416179));
             masterData.GetHeaderTableName(StringLookup.wk(996498683));
 
-            SetTargetName(StringLookup.wk(996486514));
+            SetStepMessage(StringLookup.wk(996486514));
             //Buscar todos los archivos del directorio a importar, devolver la cantidad
-            DirectoryInfo di = new DirectoryInfo(GetCurrentToken());
+            DirectoryInfo di = new DirectoryInfo(GetXmlFolder());
             int fileCount = di.GetFiles("*.xml").Count();
 
             //Dividir los archivos en grupos de 2000 archivos o menores, a procesar.
@@ -138,7 +138,7 @@ internal sealed partial class CfdiImporter
                 InitializeBookDatasets(gMaestra_BAL);
 
                 //Recorrer la lista de archivos a procesar.
-                SetTargetName("Leyendo lista de archivos");
+                SetStepMessage("Leyendo lista de archivos");
 
                 generalConfig = generalConfigBal.GetGeneralConfigInfo();
 
@@ -158,7 +158,7 @@ internal sealed partial class CfdiImporter
                             throw new Exception("El archivo no existe.");
                         }
                         // Inicializar variables
-                        SetSourceName(string.Format("Procesando Archivo de {0} ({1} de {2})", currentFileName.ToUpper(), filesProcessed, fileCount));
+                        SetFileMessage(string.Format("Procesando Archivo de {0} ({1} de {2})", currentFileName.ToUpper(), filesProcessed, fileCount));
                         AdvanceProgress();
 
                         bitacoraInfo = new CLS_BitacoraInfo();
@@ -440,7 +440,7 @@ internal sealed partial class CfdiImporter
                         // a la carpeta de errores.
                         if (wasMoved)
                         {
-                            string destFile = string.Format("{0}\\ERRORES", GetCurrentToken());
+                            string destFile = string.Format("{0}\\ERRORES", GetXmlFolder());
                             if (!Directory.Exists(destFile))
                             {
                                 Directory.CreateDirectory(destFile);
@@ -507,7 +507,7 @@ internal sealed partial class CfdiImporter
             }
 
             //Procesar todos los datos recabados.
-            SetTargetName("Procesando actualizacion de datos.");
+            SetStepMessage("Procesando actualizacion de datos.");
 
             utilImport.ImportData();
             result = string.Empty;

@@ -37,11 +37,11 @@ internal sealed partial class CfdiImporter
     private double progressStep;
     private double progressValue;
     private double reportedProgress;
-    private string currentToken;
+    private string xmlFolder;
     private DataTable resultTable;
     private int progress;
-    private string sourceName;
-    private string targetName;
+    private string fileMessage;
+    private string stepMessage;
     private CLS_SolicitudInfo requestInfo;
     private CLS_MAESTRA masterData = new CLS_MAESTRA();
     private CLS_GeneralConfig_BAL generalConfigBal = new CLS_GeneralConfig_BAL();

@@ -82,7 +82,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                     maxSteps--;
                 }
 
-                UpdateInfo(maxSteps, proccessCFDiImport.GetProgress(), null, proccessCFDiImport.GetSourceName());
+                UpdateInfo(maxSteps, proccessCFDiImport.GetProgress(), null, proccessCFDiImport.GetFileMessage());
                 if (proccessCFDiImport.GetProgress() == 100)
                 {
                     timer.Stop();
@@ -446,7 +446,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
             UpdateInfo(maxSteps, 0, "Extrayendo", "Iniciando proceso de importación");
             proccessCFDiImport = new CfdiImporter();
             proccessCFDiImport.SetWorkingDirectory(ExecutionPath);
-            proccessCFDiImport.SetCurrentToken(xmlFilesPath);
+            proccessCFDiImport.SetXmlFolder(xmlFilesPath);
             proccessCFDiImport.SetProgress(0);
             proccessCFDiImport.SetRequestInfo(Solicitud);
             timer.Enabled = true;
