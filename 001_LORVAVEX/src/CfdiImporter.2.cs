@@ -80,17 +80,17 @@ internal sealed partial class CfdiImporter
             FuelStatementInfo fuelStatement = new FuelStatementInfo();
 
             issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258)
-                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasEmitidas, separator, companyId, separator })
-                : string.Concat(new object[] { generalConfig.FolderFacturasEmitidas, separator, companyId, separator });
+                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasEmitidas, separator, processId, separator })
+                : string.Concat(new object[] { generalConfig.FolderFacturasEmitidas, separator, processId, separator });
             receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211)
-                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasRecibidas, separator, companyId, separator })
-                : string.Concat(new object[] { generalConfig.FolderFacturasRecibidas, separator, companyId, separator });
+                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderFacturasRecibidas, separator, processId, separator })
+                : string.Concat(new object[] { generalConfig.FolderFacturasRecibidas, separator, processId, separator });
             issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235)
-                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesEmitidas, separator, companyId, separator })
-                : string.Concat(new object[] { generalConfig.FolderRetencionesEmitidas, separator, companyId, separator });
+                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesEmitidas, separator, processId, separator })
+                : string.Concat(new object[] { generalConfig.FolderRetencionesEmitidas, separator, processId, separator });
             receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129)
-                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesRecibidas, separator, companyId, separator })
-                : string.Concat(new object[] { generalConfig.FolderRetencionesRecibidas, separator, companyId, separator });
+                ? string.Concat(new object[] { GetWorkingDirectory(), separator, generalConfig.FolderRetencionesRecibidas, separator, processId, separator })
+                : string.Concat(new object[] { generalConfig.FolderRetencionesRecibidas, separator, processId, separator });
 
             DirectoryInfo issuedFolder = new DirectoryInfo(issuedInvoicesFolder);
             DirectoryInfo receivedFolder = new DirectoryInfo(receivedInvoicesFolder);
@@ -287,7 +287,7 @@ internal sealed partial class CfdiImporter
                 approvedList = new List<string[]>();
                 List<string> files = new List<string>();
 
-                DataTable downloaded = dal.GetDownloadedCFDIs(companyId, (int)type, downloadBatch);
+                DataTable downloaded = dal.GetDownloadedCFDIs(processId, (int)type, downloadBatch);
                 pending = downloaded != null ? downloaded.Rows.Count : 0;
 
                 if (downloaded != null && downloaded.Rows.Count > 0)
@@ -709,12 +709,12 @@ internal sealed partial class CfdiImporter
                 {
                     if (string.IsNullOrEmpty(insertError))
                     {
-                        dal.SetCFDIStatusByUUIDs(companyId, JoinStrings(importedUuids), true, string.Empty);
+                        dal.SetCFDIStatusByUUIDs(processId, JoinStrings(importedUuids), true, string.Empty);
                         dal.InsertBitacoraSAT(StringLookup.wk(996439139));
                     }
                     else
                     {
-                        dal.SetCFDIStatusByUUIDs(companyId, JoinStrings(importedUuids), false, insertError);
+                        dal.SetCFDIStatusByUUIDs(processId, JoinStrings(importedUuids), false, insertError);
                         dal.InsertBitacoraSAT(insertError);
                     }
                 }
@@ -728,13 +728,13 @@ internal sealed partial class CfdiImporter
 
                 if (type == CFDIType.Received)
                 {
-                    masterDal.Save4(masterDal.GetComprobanteCancelado(companyId));
+                    masterDal.Save4(masterDal.GetComprobanteCancelado(processId));
                 }
 
                 if (filesProcessed >= maxFilesPerProcess)
                 {
                     SatProcess.CurrentSettings = new SatProcessInfo();
-                    SatProcess.CurrentSettings.Id = companyId;
+                    SatProcess.CurrentSettings.Id = processId;
                     if (type == CFDIType.Issued)
                     {
                         SatProcess.LaunchImport();
@@ -764,10 +764,10 @@ internal sealed partial class CfdiImporter
         {
             if (!errorMessage.Contains(newProcessMarker))
             {
-                LogChange(companyId, (int)type, errorMessage);
+                LogChange(processId, (int)type, errorMessage);
                 if (!string.IsNullOrEmpty(errorMessage))
                 {
-                    DAL.AddMssgToProcess(companyId, errorMessage);
+                    DAL.AddMssgToProcess(processId, errorMessage);
                 }
             }
         }

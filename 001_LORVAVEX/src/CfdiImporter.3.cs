@@ -56,10 +56,10 @@ internal sealed partial class CfdiImporter {
             List<CLS_AgrupacionesInfo> lsAgrupaciones = new CLS_AgrupacionesSAT_BAL().GetAgreupacionesDefault();
             List<CLS_CompConInfo> lsCompany = new CLS_ComConBAL().GetEntityObjects();
             CLS_EstadoDeCuentaCombustibleInfo estadoCombustibleInfo = new CLS_EstadoDeCuentaCombustibleInfo();
-            this.issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasEmitidas + @"\" + this.companyId + @"\";
-            this.receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderFacturasRecibidas + @"\" + this.companyId + @"\";
-            this.issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesEmitidas + @"\" + this.companyId;
-            this.receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\" : generalConfig.FolderRetencionesRecibidas + @"\" + this.companyId + @"\";
+            this.issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasEmitidas + @"\" + this.processId + @"\" : generalConfig.FolderFacturasEmitidas + @"\" + this.processId + @"\";
+            this.receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderFacturasRecibidas + @"\" + this.processId + @"\" : generalConfig.FolderFacturasRecibidas + @"\" + this.processId + @"\";
+            this.issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesEmitidas + @"\" + this.processId + @"\" : generalConfig.FolderRetencionesEmitidas + @"\" + this.processId;
+            this.receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == "CurrentSetup" ? this.GetWorkingDirectory() + @"\" + generalConfig.FolderRetencionesRecibidas + @"\" + this.processId + @"\" : generalConfig.FolderRetencionesRecibidas + @"\" + this.processId + @"\";
             DirectoryInfo emitidasFolderInfo = new DirectoryInfo(this.issuedInvoicesFolder);
             DirectoryInfo dirInfoRecibidas = new DirectoryInfo(this.receivedInvoicesFolder);
             DirectoryInfo directoryInfo = tipoCFDI == CLS_SATProcess.CFDIType.Emitted ? emitidasFolderInfo : dirInfoRecibidas;
@@ -89,7 +89,7 @@ internal sealed partial class CfdiImporter {
             while (!this.downloadFinished || !this.importFinished || (recordCount > 0)) {
                 List<string> invoiceList = new List<string>();
                 downloadList = new List<string[]>();
-                DataTable courtesyRows = satProcessDAL.GetDownloadedCFDIs(this.companyId, (int)tipoCFDI, this.downloadBatch);
+                DataTable courtesyRows = satProcessDAL.GetDownloadedCFDIs(this.processId, (int)tipoCFDI, this.downloadBatch);
                 recordCount = courtesyRows != null ? courtesyRows.Rows.Count : 0;
                 if (courtesyRows != null && courtesyRows.Rows.Count > 0) {
                     foreach (DataRow courtesyInvoice in courtesyRows.Rows) {
@@ -357,11 +357,11 @@ internal sealed partial class CfdiImporter {
                     this.JoinStrings(downloadList);
                 }
                 if (tipoCFDI == CLS_SATProcess.CFDIType.Received) {
-                    methods.Save4(methods.GetComprobanteCancelado(this.companyId));
+                    methods.Save4(methods.GetComprobanteCancelado(this.processId));
                 }
                 if (this.filesProcessed >= this.maxFilesPerProcess) {
                     CLS_SATProcess.CurrentSettings = new CLS_SATProcess_Info();
-                    CLS_SATProcess.CurrentSettings.Id = this.companyId;
+                    CLS_SATProcess.CurrentSettings.Id = this.processId;
                     if (tipoCFDI == CLS_SATProcess.CFDIType.Emitted) {                        
                         CLS_SATProcess.LaunchImport();
                     }
@@ -384,9 +384,9 @@ internal sealed partial class CfdiImporter {
         }
         finally {
             if (!this.errorMessage.Contains(this.newProcessMarker)) {
-                this.LogChange(this.companyId, (int)tipoCFDI, this.errorMessage);
+                this.LogChange(this.processId, (int)tipoCFDI, this.errorMessage);
                 if (!string.IsNullOrEmpty(this.errorMessage)) {
-                    CLS_SATProcess_DAL.AddMssgToProcess(this.companyId, this.errorMessage);
+                    CLS_SATProcess_DAL.AddMssgToProcess(this.processId, this.errorMessage);
                 }
             }
         }
@@ -436,7 +436,7 @@ internal sealed partial class CfdiImporter {
         DataTable result = new DataTable();
         try {
             return SqlHelper.ExecuteDatatable(
-                string.Format("SELECT TOP 1 * FROM {0} WHERE intIDSATProcess = {1}", "dbo.T_SAT_Process", this.companyId),
+                string.Format("SELECT TOP 1 * FROM {0} WHERE intIDSATProcess = {1}", "dbo.T_SAT_Process", this.processId),
                 this.GetConnectionString());
         }
         catch (Exception) {
@@ -445,7 +445,7 @@ internal sealed partial class CfdiImporter {
     }
     private bool IsProcessAvailable() {
         int num = (int)SqlHelper.ExecuteDatatable(
-                string.Format("SELECT COUNT(*) FROM {0} WHERE intIDSATProcess = {1}", "dbo.T_SAT_Process", this.companyId),
+                string.Format("SELECT COUNT(*) FROM {0} WHERE intIDSATProcess = {1}", "dbo.T_SAT_Process", this.processId),
                 this.GetConnectionString()).Rows[0][0];
         return num <= 0;
     }

@@ -32,7 +32,7 @@ internal sealed partial class CfdiImporter
 			string text = string.Empty;
 			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497773L), StringLookup.wk(996497603L), sessionId, companyId, StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497773L), StringLookup.wk(996497603L), sessionId, processId, StringLookup.wk(996495537L));
 			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
@@ -57,18 +57,18 @@ internal sealed partial class CfdiImporter
 			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
 			if (string.IsNullOrEmpty(detail))
 			{
-				text += string.Format(StringLookup.wk(996498102L), StringLookup.wk(996497603L), recordId, companyId, StringLookup.wk(996495537L), firstValue, secondValue);
+				text += string.Format(StringLookup.wk(996498102L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue, secondValue);
 			}
 			else
 			{
 				text += string.Format(StringLookup.wk(996498038L), StringLookup.wk(996495537L));
 				text += string.Format(StringLookup.wk(996497939L), new object[1] { StringLookup.wk(996495537L) });
 				text += string.Format(StringLookup.wk(996497966L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996498430L), new object[3] { StringLookup.wk(996497603L), companyId, StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996498430L), new object[3] { StringLookup.wk(996497603L), processId, StringLookup.wk(996495537L) });
 				text += string.Format(StringLookup.wk(996498300L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996498225L), StringLookup.wk(996497603L), recordId, companyId, StringLookup.wk(996495537L), firstValue);
+				text += string.Format(StringLookup.wk(996498225L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue);
 				text += string.Format(StringLookup.wk(996484342L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996484251L), StringLookup.wk(996497603L), recordId, companyId, StringLookup.wk(996495537L), firstValue, secondValue);
+				text += string.Format(StringLookup.wk(996484251L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue, secondValue);
 				text += string.Format(StringLookup.wk(996484185L), new object[1] { StringLookup.wk(996495537L) });
 			}
 			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
@@ -96,8 +96,8 @@ internal sealed partial class CfdiImporter
 			sql += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
 			sql += string.Format(StringLookup.wk(996484206L), new object[1] { StringLookup.wk(996495537L) });
 			sql += string.Format(StringLookup.wk(996484105L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996484130L), companyId, StringLookup.wk(996495537L));
-			sql += string.Format(StringLookup.wk(996484543L), headerTableName, text, companyId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)));
+			sql += string.Format(StringLookup.wk(996484130L), processId, StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996484543L), headerTableName, text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)));
 			sql += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 			sql += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
 			sql += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
@@ -121,7 +121,7 @@ internal sealed partial class CfdiImporter
 				string sql = string.Empty;
 				sql += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996484681L), StringLookup.wk(996495903L), text, companyId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(entry));
+				sql += string.Format(StringLookup.wk(996484681L), StringLookup.wk(996495903L), text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(entry));
 				sql += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
@@ -148,7 +148,7 @@ internal sealed partial class CfdiImporter
 				foreach (string[] item in rows)
 				{
 					string dateClause = (string.IsNullOrEmpty(item[1]) ? string.Empty : string.Format(StringLookup.wk(996485054L), Convert.ToDateTime(item[1].ToString().Trim()).ToString(StringLookup.wk(996439066L))));
-					text += string.Format(StringLookup.wk(996484954L), StringLookup.wk(996495903L), dateField, companyId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(item[0] ?? string.Empty), dateClause);
+					text += string.Format(StringLookup.wk(996484954L), StringLookup.wk(996495903L), dateField, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(item[0] ?? string.Empty), dateClause);
 				}
 				text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 				text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });

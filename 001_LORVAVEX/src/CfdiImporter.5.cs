@@ -57,7 +57,7 @@ internal sealed partial class CfdiImporter
 
 		try
 		{
-			companyId = 10;
+			processId = 10;
 			SetConnectionString(LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString);
 			satProcess = new CLS_SATProcess_DAL();
 
@@ -76,10 +76,10 @@ internal sealed partial class CfdiImporter
 
 			generalConfig = generalConfigBal.GetGeneralConfigInfo();
 
-			issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
-			receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
-			issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + companyId);
-			receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + companyId + StringLookup.wk(996496219));
+			issuedInvoicesFolder = generalConfig.FolderFacturasEmitidas == StringLookup.wk(996496258) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasEmitidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219));
+			receivedInvoicesFolder = generalConfig.FolderFacturasRecibidas == StringLookup.wk(996496211) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderFacturasRecibidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219));
+			issuedRetentionsFolder = generalConfig.FolderRetencionesEmitidas == StringLookup.wk(996496235) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesEmitidas + StringLookup.wk(996496219) + processId);
+			receivedRetentionsFolder = generalConfig.FolderRetencionesRecibidas == StringLookup.wk(996496129) ? string.Concat(GetWorkingDirectory() + StringLookup.wk(996496219) + generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219)) : string.Concat(generalConfig.FolderRetencionesRecibidas + StringLookup.wk(996496219) + processId + StringLookup.wk(996496219));
 
 			var directoryFExt = new DirectoryInfo(issuedInvoicesFolder);
 			var directoryFRec = new DirectoryInfo(receivedInvoicesFolder);
@@ -844,9 +844,9 @@ internal sealed partial class CfdiImporter
 		{
 			if (!string.IsNullOrEmpty(errorMessage))
 			{
-				CLS_SATProcess_DAL.AddMssgToProcess(companyId, errorMessage);
+				CLS_SATProcess_DAL.AddMssgToProcess(processId, errorMessage);
 			}
-			LogChange(companyId, (int)xmlT, string.Empty);
+			LogChange(processId, (int)xmlT, string.Empty);
 		}
 	}
 }

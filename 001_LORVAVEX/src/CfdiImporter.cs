@@ -12,7 +12,7 @@ using System.IO;
 
 internal sealed partial class CfdiImporter
 {
-    private int companyId;
+    private int processId;
     private bool importFinished;
     private bool downloadFinished;
     private bool isImporting;
@@ -62,14 +62,14 @@ internal sealed partial class CfdiImporter
     private string workingDirectory = Environment.CurrentDirectory;
     private System.Windows.Forms.Timer fileWaitTimer = new System.Windows.Forms.Timer();
 
-    public CfdiImporter(int companyId, int cfdiType)
+    public CfdiImporter(int processId, int cfdiType)
     {
         fileWaitTimer.Tick += new EventHandler(OnWaitTimerTick);
         if (string.IsNullOrEmpty(GetConnectionString()))
         {
             SetConnectionString(LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString);
         }
-        this.companyId = companyId;
+        this.processId = processId;
         CLS_SATProcess.CFDIType type = cfdiType == 0 ? CLS_SATProcess.CFDIType.Emitidos : CLS_SATProcess.CFDIType.Recibidos;
         if (!Convert.ToBoolean(GetProcessTable().Rows[0][StringLookup.wk(996495919)]))
         {
