@@ -95,13 +95,13 @@ internal sealed partial class CfdiImporter
         }
     }
 
-    public string ResolveOutputName()
+    public string ImportRequest()
     {
         if (!GetRequestInfo().Overwrite)
         {
-            return ProcessSatImport();
+            return ImportRequestBulk();
         }
-        return RunImport();
+        return ImportRequestOverwrite();
     }
     #endregion
 }

@@ -57,7 +57,7 @@ internal sealed partial class CfdiImporter
         StringLookup.wk(996473618), StringLookup.wk(996473656), StringLookup.wk(996459731), StringLookup.wk(996459769)
     };
 
-    private string ProcessSatImport()
+    private string ImportRequestBulk()
     {
         string retMsg;
 

@@ -25,7 +25,7 @@ internal sealed partial class CfdiImporter
     /// <summary>
     /// Metodo que realiza la operacion de importar.
     /// </summary>
-    private string RunImport()
+    private string ImportRequestOverwrite()
     {
         string result = string.Empty;
         try
