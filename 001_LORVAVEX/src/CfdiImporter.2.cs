@@ -662,12 +662,12 @@ internal sealed partial class CfdiImporter
 
                             if (!string.IsNullOrEmpty(fileError))
                             {
-                                LogEvent(fileError == duplicateMessage, fileError, currentUuid);
+                                UpdateProcessCfdi(fileError == duplicateMessage, fileError, currentUuid);
                             }
                         }
                         else
                         {
-                            LogEvent(false, fileError, currentUuid);
+                            UpdateProcessCfdi(false, fileError, currentUuid);
                         }
 
                         DataRow logRow = BookTable(PredicateCache.Shared.qo).NewRow();
@@ -723,7 +723,7 @@ internal sealed partial class CfdiImporter
 
                 if (approvedList.Count > 0)
                 {
-                    JoinStrings(approvedList);
+                    MarkMasterCancelled(approvedList);
                 }
 
                 if (type == CFDIType.Received)
@@ -764,7 +764,7 @@ internal sealed partial class CfdiImporter
         {
             if (!errorMessage.Contains(newProcessMarker))
             {
-                LogChange(processId, (int)type, errorMessage);
+                UpdateImportProcess(processId, (int)type, errorMessage);
                 if (!string.IsNullOrEmpty(errorMessage))
                 {
                     DAL.AddMssgToProcess(processId, errorMessage);

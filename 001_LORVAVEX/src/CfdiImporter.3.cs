@@ -325,12 +325,12 @@ internal sealed partial class CfdiImporter {
                                 ? errorMessage
                                 : string.Format("{0} (El archivo fue movido a la ruta: {1})", errorMessage, newFileName);
                             if (!string.IsNullOrEmpty(errorMessage)) {
-                                this.LogEvent(false, errorMessage, this.currentUuid);
+                                this.UpdateProcessCfdi(false, errorMessage, this.currentUuid);
                             } else {
-                                this.LogEvent(true, "Success", this.currentUuid);
+                                this.UpdateProcessCfdi(true, "Success", this.currentUuid);
                             }
                         } else {
-                            this.LogEvent(false, errorMessage, this.currentUuid);
+                            this.UpdateProcessCfdi(false, errorMessage, this.currentUuid);
                         }
                         objBitacoraINFO = new CLS_BitacoraInfo {
                                 Message = string.IsNullOrEmpty(errorMessage) ? "Success" : errorMessage,
@@ -354,7 +354,7 @@ internal sealed partial class CfdiImporter {
                 }
                 this.utilImport.ImportData();
                 if (downloadList.Count > 0) {
-                    this.JoinStrings(downloadList);
+                    this.MarkMasterCancelled(downloadList);
                 }
                 if (tipoCFDI == CLS_SATProcess.CFDIType.Received) {
                     methods.Save4(methods.GetComprobanteCancelado(this.processId));
@@ -384,7 +384,7 @@ internal sealed partial class CfdiImporter {
         }
         finally {
             if (!this.errorMessage.Contains(this.newProcessMarker)) {
-                this.LogChange(this.processId, (int)tipoCFDI, this.errorMessage);
+                this.UpdateImportProcess(this.processId, (int)tipoCFDI, this.errorMessage);
                 if (!string.IsNullOrEmpty(this.errorMessage)) {
                     CLS_SATProcess_DAL.AddMssgToProcess(this.processId, this.errorMessage);
                 }

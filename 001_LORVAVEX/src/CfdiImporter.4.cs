@@ -5,14 +5,14 @@ using System.Windows.Forms;
 
 internal sealed partial class CfdiImporter
 {
-	private void LogEvent(bool flag, string message, string value)
+	private void UpdateProcessCfdi(bool imported, string message, string uuid)
 	{
 		try
 		{
 			string text = string.Empty;
 			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497415L), StringLookup.wk(996497486L), flag ? 1 : 0, LORVAVEX.PROCNASA.Funciones.sqlEscape(message), LORVAVEX.PROCNASA.Funciones.sqlEscape(value ?? string.Empty), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497415L), StringLookup.wk(996497486L), imported ? 1 : 0, LORVAVEX.PROCNASA.Funciones.sqlEscape(message), LORVAVEX.PROCNASA.Funciones.sqlEscape(uuid ?? string.Empty), StringLookup.wk(996495537L));
 			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
@@ -46,16 +46,16 @@ internal sealed partial class CfdiImporter
 		}
 	}
 
-	private void LogChange(int recordId, int action, string detail)
+	private void UpdateImportProcess(int recordId, int cfdiType, string errorText)
 	{
 		try
 		{
-			string firstValue = ((action != 0) ? StringLookup.wk(996498125L) : StringLookup.wk(996498167L));
-			string secondValue = ((action != 0) ? StringLookup.wk(996498146L) : StringLookup.wk(996498056L));
+			string firstValue = ((cfdiType != 0) ? StringLookup.wk(996498125L) : StringLookup.wk(996498167L));
+			string secondValue = ((cfdiType != 0) ? StringLookup.wk(996498146L) : StringLookup.wk(996498056L));
 			string text = string.Empty;
 			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
 			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-			if (string.IsNullOrEmpty(detail))
+			if (string.IsNullOrEmpty(errorText))
 			{
 				text += string.Format(StringLookup.wk(996498102L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue, secondValue);
 			}
@@ -84,7 +84,7 @@ internal sealed partial class CfdiImporter
 		}
 	}
 
-	public void LogTableUpdate()
+	public void MarkMasterCancelled()
 	{
 		try
 		{
@@ -110,18 +110,18 @@ internal sealed partial class CfdiImporter
 		}
 	}
 
-	public void LogEntry(string entry)
+	public void MarkMasterCancelled(string uuids)
 	{
 		try
 		{
-			if (!string.IsNullOrEmpty(entry))
+			if (!string.IsNullOrEmpty(uuids))
 			{
 				string text = string.Empty;
 				text = ((!(generalConfig.TipoFecha == StringLookup.wk(996432064L))) ? StringLookup.wk(996441941L) : StringLookup.wk(996442031L));
 				string sql = string.Empty;
 				sql += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996484681L), StringLookup.wk(996495903L), text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(entry));
+				sql += string.Format(StringLookup.wk(996484681L), StringLookup.wk(996495903L), text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(uuids));
 				sql += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
 				sql += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
@@ -135,7 +135,7 @@ internal sealed partial class CfdiImporter
 		}
 	}
 
-	public void JoinStrings(List<string[]> rows)
+	public void MarkMasterCancelled(List<string[]> rows)
 	{
 		try
 		{

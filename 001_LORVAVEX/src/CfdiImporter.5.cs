@@ -741,12 +741,12 @@ internal sealed partial class CfdiImporter
 
 							if (!string.IsNullOrEmpty(mensaje))
 							{
-								LogEvent(mensaje == StringLookup.wk(996499151), mensaje, currentUuid);
+								UpdateProcessCfdi(mensaje == StringLookup.wk(996499151), mensaje, currentUuid);
 							}
 						}
 						else
 						{
-							LogEvent(false, mensaje, currentUuid);
+							UpdateProcessCfdi(false, mensaje, currentUuid);
 						}
 
 						var rowBitacora = satProcess.BooksList.Find(PredicateCache.Shared.ry).DataContent.NewRow();
@@ -846,7 +846,7 @@ internal sealed partial class CfdiImporter
 			{
 				CLS_SATProcess_DAL.AddMssgToProcess(processId, errorMessage);
 			}
-			LogChange(processId, (int)xmlT, string.Empty);
+			UpdateImportProcess(processId, (int)xmlT, string.Empty);
 		}
 	}
 }
