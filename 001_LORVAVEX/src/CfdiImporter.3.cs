@@ -47,8 +47,8 @@ internal sealed partial class CfdiImporter {
             string errorMessage = string.Empty;
             objBitacoraINFO = new CLS_BitacoraInfo();
             gMaestraINFO = new CLS_gMaestraInfo();
-            CLS_gMaestraSAT_BAL sath = new CLS_gMaestraSAT_BAL();
-            sath.SetIsMisatix(isMISATIX);
+            CLS_gMaestraSAT_BAL maestraSatBal = new CLS_gMaestraSAT_BAL();
+            maestraSatBal.SetIsMisatix(isMISATIX);
             CLS_gMaestraSAT_DAL methods = new CLS_gMaestraSAT_DAL();
             CLS_CompaniaBAL companiaNegocioBAL = new CLS_CompaniaBAL();
             CLS_CompaniaInfo companiaInfo = companiaNegocioBAL.GetCompaniaInfo();
@@ -83,19 +83,19 @@ internal sealed partial class CfdiImporter {
                 ImportEmployee = Convert.ToBoolean(generalSettings["ImportEmployee"]),
                 ImportEmployeeConcept = Convert.ToBoolean(generalSettings["EmployeeConcept"])
             };
-            this.InitializeBookDatasets(sath);
+            this.InitializeBookDatasets(maestraSatBal);
             var downloadList = new List<string[]>();
             int recordCount = 1;
             while (!this.downloadFinished || !this.importFinished || (recordCount > 0)) {
                 List<string> invoiceList = new List<string>();
                 downloadList = new List<string[]>();
-                DataTable courtesyRows = satProcessDAL.GetDownloadedCFDIs(this.processId, (int)tipoCFDI, this.downloadBatch);
-                recordCount = courtesyRows != null ? courtesyRows.Rows.Count : 0;
-                if (courtesyRows != null && courtesyRows.Rows.Count > 0) {
-                    foreach (DataRow courtesyInvoice in courtesyRows.Rows) {
-                        invoiceList.Add(string.Format("{0}\\{1}.xml", directoryInfo.FullName, courtesyInvoice["UUID"].ToString()));
-                        if ((bool)courtesyInvoice["IsCourtesy"]) {
-                            downloadList.Add(new[] { courtesyInvoice["UUID"].ToString(), courtesyInvoice["Path"] == DBNull.Value ? string.Empty : courtesyInvoice["Path"].ToString() });
+                DataTable downloadedRows = satProcessDAL.GetDownloadedCFDIs(this.processId, (int)tipoCFDI, this.downloadBatch);
+                recordCount = downloadedRows != null ? downloadedRows.Rows.Count : 0;
+                if (downloadedRows != null && downloadedRows.Rows.Count > 0) {
+                    foreach (DataRow downloadedCfdi in downloadedRows.Rows) {
+                        invoiceList.Add(string.Format("{0}\\{1}.xml", directoryInfo.FullName, downloadedCfdi["UUID"].ToString()));
+                        if ((bool)downloadedCfdi["IsCourtesy"]) {
+                            downloadList.Add(new[] { downloadedCfdi["UUID"].ToString(), downloadedCfdi["Path"] == DBNull.Value ? string.Empty : downloadedCfdi["Path"].ToString() });
                         }
                     }
                 }
@@ -126,7 +126,7 @@ internal sealed partial class CfdiImporter {
                             gComprobanteInfo = CLS_IoXMLBAL.CreategComprobanteObject(null, gMaestraINFO, 0);
                             cfdiXSD_33 = new cfdv3_3.Comprobante();
                             cfdiXSD_32 = new cfdv3_2.Comprobante();
-                            string versionComprobante = sath.GetVersionComprobante(gMaestraINFO.XML);
+                            string versionComprobante = maestraSatBal.GetVersionComprobante(gMaestraINFO.XML);
                             if (versionComprobante == "3.3") {
                                 cfdiXSD_33 = cfdv3_3.Comprobante.LoadFromFile(invoicePath);
                                 gMaestraINFO = CLS_IoXML_BAL.GetXMLInfo3_3(gMaestraINFO, cfdiXSD_33, objBitacoraINFO);
@@ -392,33 +392,33 @@ internal sealed partial class CfdiImporter {
         }
     }
 
-    private void InitializeBookDatasets(CLS_gMaestraSAT_BAL e) {
-        this.clientsBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
-        this.suppliersBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, e.ConnectionString);
-        this.employeesBook = new CLS_BookDataset("bok_vwRetencionesComplemento", "bok_vw", null, e.ConnectionString);
-        this.productsBook = new CLS_BookDataset("bok_vwCFDIRetenciones", "bok_vw", null, e.ConnectionString);
-        this.supplierProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesCFDIRelacionado", "bok_vw", null, e.ConnectionString);
-        this.employeeProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesHeader", "bok_vw", null, e.ConnectionString);
+    private void InitializeBookDatasets(CLS_gMaestraSAT_BAL maestraSatBal) {
+        this.clientsBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, maestraSatBal.ConnectionString);
+        this.suppliersBook = new CLS_BookDataset("bok_vwRetenciones", "bok_vw", null, maestraSatBal.ConnectionString);
+        this.employeesBook = new CLS_BookDataset("bok_vwRetencionesComplemento", "bok_vw", null, maestraSatBal.ConnectionString);
+        this.productsBook = new CLS_BookDataset("bok_vwCFDIRetenciones", "bok_vw", null, maestraSatBal.ConnectionString);
+        this.supplierProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesCFDIRelacionado", "bok_vw", null, maestraSatBal.ConnectionString);
+        this.employeeProductsBook = new CLS_BookDataset("bok_vwCFDIRetencionesHeader", "bok_vw", null, maestraSatBal.ConnectionString);
     }
-    private DataRow CloneRow(DataTable e, int f) {
-        DataRow dataRow = e.NewRow();
-        foreach (DataColumn dataColumn in e.Columns) {
+    private DataRow CloneRow(DataTable table, int rowIndex) {
+        DataRow dataRow = table.NewRow();
+        foreach (DataColumn dataColumn in table.Columns) {
             if (dataColumn.ColumnName != "Guid") {
-                dataRow[dataColumn.ColumnName] = e.Rows[f][dataColumn.ColumnName];
+                dataRow[dataColumn.ColumnName] = table.Rows[rowIndex][dataColumn.ColumnName];
             }
             if (dataColumn.ColumnName == "Id") {
-                dataRow[dataColumn.ColumnName] = f + 1;
+                dataRow[dataColumn.ColumnName] = rowIndex + 1;
             }
         }
         return dataRow;
     }
 
-    public bool IsReadableXml(string e) {
+    public bool IsReadableXml(string xmlPath) {
         try {
             DataSet dataSet = new DataSet();
-            this.pageIndex = 0;
+            this.relationCounter = 0;
             dataSet.Relations.CollectionChanged += this.RenameDuplicateRelation;
-            dataSet.ReadXml(e);
+            dataSet.ReadXml(xmlPath);
             dataSet.Dispose();
             return true;
         }
@@ -426,11 +426,11 @@ internal sealed partial class CfdiImporter {
             return ex.Message.ToString().ToLower().Contains("datatable already belongs to this dataset") || ex.Message.ToString().ToLower().Contains("intentando agregar una datatable que ya pertenece");
         }
     }
-    private void RenameDuplicateRelation(object e, EventArgs f) {
-        DataRelation dataRelation = (DataRelation)((System.ComponentModel.CollectionChangeEventArgs)f).Element;
-        dataRelation.ChildTable.TableName += this.pageIndex;
-        dataRelation.RelationName += this.pageIndex;
-        this.pageIndex++;
+    private void RenameDuplicateRelation(object sender, EventArgs e) {
+        DataRelation dataRelation = (DataRelation)((System.ComponentModel.CollectionChangeEventArgs)e).Element;
+        dataRelation.ChildTable.TableName += this.relationCounter;
+        dataRelation.RelationName += this.relationCounter;
+        this.relationCounter++;
     }
     private DataTable GetProcessTable() {
         DataTable result = new DataTable();

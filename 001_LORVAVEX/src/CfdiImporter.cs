@@ -33,7 +33,7 @@ internal sealed partial class CfdiImporter
     private CLS_UtilImport utilImport;
     private string connectionString;
     private bool fileWaitCancelled;
-    private int pageIndex;
+    private int relationCounter;
     private double progressStep;
     private double progressValue;
     private double reportedProgress;
