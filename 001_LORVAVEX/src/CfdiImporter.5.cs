@@ -292,7 +292,7 @@ internal sealed partial class CfdiImporter
 							maestra_Info = new CLS_gMaestraInfo();
 							maestra_Info.XML = xml.ReadTextFile(file);
 
-							CLS_gComprobanteInfo komprobante_Info = CLS_IoXMLBAL.CreategComprobanteObject(null, maestra_Info, 0);
+							CLS_gComprobanteInfo comprobante_Info = CLS_IoXMLBAL.CreategComprobanteObject(null, maestra_Info, 0);
 
 							cfdv3_3.Comprobante inComprobante = new cfdv3_3.Comprobante();
 							cfdv3_2.Comprobante COMComprobante = new cfdv3_2.Comprobante();
@@ -305,7 +305,7 @@ internal sealed partial class CfdiImporter
 
 								maestra_Info = xml.GetXMLInfo3_3(maestra_Info, inComprobante, bitacora_Info);
 								xml.SetRetencionesLocales33(inComprobante);
-								komprobante_Info = xml.CreategComprobanteObject3_3(komprobante_Info, inComprobante, file);
+								comprobante_Info = xml.CreategComprobanteObject3_3(comprobante_Info, inComprobante, file);
 
 								currentUuid = maestra_Info.uuid;
 								addendaNumOrdenInfo = ExtractNumOrden(maestra_Info, addendaNumOrdenInfo);
@@ -329,7 +329,7 @@ internal sealed partial class CfdiImporter
 
 								xml.SetImpuestoISH(ref maestra_Info, COMComprobante);
 
-								komprobante_Info = CLS_IoXMLBAL.CreategComprobanteObject(komprobante_Info, COMComprobante, file);
+								comprobante_Info = CLS_IoXMLBAL.CreategComprobanteObject(comprobante_Info, COMComprobante, file);
 
 								currentUuid = maestra_Info.uuid;
 								addendaNumOrdenInfo = ExtractNumOrden(maestra_Info, addendaNumOrdenInfo);
@@ -353,16 +353,16 @@ internal sealed partial class CfdiImporter
 
 							if (pagos.Count == 0)
 							{
-								var rm = satProcess.BuildDataSATBooks(maestra_Info, komprobante_Info, impuestosTrasladados,
+								var buildError = satProcess.BuildDataSATBooks(maestra_Info, comprobante_Info, impuestosTrasladados,
 																	 impuestosRetenidos,
 																	 pagos,
 																	 comercioExterior,
 																	 addendaNumOrdenInfo, valesInfo,
 																	 estadoInfo);
 
-								if (!string.IsNullOrEmpty(rm))
+								if (!string.IsNullOrEmpty(buildError))
 								{
-									throw new Exception(rm);
+									throw new Exception(buildError);
 								}
 							}
 							else
@@ -377,11 +377,11 @@ internal sealed partial class CfdiImporter
 									if (i > 0)
 									{
 										maestra_Info.uuid = string.Format(StringLookup.wk(996499184), relUUID, i.ToString());
-										komprobante_Info.UUID = string.Format(StringLookup.wk(996499184), relUUID, i.ToString());
+										comprobante_Info.UUID = string.Format(StringLookup.wk(996499184), relUUID, i.ToString());
 									}
 
-									var rm = satProcess.BuildDataSATBooks(maestra_Info,
-																		 komprobante_Info,
+									var buildError = satProcess.BuildDataSATBooks(maestra_Info,
+																		 comprobante_Info,
 																		 impuestosTrasladados,
 																		 impuestosRetenidos,
 																		 pagos2,
@@ -390,9 +390,9 @@ internal sealed partial class CfdiImporter
 																		 valesInfo,
 																		 estadoInfo);
 
-									if (!string.IsNullOrEmpty(rm))
+									if (!string.IsNullOrEmpty(buildError))
 									{
-										throw new Exception(rm);
+										throw new Exception(buildError);
 									}
 								}
 							}
