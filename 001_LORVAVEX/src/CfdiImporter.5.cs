@@ -21,10 +21,8 @@ using cfdv3_3 = LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3;
 
 internal sealed partial class CfdiImporter
 {
-	public void ImportSatFiles(string e)
+	public void ImportSatFiles(string nombreArchivoCompleto)
 	{
-		string nombreArchivoCompleto = e;
-
 		string param = string.Empty;
 		CLS_SATProcess_DAL satProcess = null;
 		string mensaje = string.Empty;
