@@ -110,16 +110,16 @@ internal sealed partial class CfdiImporter
             List<List<string>> MultiFiles = new List<List<string>>();
             List<string> FilesList = new List<string>();
             int count = 0;
-            int fileC = 0;
+            int filesListed = 0;
             int filesProcessed = 0;
 
             foreach (var item in di.GetFiles("*.xml"))
             {
                 FilesList.Add(item.FullName);
-                fileC++;
+                filesListed++;
                 count++;
 
-                if (count == 2000 || fileC == fileCount)
+                if (count == 2000 || filesListed == fileCount)
                 {
                     MultiFiles.Add(FilesList);
                     FilesList = new List<string>();
@@ -367,15 +367,15 @@ internal sealed partial class CfdiImporter
                                 {
                                     for (int i = 0; i < Nomina12List.Count; i++)
                                     {
-                                        List<NominaEntity> listONea = new List<NominaEntity>();
-                                        listONea.Add(Nomina12List[i]);
+                                        List<NominaEntity> nominaActualList = new List<NominaEntity>();
+                                        nominaActualList.Add(Nomina12List[i]);
                                         if (i > 0)
                                         {
                                             gMaestraInfo.XML = null;
                                             gMaestraInfo.uuid = string.Format("{0}-{1}", idgmaestra, i.ToString());
                                             gc_info.UUID = string.Format("{0}-{1}", idgmaestra, i.ToString());
                                         }
-                                        result = maestra.Save2(gMaestraInfo, gc_info, arrTraslado, arrRetencionInfo, StringLookup.wk(996417701), StringLookup.wk(996419517), cfdiTable, cfdiCXPTable, cfdiTable_TEMP, cfdiAutofactura, cfdiMateriales, cfdiTraza, cfdiImpuestos, cfdiCambio, ref tipoMovimiento, pagsatList, listONea, cfdiNIFs, XMLOriginal, _nomina12, complemCE, cfdiFiscales, cfdiReembolso, cfdiPagoDiferido, null, string.Empty, null, string.Empty, string.Empty, null, string.Empty);
+                                        result = maestra.Save2(gMaestraInfo, gc_info, arrTraslado, arrRetencionInfo, StringLookup.wk(996417701), StringLookup.wk(996419517), cfdiTable, cfdiCXPTable, cfdiTable_TEMP, cfdiAutofactura, cfdiMateriales, cfdiTraza, cfdiImpuestos, cfdiCambio, ref tipoMovimiento, pagsatList, nominaActualList, cfdiNIFs, XMLOriginal, _nomina12, complemCE, cfdiFiscales, cfdiReembolso, cfdiPagoDiferido, null, string.Empty, null, string.Empty, string.Empty, null, string.Empty);
 
                                         if (!string.IsNullOrEmpty(result))
                                             throw new Exception(result);
