@@ -176,25 +176,25 @@ internal sealed class PaymentFormRepository
             if (drwRow != null)
             {
 
-                CLS_FormaDePagoDiesel_Info objTipoTransporteDanio = new CLS_FormaDePagoDiesel_Info();
+                CLS_FormaDePagoDiesel_Info objFormaPago = new CLS_FormaDePagoDiesel_Info();
 
                 if (drwRow["Id"] != null)
                 {
-                    objTipoTransporteDanio.Id = int.Parse(drwRow["Id"].ToString());
+                    objFormaPago.Id = int.Parse(drwRow["Id"].ToString());
                 }
 
                 if (drwRow["Clave"] != null)
                 {
-                    objTipoTransporteDanio.Clave = drwRow["Clave"].ToString();
+                    objFormaPago.Clave = drwRow["Clave"].ToString();
                 }
 
                 if (drwRow["Descripcion"] != null)
                 {
-                    objTipoTransporteDanio.Descripcion = drwRow["Descripcion"].ToString();
+                    objFormaPago.Descripcion = drwRow["Descripcion"].ToString();
                 }
 
 
-                return objTipoTransporteDanio;
+                return objFormaPago;
             }
             else
             {
