@@ -34,7 +34,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("Error al estructurar el libro: {0}", (object) ex.Message));
+      throw new Exception(string.Format("Error al estructurar el libro: {0}", ex.Message));
     }
   }
 
@@ -78,7 +78,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("Error al insertar los datos reveladores: {0}", (object) ex.Message));
+      throw new Exception(string.Format("Error al insertar los datos reveladores: {0}", ex.Message));
     }
   }
 
@@ -90,7 +90,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("Error al obtener los datos reveladores: {0}", (object) ex.Message));
+      throw new Exception(string.Format("Error al obtener los datos reveladores: {0}", ex.Message));
     }
   }
 
@@ -102,7 +102,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("Error al obtener los datos reveladores: {0}", (object) ex.Message));
+      throw new Exception(string.Format("Error al obtener los datos reveladores: {0}", ex.Message));
     }
   }
 
@@ -114,7 +114,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("Error al eliminar los datos reveladores: {0}", (object) ex.Message));
+      throw new Exception(string.Format("Error al eliminar los datos reveladores: {0}", ex.Message));
     }
   }
 
@@ -150,7 +150,7 @@ internal sealed class BookManager
     }
     catch (Exception ex)
     {
-      throw new Exception(string.Format("No se pudo crear el estructura de la Carpeta del documento. Error: {0}", (object) ex.Message));
+      throw new Exception(string.Format("No se pudo crear el estructura de la Carpeta del documento. Error: {0}", ex.Message));
     }
     return null;
   }
