@@ -41,30 +41,28 @@ internal sealed class BookManager
   public CLS_Template_Field_Collection CreateTemplateFields()
   {
     CLS_Template_Field_Collection fieldCollection = new CLS_Template_Field_Collection();
-    CLS_Template_Fields clsTemplateFields1 = new CLS_Template_Fields();
-    clsTemplateFields1.SectionType = char.Parse("1");
-    clsTemplateFields1.FieldType = "Texto";
-    clsTemplateFields1.FieldName = "txtRutaCarpeta";
-    clsTemplateFields1.Description = "txtRutaCarpeta";
-    clsTemplateFields1.Coord_X = 5;
-    clsTemplateFields1.Coord_Y = 5;
-    clsTemplateFields1.Length = 4000;
-    clsTemplateFields1.Width = 250;
-    clsTemplateFields1.TabIndex = 0;
-    CLS_Template_Fields clsTemplateFields2 = clsTemplateFields1;
-    fieldCollection.Add(clsTemplateFields2);
-    CLS_Template_Fields clsTemplateFields3 = new CLS_Template_Fields();
-    clsTemplateFields3.SectionType = char.Parse("1");
-    clsTemplateFields3.FieldType = "Texto";
-    clsTemplateFields3.FieldName = "txtTimbre";
-    clsTemplateFields3.Description = "txtTimbre";
-    clsTemplateFields3.Coord_X = 5;
-    clsTemplateFields3.Coord_Y = 26;
-    clsTemplateFields3.Length = 4000;
-    clsTemplateFields3.Width = 250;
-    clsTemplateFields3.TabIndex = 4;
-    CLS_Template_Fields clsTemplateFields4 = clsTemplateFields3;
-    fieldCollection.Add(clsTemplateFields4);
+    CLS_Template_Fields rutaCarpetaField = new CLS_Template_Fields();
+    rutaCarpetaField.SectionType = char.Parse("1");
+    rutaCarpetaField.FieldType = "Texto";
+    rutaCarpetaField.FieldName = "txtRutaCarpeta";
+    rutaCarpetaField.Description = "txtRutaCarpeta";
+    rutaCarpetaField.Coord_X = 5;
+    rutaCarpetaField.Coord_Y = 5;
+    rutaCarpetaField.Length = 4000;
+    rutaCarpetaField.Width = 250;
+    rutaCarpetaField.TabIndex = 0;
+    fieldCollection.Add(rutaCarpetaField);
+    CLS_Template_Fields timbreField = new CLS_Template_Fields();
+    timbreField.SectionType = char.Parse("1");
+    timbreField.FieldType = "Texto";
+    timbreField.FieldName = "txtTimbre";
+    timbreField.Description = "txtTimbre";
+    timbreField.Coord_X = 5;
+    timbreField.Coord_Y = 26;
+    timbreField.Length = 4000;
+    timbreField.Width = 250;
+    timbreField.TabIndex = 4;
+    fieldCollection.Add(timbreField);
     return fieldCollection;
   }
 
