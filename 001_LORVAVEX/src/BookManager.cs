@@ -42,7 +42,7 @@ internal sealed class BookManager
   {
     CLS_Template_Field_Collection fieldCollection = new CLS_Template_Field_Collection();
     CLS_Template_Fields rutaCarpetaField = new CLS_Template_Fields();
-    rutaCarpetaField.SectionType = char.Parse("1");
+    rutaCarpetaField.SectionType = '1';
     rutaCarpetaField.FieldType = "Texto";
     rutaCarpetaField.FieldName = "txtRutaCarpeta";
     rutaCarpetaField.Description = "txtRutaCarpeta";
@@ -53,7 +53,7 @@ internal sealed class BookManager
     rutaCarpetaField.TabIndex = 0;
     fieldCollection.Add(rutaCarpetaField);
     CLS_Template_Fields timbreField = new CLS_Template_Fields();
-    timbreField.SectionType = char.Parse("1");
+    timbreField.SectionType = '1';
     timbreField.FieldType = "Texto";
     timbreField.FieldName = "txtTimbre";
     timbreField.Description = "txtTimbre";
