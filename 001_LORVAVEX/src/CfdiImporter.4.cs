@@ -10,14 +10,14 @@ internal sealed partial class CfdiImporter
 		try
 		{
 			string text = string.Empty;
-			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
 			text += string.Format(StringLookup.wk(996497415L), StringLookup.wk(996497486L), imported ? 1 : 0, LORVAVEX.PROCNASA.Funciones.sqlEscape(message), LORVAVEX.PROCNASA.Funciones.sqlEscape(uuid ?? string.Empty), StringLookup.wk(996495537L));
-			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 			LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(text, GetConnectionString());
 		}
 		catch (Exception)
@@ -30,14 +30,14 @@ internal sealed partial class CfdiImporter
 		try
 		{
 			string text = string.Empty;
-			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
 			text += string.Format(StringLookup.wk(996497773L), StringLookup.wk(996497603L), sessionId, processId, StringLookup.wk(996495537L));
-			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 			LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(text, GetConnectionString());
 		}
 		catch (Exception ex)
@@ -53,8 +53,8 @@ internal sealed partial class CfdiImporter
 			string firstValue = ((cfdiType != 0) ? StringLookup.wk(996498125L) : StringLookup.wk(996498167L));
 			string secondValue = ((cfdiType != 0) ? StringLookup.wk(996498146L) : StringLookup.wk(996498056L));
 			string text = string.Empty;
-			text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
 			if (string.IsNullOrEmpty(errorText))
 			{
 				text += string.Format(StringLookup.wk(996498102L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue, secondValue);
@@ -62,20 +62,20 @@ internal sealed partial class CfdiImporter
 			else
 			{
 				text += string.Format(StringLookup.wk(996498038L), StringLookup.wk(996495537L));
-				text += string.Format(StringLookup.wk(996497939L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497966L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996497939L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497966L), StringLookup.wk(996495537L));
 				text += string.Format(StringLookup.wk(996498430L), new object[3] { StringLookup.wk(996497603L), processId, StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996498300L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996498300L), StringLookup.wk(996495537L));
 				text += string.Format(StringLookup.wk(996498225L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue);
-				text += string.Format(StringLookup.wk(996484342L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996484342L), StringLookup.wk(996495537L));
 				text += string.Format(StringLookup.wk(996484251L), StringLookup.wk(996497603L), recordId, processId, StringLookup.wk(996495537L), firstValue, secondValue);
-				text += string.Format(StringLookup.wk(996484185L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996484185L), StringLookup.wk(996495537L));
 			}
-			text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-			text += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+			text += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+			text += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 			LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(text, GetConnectionString());
 		}
 		catch (Exception ex)
@@ -92,17 +92,17 @@ internal sealed partial class CfdiImporter
 			string headerTableName = masterData.GetHeaderTableName(StringLookup.wk(996425505L));
 			text = ((!(generalConfig.TipoFecha == StringLookup.wk(996484169L))) ? StringLookup.wk(996441941L) : StringLookup.wk(996442031L));
 			string sql = string.Empty;
-			sql += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996484206L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996484105L), new object[1] { StringLookup.wk(996495537L) });
+			sql += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996484206L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996484105L), StringLookup.wk(996495537L));
 			sql += string.Format(StringLookup.wk(996484130L), processId, StringLookup.wk(996495537L));
 			sql += string.Format(StringLookup.wk(996484543L), headerTableName, text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)));
-			sql += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-			sql += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+			sql += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+			sql += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 			LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(sql, GetConnectionString());
 		}
 		catch (Exception)
@@ -119,14 +119,14 @@ internal sealed partial class CfdiImporter
 				string text = string.Empty;
 				text = ((!(generalConfig.TipoFecha == StringLookup.wk(996432064L))) ? StringLookup.wk(996441941L) : StringLookup.wk(996442031L));
 				string sql = string.Empty;
-				sql += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
+				sql += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+				sql += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
 				sql += string.Format(StringLookup.wk(996484681L), StringLookup.wk(996495903L), text, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(uuids));
-				sql += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-				sql += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+				sql += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+				sql += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+				sql += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+				sql += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+				sql += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 				LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(sql, GetConnectionString());
 			}
 		}
@@ -143,18 +143,18 @@ internal sealed partial class CfdiImporter
 			{
 				string dateField = ((!(generalConfig.TipoFecha == StringLookup.wk(996432064L))) ? StringLookup.wk(996441941L) : StringLookup.wk(996442031L));
 				string text = string.Empty;
-				text += string.Format(StringLookup.wk(996497529L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497509L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996497529L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497509L), StringLookup.wk(996495537L));
 				foreach (string[] item in rows)
 				{
 					string dateClause = (string.IsNullOrEmpty(item[1]) ? string.Empty : string.Format(StringLookup.wk(996485054L), Convert.ToDateTime(item[1].ToString().Trim()).ToString(StringLookup.wk(996439066L))));
 					text += string.Format(StringLookup.wk(996484954L), StringLookup.wk(996495903L), dateField, processId, StringLookup.wk(996495537L), DateTime.Now.ToString(StringLookup.wk(996439066L)), LORVAVEX.PROCNASA.Funciones.sqlEscape(item[0] ?? string.Empty), dateClause);
 				}
-				text += string.Format(StringLookup.wk(996497902L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497807L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497853L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497831L), new object[1] { StringLookup.wk(996495537L) });
-				text += string.Format(StringLookup.wk(996497729L), new object[1] { StringLookup.wk(996495537L) });
+				text += string.Format(StringLookup.wk(996497902L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497807L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497853L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497831L), StringLookup.wk(996495537L));
+				text += string.Format(StringLookup.wk(996497729L), StringLookup.wk(996495537L));
 				LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(text, GetConnectionString());
 			}
 		}
