@@ -417,8 +417,8 @@ Partial Public Class xCNC270010
     Private Sub Update_CallBack(sender As Object, e As CLS_BackgroundResponse)
 
         Try
-            Dim obj As StatusStep
-            Dim obj2 As StatusVerifyStep
+            Dim installStep As StatusStep
+            Dim verifyStep As StatusVerifyStep
             Select Case e.Response.StepCustom
 
                 Case "TOOL_UPDATE_COMPLETED_STEP"
@@ -430,12 +430,12 @@ Partial Public Class xCNC270010
 
                     ' Responses without a StatusStep payload are ignored.
                     If e.Response.Obj Is Nothing Then Exit Sub
-                    obj = TryCast(e.Response.Obj, StatusStep)
-                    If obj Is Nothing Then Exit Sub 'break
+                    installStep = TryCast(e.Response.Obj, StatusStep)
+                    If installStep Is Nothing Then Exit Sub 'break
 
                     'Obtengo el Id a buscar en el Grid
                     Dim rowSearch As String = String.Empty
-                    Dim idStep As Integer = ConvertCurrentStepToVerifyStep(obj)
+                    Dim idStep As Integer = ConvertCurrentStepToVerifyStep(installStep)
                     ' Builds a DataTable filter; for BackupDB it is "[Proceso]=5". If no row matches,
                     ' the grid is left unchanged but FinishTask still runs.
                     rowSearch = String.Format("[{0}]={1}", CLS_Process.ColumnNames.Proceso, idStep)
@@ -447,33 +447,33 @@ Partial Public Class xCNC270010
 
                         row = rows(0)
                         row.BeginEdit()
-                        row.Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(obj.Status)
+                        row.Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(installStep.Status)
                         ' A negative ProgressAmount or a Nothing Message leaves that cell as it
                         ' was, so a step can report status alone.
-                        If obj.ProgressAmount >= 0 Then row.Item(CLS_Process.ColumnNames.Producto) = obj.ProgressAmount
-                        If Not obj.Message Is Nothing Then row.Item(CLS_Process.ColumnNames.Mensaje) = obj.Message
+                        If installStep.ProgressAmount >= 0 Then row.Item(CLS_Process.ColumnNames.Producto) = installStep.ProgressAmount
+                        If Not installStep.Message Is Nothing Then row.Item(CLS_Process.ColumnNames.Mensaje) = installStep.Message
                         row.EndEdit()
                     End If
 
                     'Finaliza la accion, Un verify o un Update
-                    FinishTask(obj)
+                    FinishTask(installStep)
 
                 Case "STEP_VERIFICATION"
 
-                    obj2 = TryCast(e.Response.Obj, StatusVerifyStep)
-                    If obj2 Is Nothing Then Exit Sub
+                    verifyStep = TryCast(e.Response.Obj, StatusVerifyStep)
+                    If verifyStep Is Nothing Then Exit Sub
 
                     'Obtengo el Id a buscar en el Grid
                     Dim rowSearch As String = String.Empty
-                    rowSearch = String.Format("[{0}]={1}", CLS_Process.ColumnNames.Proceso, CInt(obj2.CurrentStep))
+                    rowSearch = String.Format("[{0}]={1}", CLS_Process.ColumnNames.Proceso, CInt(verifyStep.CurrentStep))
 
                     Dim rows() As DataRow = _stepsVerifyDefault.Select(rowSearch)
 
                     If Not rows Is Nothing AndAlso rows.Count > 0 Then
                         With rows(0)
                             .BeginEdit()
-                            .Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(obj2.Status)
-                            .Item(CLS_Process.ColumnNames.Mensaje) = obj2.Message.Trim
+                            .Item(CLS_Process.ColumnNames.Estatus) = CLS_Process.GetImageFromCollection(verifyStep.Status)
+                            .Item(CLS_Process.ColumnNames.Mensaje) = verifyStep.Message.Trim
                             .EndEdit()
                         End With
                     End If
@@ -481,19 +481,19 @@ Partial Public Class xCNC270010
                     ' Only the Dependence step decides how to move on. An error offers to install
                     ' the dependency or closes the updater; success enables Next and jumps to the
                     ' install page.
-                    If obj2.CurrentStep = CLS_Process.VerifySteps.Dependence Then
+                    If verifyStep.CurrentStep = CLS_Process.VerifySteps.Dependence Then
 
-                        If obj2.Status = CLS_Process.StatusStepType._Error Then
+                        If verifyStep.Status = CLS_Process.StatusStepType._Error Then
                             '"Proyecto 1 v2.0.1.0 encontró Error:{mensaje de error}. 
                             '¿Desea instalar la dependencia? Si(Install) - No( Mensaje de error y cerramos el Actualizador y el Proyecto"
                             Me.WizardPage3.AllowNext = False
-                            Dim response = MessageBox.Show(obj2.Message, MessageTitle.Question, MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
+                            Dim response = MessageBox.Show(verifyStep.Message, MessageTitle.Question, MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
                             If response = DialogResult.OK Then
                                 Dim nProcesses As New CLS_SatelliteInstaller.CLS_Processes
                                 ' The form is hidden rather than closed and passed as an argument,
                                 ' so the dependency installer can work with it afterwards.
                                 Me.Hide()
-                                nProcesses.InstallDependency(ProyectName, obj2.ProductName, Me, True)
+                                nProcesses.InstallDependency(ProyectName, verifyStep.ProductName, Me, True)
 
                             Else
                                 MessageBox.Show("Se requiere que su proyecto tenga las dependencias para poder actualizar.El Actulizador se cerrará por ello, comuniquese para obtenerlos",
@@ -503,7 +503,7 @@ Partial Public Class xCNC270010
 
                         Else
                             Me.WizardPage3.AllowNext = True
-                            If obj2.Status = CLS_Process.StatusStepType._Completed Then
+                            If verifyStep.Status = CLS_Process.StatusStepType._Completed Then
                                 'Muestro la ultima page del Wizzard
                                 Me.CHK_NET_UpdatesWizardControl.SelectedPage = Me.WizardPage1
                             End If
