@@ -82,7 +82,7 @@ Public Class CC130010
     End Sub
 
     Private Sub ListControlItemsListBoxControl_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListControlItemsListBoxControl.SelectedIndexChanged
-        If ListControlItemsListBoxControl.SelectedIndex <> 0 Then
+        If ListControlItemsListBoxControl.SelectedIndex >= 0 Then
             Me.LibraryDescriptionLabelControl.Text = LibraryInfoList _
                                                         .Item(ListControlItemsListBoxControl.SelectedIndex).Description
         End If
@@ -237,6 +237,8 @@ Public Class CC130010
                 AndAlso CanCreateNewLibrary() = True Then
                 e.ErrorText = String.Empty
                 e.Valid = True
+            Else
+                e.Valid = False
             End If
         Catch ex As Exception
             e.ErrorText = ex.Message
