@@ -306,9 +306,8 @@ Public Class CLS_Process
             ProcessTable.Rows(_Step - 1)(ColumnNames.Estatus) = GetImageFromCollection(StatusStep)
             ProcessTable.Rows(_Step - 1).EndEdit()
 
-            ' Any status other than _Completed adds "con Error" to the log line, including
-            ' _Waiting and _Processing.
-            WriteOnLog(String.Format("Se ha actualizado el Paso:'{0}' Tarea:'{1}' a las {2} {3}", ProcessTable.Rows(_Step - 1)(ColumnNames.Proceso).ToString(), ProcessTable.Rows(_Step - 1)(ColumnNames.Tarea), DateTime.Now.ToLocalTime(), IIf(StatusStep <> StatusStepType._Completed, "con Error", String.Empty)))
+            ' Only the _Error status adds "con Error" to the log line.
+            WriteOnLog(String.Format("Se ha actualizado el Paso:'{0}' Tarea:'{1}' a las {2} {3}", ProcessTable.Rows(_Step - 1)(ColumnNames.Proceso).ToString(), ProcessTable.Rows(_Step - 1)(ColumnNames.Tarea), DateTime.Now.ToLocalTime(), IIf(StatusStep = StatusStepType._Error, "con Error", String.Empty)))
 
         Catch ex As Exception
             Throw New Exception(String.Format("Error al actualizar el estado del paso: {0}", ex.Message))
@@ -338,9 +337,8 @@ Public Class CLS_Process
 
     Public Sub AddMessageToStep(ByVal paso As StepType, ByVal ErrorMessage As String)
         ProcessTable.Rows(paso - 1).BeginEdit()
-        ' VB strings have no escape sequences. The separator is the two characters backslash and n
-        ' followed by a space, not a line break.
-        ProcessTable.Rows(paso - 1)(ColumnNames.Mensaje) = String.Format("{0}\n {1}", ProcessTable.Rows(paso - 1)(ColumnNames.Mensaje).ToString(), ErrorMessage)
+        ' VB strings have no escape sequences. The separator is a line break followed by a space.
+        ProcessTable.Rows(paso - 1)(ColumnNames.Mensaje) = String.Format("{0}" & vbCrLf & " {1}", ProcessTable.Rows(paso - 1)(ColumnNames.Mensaje).ToString(), ErrorMessage)
         ProcessTable.Rows(paso - 1).EndEdit()
     End Sub
 
@@ -808,7 +806,7 @@ Public Class CLS_Process
                 ' Projects with a null or empty product list add no rows at all, not even their
                 ' BackupDB row.
                 If Not Proj.ProductsListInfo Is Nothing AndAlso Proj.ProductsListInfo.Count > 0 Then
-                    Formatter = String.Format("Configurando Proyecto... [<SLM_ProjName>{0}</SLM_ProjName>]", Proj.Id, Proj.ConfigurationName)
+                    Formatter = String.Format("Configurando Proyecto... [<SLM_ProjName>{1}</SLM_ProjName>]", Proj.Id, Proj.ConfigurationName)
 
                     _Row = objTable.NewRow
                     _Row(ColumnNames.Proceso) = StepTypeUpdate.BackupDB
