@@ -14,7 +14,7 @@ Namespace Classes
         End Class
         ''' <summary>
         ''' Rebuilds the whole list and rewrites the file. Any error, including a failed load, is
-        ''' swallowed, and the file is then not written.
+        ''' raised to the caller, and the file is then not written.
         ''' </summary>
         Public Shared Sub AddFiles(Satellite As String, Version As String, Archivos As ProductsService.CLS_ArchivoInfo())
             Try
@@ -45,7 +45,7 @@ Namespace Classes
                 Next
                 SaveXML(objetoNew)
             Catch ex As Exception
-
+                Throw New Exception($"Unable load the current DDLProducts. Message:{ex.Message}")
             End Try
 
         End Sub
