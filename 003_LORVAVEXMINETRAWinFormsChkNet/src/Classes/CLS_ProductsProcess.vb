@@ -25,7 +25,7 @@ Public Class CLS_ProductsProcess
         Dim result As Boolean
         Try
             ' Any exception counts as no connection.
-            System.Net.Dns.GetHostEntry("https://www.vendor-site.example")
+            System.Net.Dns.GetHostEntry("www.vendor-site.example")
             result = True
         Catch
             result = False
@@ -250,11 +250,10 @@ Public Class CLS_ProductsProcess
                 Dim ImgBytes As Byte() = Convert.FromBase64String(base64String)
 
                 ' Convert array of bytes to image object.  
-                Using ms As New IO.MemoryStream(ImgBytes, 0, ImgBytes.Length)
+                ' The stream stays open for the lifetime of the image, as GDI+ requires.
+                Dim ms As New IO.MemoryStream(ImgBytes, 0, ImgBytes.Length)
 
-                    Return Image.FromStream(ms, True)
-
-                End Using
+                Return Image.FromStream(ms, True)
             End If
 
         Catch ex As System.Exception
@@ -427,7 +426,7 @@ Public Class CLS_ProductsProcess
         End Try
     End Function
 
-    Public Shared Function GetURLBySatelliteVersion(ByVal Satellite As String, Version As String) As CLS_InstalacionInfo
+    Public Shared Function GetURLBySatelliteVersion(ByVal Satellite As String, Version As String, Optional ByVal ThrowOnError As Boolean = False) As CLS_InstalacionInfo
         Dim NewInstalacionInfo As CLS_InstalacionInfo = Nothing
         Try
 
@@ -447,6 +446,7 @@ Public Class CLS_ProductsProcess
             End If
 
         Catch
+            If ThrowOnError Then Throw
         End Try
 
         Return NewInstalacionInfo
@@ -497,14 +497,14 @@ Public Class CLS_ProductsProcess
             ' If chk_net.exe is not in the startup folder, GetVersionInfo throws and the method
             ' returns False before deleting anything.
             Dim productForDeleteVersion As String = FileVersionInfo.GetVersionInfo(IO.Path.Combine(Application.StartupPath, "chk_net.exe")).FileVersion
-            productFromEstuder = GetURLBySatelliteVersion("EST", productForDeleteVersion)
+            productFromEstuder = GetURLBySatelliteVersion("EST", productForDeleteVersion, True)
 
             'Se obtiene los archivos de los productos
             productForDeleteFiles = If(productForDelete IsNot Nothing AndAlso productForDelete.Archivos IsNot Nothing AndAlso productForDelete.Archivos.Count > 0, productForDelete.Archivos, Nothing)
             productFromEstuderFiles = If(productFromEstuder IsNot Nothing AndAlso productFromEstuder.Archivos IsNot Nothing AndAlso productFromEstuder.Archivos.Count > 0, productFromEstuder.Archivos, Nothing)
             newProductForDeleteFiles = Nothing
             If Not String.IsNullOrWhiteSpace(newVersion) Then
-                newProductForDelete = GetURLBySatelliteVersion(programCode, newVersion)
+                newProductForDelete = GetURLBySatelliteVersion(programCode, newVersion, True)
                 newProductForDeleteFiles = If(newProductForDelete IsNot Nothing AndAlso newProductForDelete.Archivos IsNot Nothing AndAlso newProductForDelete.Archivos.Count > 0, newProductForDelete.Archivos, Nothing)
             End If
             ' The keep list holds the files of the EST install matching the running chk_net.exe
@@ -526,7 +526,7 @@ Public Class CLS_ProductsProcess
                     ' A satellite with no exe in the startup folder adds no files to the keep
                     ' list.
                     satellitesVersion = If(IO.File.Exists(app), FileVersionInfo.GetVersionInfo(app).FileVersion, Nothing)
-                    prod = If(satellitesVersion IsNot Nothing, GetURLBySatelliteVersion(satellite.ProgramCode, satellitesVersion), Nothing)
+                    prod = If(satellitesVersion IsNot Nothing, GetURLBySatelliteVersion(satellite.ProgramCode, satellitesVersion, True), Nothing)
                     satellitesFiles = If(prod IsNot Nothing AndAlso prod.Archivos IsNot Nothing AndAlso prod.Archivos.Count > 0, prod.Archivos, Nothing)
 
                     If satellitesFiles IsNot Nothing Then filesList.AddRange(satellitesFiles)
