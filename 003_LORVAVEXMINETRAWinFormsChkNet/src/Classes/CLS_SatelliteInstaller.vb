@@ -36,7 +36,7 @@ Namespace Classes
         Public Sub VerifyRequirement(Optional ListProjectInfo As List(Of CLS_ProjectInfo) = Nothing)
             Try
 
-                Dim _Processes As New CLS_Processes With {.CallBack = Me.CallBack}
+                Dim _Processes As New CLS_Processes With {.CallBack = Me.CallBack, .doBackup = Me.doBackup}
                 If Not _Processes.CheckConnection Then Exit Sub
 
                 If Not _Processes.DiskPermission Then Exit Sub
@@ -296,11 +296,9 @@ Namespace Classes
                     EnableBackupDB = False
                 End If
 
-                ' Si el proyecto no requiere respaldo de Base de datos no se hace el backup; en caso contrario se realiza
+                ' Si el proyecto no requiere respaldo de Base de datos no se hace el backup
                 If Not doBackup Then
                     EnableBackupDB = False
-                Else
-                    EnableBackupDB = True
                 End If
 
                 ' 6: Respaldando base de datos
@@ -375,11 +373,9 @@ Namespace Classes
                     EnableBackupDB = False
                 End If
 
-                ' Si el proyecto no requiere respaldo de Base de datos no se hace el backup; en caso contrario se realiza
+                ' Si el proyecto no requiere respaldo de Base de datos no se hace el backup
                 If Not doBackup Then
                     EnableBackupDB = False
-                Else
-                    EnableBackupDB = True
                 End If
 
                 ' 3: Respaldando Base de datos
@@ -483,7 +479,7 @@ Namespace Classes
                     End With
                     SetRequirementStatus(requirementStep)
 
-                    Return True
+                    Return ConnectionResult
 
                 Catch ex As Exception
                     requirementStep.CurrentStep = CLS_Process.VerifySteps.Connection
@@ -518,7 +514,7 @@ Namespace Classes
                         .Message = message
                     End With
                     SetRequirementStatus(requirementStep)
-                    Return True
+                    Return valid
                 Catch ex As Exception
                     requirementStep.CurrentStep = CLS_Process.VerifySteps.PermissionFolder
                     requirementStep.Message = String.Format("Error al actualizar el servicio. Código: {0}.", ex.Message)
@@ -588,7 +584,7 @@ Namespace Classes
                     End With
                     SetRequirementStatus(requirementStep)
 
-                    Return True
+                    Return valid
 
                 Catch ex As Exception
                     requirementStep.CurrentStep = CLS_Process.VerifySteps.AvaliableSpace
@@ -642,7 +638,7 @@ Namespace Classes
                     End With
 
                     SetRequirementStatus(requirementStep)
-                    Return True
+                    Return valid
 
                 Catch ex As Exception
                     requirementStep.CurrentStep = CLS_Process.VerifySteps.BackupPermission
@@ -698,7 +694,7 @@ Namespace Classes
                     End With
 
                     SetRequirementStatus(requirementStep)
-                    Return True
+                    Return blnResult
 
                 Catch ex As Exception
                     requirementStep.CurrentStep = CLS_Process.VerifySteps.Dependence
@@ -782,7 +778,7 @@ Namespace Classes
 
                     ' Envia el mensaje de Boletin para uso del menu
                     If Not String.IsNullOrEmpty(InstalacionInfo.Boletin) Then
-                        Me.CallBack.FireEvent(New CLS_BackgroundResponseInfo() With {.StepCustom = CLS_BackgroundCallBack.CallBackStep.InstallAlert, .StrValue = SatelliteName, .MssgGral = String.Format("Version {0} Disponible - Boletín: {1}", "la Base de Datos", InstalacionInfo.Boletin), .BoolValue = Not String.IsNullOrEmpty(InstalacionInfo.URLBoletin)})
+                        Me.CallBack.FireEvent(New CLS_BackgroundResponseInfo() With {.StepCustom = CLS_BackgroundCallBack.CallBackStep.InstallAlert, .StrValue = SatelliteName, .MssgGral = String.Format("Version {0} Disponible - Boletín: {1}", NewVersion, InstalacionInfo.Boletin), .BoolValue = Not String.IsNullOrEmpty(InstalacionInfo.URLBoletin)})
                     End If
 
                     _StatusStep.Status = CLS_Process.StatusStepType._Completed
@@ -1080,8 +1076,8 @@ Namespace Classes
 
                     If boolProcessCancelled Then Throw New Exception("Errores en proceso Backup")
                     ' Versionamiento con historial
-                    Dim FullFilePath As String = PathFiles.BackupFullFileName
-                    If File.Exists(PathFiles.BackupFullFileName) Then
+                    Dim FullFilePath As String = PathFiles.BackupFullFileName & ".zip"
+                    If File.Exists(FullFilePath) Then
                         FullFilePath = String.Format("{0}_{1}.zip", PathFiles.BackupFullFileName.Replace(".zip", String.Empty), DateTime.Now.ToString("yyyyMMdd"))
                     End If
                     If Not File.Exists(FullFilePath) Then
@@ -1251,7 +1247,7 @@ Namespace Classes
                         If Not fiArchivo.Name = SatelliteName & ".zip" Then
 
                             Dim strExtension As String = ".dll"
-                            If MoveFiles(fiArchivo.FullName, PathFiles.MainPath, True, String.Equals(fiArchivo.Extension, strExtension)) Then
+                            If MoveFiles(fiArchivo.FullName, PathFiles.MainPath, True, String.Equals(fiArchivo.Extension, strExtension, StringComparison.OrdinalIgnoreCase)) Then
                                 SessionEndOK.Add(fiArchivo.Name)
                             End If
                         End If
@@ -1325,7 +1321,11 @@ Namespace Classes
 
                     ' Verifica si requiere ejecutar CHK
                     If Me.InstalacionInfo.Reglas Is Nothing OrElse Me.InstalacionInfo.Reglas.Any(Function(e) e.Accion = Chk_Net.ProductsService.CLS_ReglaInfo.enumCLS_ReglaInfoAccion.EJECUTAR_CHK) = False Then
-                        Throw New Exception("No requiere lanzar CHK")
+                        _StatusStep.Status = CLS_Process.StatusStepType._Completed
+                        _StatusStep.ProgressAmount = 100
+                        _StatusStep.Message = "No requiere lanzar CHK"
+                        SetProgressStatus(_StatusStep, _StatusStep.Message)
+                        Return True
                     End If
 
                     ' Valida la conexión con las bases de datos del proyecto
@@ -1389,6 +1389,7 @@ Namespace Classes
                                         Proc.StartInfo.UseShellExecute = False
                                         Proc.StartInfo.RedirectStandardOutput = True
                                         Proc.Start()
+                                        Proc.BeginOutputReadLine()
 
                                         Dim cts As New CancellationTokenSource()
                                         Dim token As CancellationToken = cts.Token
