@@ -87,7 +87,7 @@ Public Class Funciones
       ' Expired.
       imgCol.AddImage(My.Resources.ipc_status_completed)
       imgCol.AddImage(My.Resources.ipc_status_alerta)
-      imgCol.AddImage(My.Resources.ipc_status_apto)
+      imgCol.AddImage(My.Resources.ipc_status_fail)
       Return imgCol
     Catch ex As Exception
       Throw New Exception(String.Format("Error capturando imagenes de la lista de estado de licencia. ({0})", ex.Message))
