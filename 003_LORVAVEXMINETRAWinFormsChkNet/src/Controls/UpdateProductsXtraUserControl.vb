@@ -270,16 +270,18 @@ Partial Public Class UpdateProductsXtraUserControl
                     If proy Is Nothing Then Continue For
 
                     _projectSatellites = CLS_ProductsProcess.GetProducts(proy)
+                    If _projectSatellites Is Nothing Then _projectSatellites = New List(Of CLS_ProductoSatelliteInfo)
 
                     Dim licenseProjects() As DataRow = _dtSourceDetail.Select($"SerialProject = {proy.Id}")
 
                     If licenseProjects IsNot Nothing AndAlso licenseProjects.Length > 0 Then
                         For Each lic As DataRow In licenseProjects
                             ' Each product's name (in RevisionProject) must match a satellite of
-                            ' the project, case-insensitively. If it doesn't, .Version is read
-                            ' from Nothing and the catch ends the pass for all remaining projects.
+                            ' the project, case-insensitively. If it doesn't, the product is
+                            ' marked UpdateAvailable.
                             ' The match is checked against SatelliteRevision.
-                            If _projectSatellites.Find(Function(x) x.Name.Equals(lic(grccLicVersionInstalada.FieldName).ToString(), StringComparison.OrdinalIgnoreCase)).Version = lic(grccSatellite.FieldName) Then
+                            Dim satellite = _projectSatellites.Find(Function(x) x.Name.Equals(lic(grccLicVersionInstalada.FieldName).ToString(), StringComparison.OrdinalIgnoreCase))
+                            If satellite IsNot Nothing AndAlso satellite.Version = lic(grccSatellite.FieldName) Then
                                 ' The product status goes into the StartDateProduct column, which
                                 ' LoadData adds as Integer when the fetched table lacks it.
                                 lic(grccLicVersionRequired.FieldName) = Funciones.StatusProduct.Updated
