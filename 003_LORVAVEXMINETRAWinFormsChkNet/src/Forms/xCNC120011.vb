@@ -50,8 +50,9 @@ Public Class xCNC120011
         bEnableEvents = False
         Try
             Me.Cursor = Cursors.WaitCursor
-            ' With no focused row this is Nothing, yet the dialog still closes with OK.
+            ' With no focused row this is Nothing, and the dialog stays open.
             Me.ProjectInfo = Me.GridView1.GetFocusedRow
+            If Me.ProjectInfo Is Nothing Then Exit Sub
             Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception
