@@ -106,7 +106,7 @@ Partial Class xCNC170010
         Me.TBX_EMAIL.MenuManager = Me.RibbonControl
         Me.TBX_EMAIL.Name = "TBX_EMAIL"
         Me.TBX_EMAIL.Properties.MaxLength = 50
-        Me.TBX_EMAIL.Properties.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TBX_EMAIL.Properties.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
         Me.TBX_EMAIL.Size = New System.Drawing.Size(263, 20)
         Me.TBX_EMAIL.StyleController = Me.LayoutControl2
         ToolTipTitleItem1.Text = "Índice Macroeconómico"
