@@ -110,6 +110,8 @@ Public Class xCNC260010
                             e.ErrorText = "El Proyecto no ha sido creado."
                             e.Valid = False
                         End If
+                    Else
+                        e.Valid = False
                     End If
                 Catch ex As Exception
                     e.ErrorText = ex.Message
