@@ -73,7 +73,7 @@ Public Class xCNC280010
         End Set
     End Property
 
-    Private mAutomatic As String
+    Private mAutomatic As Boolean
     Public Property Automatic() As Boolean
         Get
             Return Me.mAutomatic
@@ -255,7 +255,9 @@ Public Class xCNC280010
                                                      End Sub))
 
         Catch ex As Exception
-
+            Me.bInProgress = False
+            Me.wzpProgress.AllowNext = True
+            MessageBox.Show(ex.Message, af.ev(-1412532726), MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
     End Sub
 
