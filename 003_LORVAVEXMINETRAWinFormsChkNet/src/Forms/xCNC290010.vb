@@ -37,7 +37,7 @@ Public Class xCNC290010
             ' breaks, so a tag split over lines stays in the text. A Nothing bulletin throws and
             ' is reported as the error below.
             oValue = Regex.Replace(oValue, "<.*?>", String.Empty)
-            Dim sValue As String = oValue.ToString().Replace("&Aacute;", "Á").Replace("&aacute;", "á").Replace("&rsquo;", Chr(145))
+            Dim sValue As String = oValue.ToString().Replace("&Aacute;", "Á").Replace("&aacute;", "á").Replace("&rsquo;", ChrW(&H2019))
             sValue = sValue.Replace("&Eacute;", "É").Replace("&eacute;", "é")
             sValue = sValue.Replace("&Iacute;", "Í").Replace("&iacute;", "í")
             sValue = sValue.Replace("&Oacute;", "Ó").Replace("&oacute;", "ó")
