@@ -70,9 +70,9 @@ Namespace App
                             Dim wizard = Screens.Show(New xCNC270010 With {.ProyectName = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
                             Dim checks = DirectCast(wizard.GridControl2.DataSource, DataTable)
                             Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
-                            Screens.PumpUntil(Function() checks.Rows(2)("Mensaje").ToString().StartsWith("Error"))
+                            WaitForVerification(wizard)
                             connection = CStr(checks.Rows(0)("Mensaje"))
-                            ' With no SQL Server the disk-space check fails and keeps Next off: the user goes on unverified, as the wizard asks.
+                            ' With no internet the verification stops at the connection check and keeps Next off: the user goes on unverified, as the wizard asks.
                             wizard.WizardPage3.AllowNext = True
                             Screens.Reply = DialogResult.Yes
                             Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
@@ -83,6 +83,24 @@ Namespace App
             Assert.Equal("No hay conexión a Internet", connection)
             Assert.Equal("Error en proceso: No hay conexión a Internet", search)
             Assert.False(Screens.SawText("Cannot find column") OrElse Screens.SawText("Path cannot"), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        Private Shared Sub WaitForVerification(ByVal wizard As xCNC270010)
+            Dim installer = DirectCast(GetType(xCNC270010).GetField("Update", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wizard), LORVAVEX.MINETRA.WinForms.Chk_Net.Classes.CLS_SatelliteInstaller)
+            Screens.PumpUntil(Function() installer.CallBack.ThreadToRun IsNot Nothing AndAlso Not installer.CallBack.ThreadToRun.IsAlive)
+        End Sub
+
+        <Fact>
+        Public Sub InstallWizardStopsTheVerificationAtTheFailedConnectionCheck()
+            Dim messages As String() = Nothing
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectName = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
+                            Dim checks = DirectCast(wizard.GridControl2.DataSource, DataTable)
+                            Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
+                            WaitForVerification(wizard)
+                            messages = checks.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Mensaje"))).ToArray()
+                        End Sub)
+            Assert.Equal(New String() {"No hay conexión a Internet", "", "", "", ""}, messages)
         End Sub
 
         <Fact>
