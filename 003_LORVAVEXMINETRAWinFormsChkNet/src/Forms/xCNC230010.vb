@@ -182,6 +182,8 @@ Public Class xCNC230010
                             e.ErrorText = My.Resources.Resource.iCNC230010Error
                             e.Valid = False
                         End If
+                    Else
+                        e.Valid = False
                     End If
 
                 Catch ex As Exception
