@@ -78,6 +78,21 @@ Namespace App
             Assert.Equal(New Object() {11, "Demo", "DEMO"}, cells)
         End Sub
 
+        <Fact>
+        Public Sub SelectProjectStaysOpenWhenTheLicenceListsNoProject()
+            Dim result As DialogResult = DialogResult.None, open As Boolean
+            Screens.Run(Sub()
+                            Dim dialog = Screens.Show(New xCNC120011)
+                            dialog.GridControl1.DataSource = New List(Of CLS_ProjectInfo)
+                            dialog.BarButtonItem1.PerformClick()
+                            Screens.Pump()
+                            result = dialog.DialogResult
+                            open = dialog.Visible AndAlso Not dialog.IsDisposed
+                        End Sub)
+            Assert.NotEqual(DialogResult.OK, result)
+            Assert.True(open)
+        End Sub
+
     End Class
 
 End Namespace
