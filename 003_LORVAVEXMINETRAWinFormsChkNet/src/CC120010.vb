@@ -77,7 +77,7 @@ Public Class CC120010
     ''' </summary>
     ''' <param name="e">Event Args.</param>
     ''' <remarks></remarks>
-    Private Sub slkUsername_TextChanged(ByVal e As Object, ByVal s As EventArgs) Handles slkUserName.TextChanged
+    Private Sub slkUsername_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles slkUserName.TextChanged
         ' Events are switched off while the lookup and bindings run, so events raised during this
         ' work are ignored; the Finally block turns them back on even after an error.
         If Me.bEnableEvents Then
@@ -129,7 +129,7 @@ Public Class CC120010
     ''' </summary>
     ''' <param name="e">Event Args.</param>
     ''' <remarks></remarks>
-    Private Sub btnSaveData_ItemClick(ByVal e As Object, ByVal s As DevExpress.XtraBars.ItemClickEventArgs) Handles btnSaveData.ItemClick
+    Private Sub btnSaveData_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnSaveData.ItemClick
         If Me.bEnableEvents Then
             Me.bEnableEvents = False
             Cursor = Cursors.WaitCursor
