@@ -8,7 +8,7 @@ Imports Microsoft.SqlServer.Management.Smo
 Namespace Controls
 Partial Public Class CreateProjectXtraUserControl
 
-  Private ReadOnly_Renamed As Boolean = True
+  Private _ReadOnly As Boolean = True
   Private objLicense As LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer.CLS_License
   Private objProject As LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
   Private AdditionalSerialKey As String = String.Empty
@@ -46,14 +46,14 @@ Partial Public Class CreateProjectXtraUserControl
     End Set
   End Property
 
-  Private LicenseServiceProxy_Renamed As CLS_LicenseServiceProxy
+  Private _LicenseServiceProxy As CLS_LicenseServiceProxy
 
   Public Property LicenseServiceProxy() As CLS_LicenseServiceProxy
     Get
-      Return LicenseServiceProxy_Renamed
+      Return _LicenseServiceProxy
     End Get
     Set(ByVal Value As CLS_LicenseServiceProxy)
-      LicenseServiceProxy_Renamed = Value
+      _LicenseServiceProxy = Value
     End Set
   End Property
 
@@ -400,19 +400,19 @@ Partial Public Class CreateProjectXtraUserControl
     End Try
   End Function
 
-  Private Function SetReadOnly(ByVal ReadOnlyRenamed As Boolean) As Boolean
+  Private Function SetReadOnly(ByVal IsReadOnly As Boolean) As Boolean
     Try
-      Me.ProjectNameTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.ProjectCodeTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.ServerTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.UserNameTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.PasswordTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.eBookDatabaseTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.PassDatabaseTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.EstuderDatabaseTextEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.CreateeBookDatabaseCheckEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.CreatePassDatabaseCheckEdit.Properties.ReadOnly = ReadOnlyRenamed
-      Me.CreateEstuderDatabaseCheckEdit.Properties.ReadOnly = ReadOnlyRenamed
+      Me.ProjectNameTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.ProjectCodeTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.ServerTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.UserNameTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.PasswordTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.eBookDatabaseTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.PassDatabaseTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.EstuderDatabaseTextEdit.Properties.ReadOnly = IsReadOnly
+      Me.CreateeBookDatabaseCheckEdit.Properties.ReadOnly = IsReadOnly
+      Me.CreatePassDatabaseCheckEdit.Properties.ReadOnly = IsReadOnly
+      Me.CreateEstuderDatabaseCheckEdit.Properties.ReadOnly = IsReadOnly
     Catch ex As Exception
       MessageBox.Show(ex.Message)
     End Try
