@@ -24,7 +24,7 @@ Public Class MigrateProjectsXtraUserControl
     Private LoadingProjects As CTRL_LoadingSplash
     Private dsProjects As New DataSet(NameOf(dsProjects))
     Private dtTmpProducts As New DataTable(NameOf(dtTmpProducts))
-    Private _projectInfos As List(Of CLS_ProductoSatelliteInfo)
+    Private _projectProducts As List(Of CLS_ProductoSatelliteInfo)
     Private _projects As List(Of CLS_ProjectInfo)
     Private _projectsDeserialized As List(Of CLS_ProjectInfo)
     Private _projectBAL As New CLS_Project
@@ -459,7 +459,7 @@ Public Class MigrateProjectsXtraUserControl
                                         ' progress. LoadingImportProject_Producto takes the
                                         ' project Id as an Integer, so a non-numeric Id also ends
                                         ' here.
-                                        Me._projectInfos = CLS_ProductsProcess.GetProducts(New CLS_ProjectInfo With {.Id = Me.ProjectId, .LicenseSerial = Me.LicenseSerial})
+                                        Me._projectProducts = CLS_ProductsProcess.GetProducts(New CLS_ProjectInfo With {.Id = Me.ProjectId, .LicenseSerial = Me.LicenseSerial})
 
                                         If SqlHelper.IsHostAvailable(CONFIG.Server, 5) Then
                                             Dim productsIn6 As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites()
@@ -1109,9 +1109,9 @@ Public Class MigrateProjectsXtraUserControl
             For Each p1 As CLS_SatelliteInfo In projects
                 Dim row As DataRow = Me.dtTmpProducts.NewRow()
                 ' Only satellites whose ProgramCode matches the Name of a licensed product in
-                ' _projectInfos get a row. Product is late bound, so its members are resolved at
+                ' _projectProducts get a row. Product is late bound, so its members are resolved at
                 ' run time.
-                Dim Product As Object = (From c In Me._projectInfos Where c.Name = p1.ProgramCode).FirstOrDefault()
+                Dim Product As Object = (From c In Me._projectProducts Where c.Name = p1.ProgramCode).FirstOrDefault()
                 If Product IsNot Nothing Then
                     row(NameOf(CLS_ProductoSatelliteInfo.Status)) = 0
                     row(NameOf(CLS_ProjectInfo.Id)) = idProject
