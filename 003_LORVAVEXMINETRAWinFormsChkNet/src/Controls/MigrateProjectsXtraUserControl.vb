@@ -462,8 +462,8 @@ Public Class MigrateProjectsXtraUserControl
                                         Me._projectProducts = CLS_ProductsProcess.GetProducts(New CLS_ProjectInfo With {.Id = Me.ProjectId, .LicenseSerial = Me.LicenseSerial})
 
                                         If SqlHelper.IsHostAvailable(CONFIG.Server, 5) Then
-                                            Dim productsIn6 As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites()
-                                            LoadingImportProject_Producto(productsIn6, Me.ProjectId, Me.ProjectName)
+                                            Dim satellites As List(Of CLS_SatelliteInfo) = New CLS_SatelliteBAL().GetSatellites()
+                                            LoadingImportProject_Producto(satellites, Me.ProjectId, Me.ProjectName)
                                         End If
 
                                     Catch ex As Exception
@@ -1101,32 +1101,32 @@ Public Class MigrateProjectsXtraUserControl
         Me.dtTmpProducts.Columns.Add(NameOf(CLS_ProductoSatelliteInfo.SerialNumber), GetType(String))
     End Sub
 
-    Private Sub LoadingImportProject_Producto(ByVal projects As List(Of CLS_SatelliteInfo), ByVal idProject As Integer, ByVal configurationName As String)
+    Private Sub LoadingImportProject_Producto(ByVal satellites As List(Of CLS_SatelliteInfo), ByVal idProject As Integer, ByVal configurationName As String)
         Try
             If Me.dtTmpProducts Is Nothing Then
                 SetColumnToDataTableProducts()
             End If
-            For Each p1 As CLS_SatelliteInfo In projects
+            For Each satellite As CLS_SatelliteInfo In satellites
                 Dim row As DataRow = Me.dtTmpProducts.NewRow()
                 ' Only satellites whose ProgramCode matches the Name of a licensed product in
                 ' _projectProducts get a row. Product is late bound, so its members are resolved at
                 ' run time.
-                Dim Product As Object = (From c In Me._projectProducts Where c.Name = p1.ProgramCode).FirstOrDefault()
+                Dim Product As Object = (From c In Me._projectProducts Where c.Name = satellite.ProgramCode).FirstOrDefault()
                 If Product IsNot Nothing Then
                     row(NameOf(CLS_ProductoSatelliteInfo.Status)) = 0
                     row(NameOf(CLS_ProjectInfo.Id)) = idProject
                     row(NameOf(CLS_ProjectInfo.ConfigurationName)) = configurationName
-                    row(NameOf(CLS_ProductoSatelliteInfo.Name)) = p1.ProgramCode
+                    row(NameOf(CLS_ProductoSatelliteInfo.Name)) = satellite.ProgramCode
                     row(NameOf(CLS_ProductoSatelliteInfo.FullName)) = Product.FullName
                     ' An empty satellite version is replaced by Text_NoFound.
-                    row(NameOf(CLS_ProductoSatelliteInfo.Version)) = If(String.IsNullOrEmpty(p1.Version), My.Resources.Text_NoFound, p1.Version)
+                    row(NameOf(CLS_ProductoSatelliteInfo.Version)) = If(String.IsNullOrEmpty(satellite.Version), My.Resources.Text_NoFound, satellite.Version)
                     row(NameOf(CLS_ProductoSatelliteInfo.ProductDate)) = Product.ProductDate
                     row(NameOf(CLS_ProductoSatelliteInfo.SerialKey)) = Product.SerialKey
                     row(NameOf(CLS_ProductoSatelliteInfo.DaysToExpiration)) = Product.DaysToExpiration
                     row(NameOf(CLS_ProductoSatelliteInfo.NumberUsers)) = Product.NumberUsers
-                    row(NameOf(CLS_ProductoSatelliteInfo.ExpirationDate)) = p1.ExpirationDate
-                    row(NameOf(CLS_ProductoSatelliteInfo.SerialNumber)) = p1.SerialKey
-                    row(NameOf(CLS_ProductoSatelliteInfo.CreationDate)) = p1.CreationDate
+                    row(NameOf(CLS_ProductoSatelliteInfo.ExpirationDate)) = satellite.ExpirationDate
+                    row(NameOf(CLS_ProductoSatelliteInfo.SerialNumber)) = satellite.SerialKey
+                    row(NameOf(CLS_ProductoSatelliteInfo.CreationDate)) = satellite.CreationDate
                     Me.dtTmpProducts.Rows.Add(row)
                 End If
             Next
