@@ -679,9 +679,9 @@ Public Class DownloadSatellitesXtraUserControl
             Dim serlistSatelite As List(Of CLS_ProductsDLL.SateliteInfo) = CLS_ProductsDLL.LoadXML()
 
             If serlistSatelite IsNot Nothing AndAlso serlistSatelite.Any(Function(x) x.NameSatelite = "Estuder") Then
-                Dim slisensedGig As List(Of CLS_ProductsDLL.SateliteInfo) = serlistSatelite.FindAll(Function(x As CLS_ProductsDLL.SateliteInfo) x.NameSatelite = satelliteObject.ProgramCode)
+                Dim satelliteDlls As List(Of CLS_ProductsDLL.SateliteInfo) = serlistSatelite.FindAll(Function(x As CLS_ProductsDLL.SateliteInfo) x.NameSatelite = satelliteObject.ProgramCode)
 
-                For Each item As CLS_ProductsDLL.SateliteInfo In slisensedGig
+                For Each item As CLS_ProductsDLL.SateliteInfo In satelliteDlls
                     Dim existOhtSatelite As Boolean = serlistSatelite.Find(Function(x As CLS_ProductsDLL.SateliteInfo) x.NameSatelite <> satelliteObject.ProgramCode AndAlso x.NameDll = item.NameDll) IsNot Nothing
 
                     If Not existOhtSatelite Then
