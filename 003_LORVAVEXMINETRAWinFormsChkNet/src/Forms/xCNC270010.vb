@@ -137,19 +137,19 @@ Partial Public Class xCNC270010
         Select Case e.CurrentStep
 
             Case CLS_Process.StepTypeUpdate.UnzipSatellite
-                stepId = 3
+                stepId = CLS_Process.StepType.UnzipSatellite
 
             Case CLS_Process.StepTypeUpdate.MoveFiles
-                stepId = 4
+                stepId = CLS_Process.StepType.MoveFiles
 
             Case CLS_Process.StepTypeUpdate.BackupDB
-                stepId = 5
+                stepId = CLS_Process.StepType.BackupDB
 
             Case CLS_Process.StepTypeUpdate.CHK
-                stepId = 6
+                stepId = CLS_Process.StepType.CHK
 
             Case CLS_Process.StepTypeUpdate.DeleteZip
-                stepId = 7
+                stepId = CLS_Process.StepType.DeleteZip
 
             Case Else
                 stepId = e.CurrentStep
