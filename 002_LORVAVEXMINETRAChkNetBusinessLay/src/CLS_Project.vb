@@ -57,13 +57,13 @@ Public Class CLS_Project
     ''' class.
     ''' </summary>
     Public Function VerifyProjectDatabases(ByVal Project As CLS_ProjectInfo) As Boolean
-        optnGetText("Iniciando...")
+        SetProgressMessage("Iniciando...")
 
         If Project Is Nothing OrElse Project.Id <= 0 Then
             Throw New Exception("No es un objeto de proyecto válido")
         End If
 
-        Call optnGetText("Verificando si se puede conectar a la cadena del proyecto")
+        Call SetProgressMessage("Verificando si se puede conectar a la cadena del proyecto")
 
         Application.DoEvents()
 
@@ -89,7 +89,7 @@ Public Class CLS_Project
 
         Dim iStep As Integer = 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Iniciando...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Iniciando...")
             updtProggress()
         End If
 
@@ -97,13 +97,13 @@ Public Class CLS_Project
         Dim bP As CoreFoundation.Chk_Net.BusinessLayer.CLS_Project = New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
 
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Iniciando importación de libreria...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Iniciando importación de libreria...")
             Application.DoEvents()
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Validando configuración...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Validando configuración...")
 
             ' This is the only step that stops on a connection failure. Every later step
             ' assumes the databases can be reached.
@@ -115,7 +115,7 @@ Public Class CLS_Project
 
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Validando configuración...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Validando configuración...")
             ' Sets the global CONFIG that later steps use, including the backup. A resumed
             ' call that starts past this step keeps whatever CONFIG was set before.
             CONFIG = ConnectionObject
@@ -126,7 +126,7 @@ Public Class CLS_Project
         ' so a failed backup never stops verification. The step still counts as done.
         If [Step] <= iStep Then
             Try
-                optnGetText($"[{iStep}/{iTotSteps}] Realizando respaldo...")
+                SetProgressMessage($"[{iStep}/{iTotSteps}] Realizando respaldo...")
                 Application.DoEvents()
                 Dim bL As CLS_ClientConfiguration = New CLS_ClientConfiguration()
                 Dim bCfg As CLS_EstuderConfigurationInfo = bL.GetConfig
@@ -139,26 +139,26 @@ Public Class CLS_Project
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando ebook...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando ebook...")
             bP.VerifyEbookDatabaseSchema(ConnectionObject)
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando estudor...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando estudor...")
             bP.VerifyEstuderDatabaseSchema(ConnectionObject)
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando ciclo de firmas...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando ciclo de firmas...")
             Dim ciclo As New CLS_CicloDeFirmasBAL()
             ciclo.VerificaPermisivoCicloFirmas()
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando Integradores...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando Integradores...")
             Dim integratorConfig_BAL As New CLS_IntegratorConfig_BAL()
             integratorConfig_BAL.VerifyIntegratorPermits()
             updtProggress()
@@ -166,13 +166,13 @@ Public Class CLS_Project
 
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando base de usuarios...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando base de usuarios...")
             bP.VerifyPasswordsDatabaseSchema(ConnectionObject)
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando contingencia de documento devuelto...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando contingencia de documento devuelto...")
             ' Keeps a user that is already set. The "admin" login is only looked up when none
             ' is present.
             If gUsuario Is Nothing Then
@@ -191,19 +191,19 @@ Public Class CLS_Project
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando tablas comunes en la libreria...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando tablas comunes en la libreria...")
             bP.FinaleBookVerificationStruct(ConnectionObject.SystemConnectionString)
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Verificando versiones de assemblies...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Verificando versiones de assemblies...")
             CLS_AppExtAssemblyInfo.VerifyInstalledAssemblies(ProgressTable)
             updtProggress()
         End If
         iStep = iStep + 1
         If [Step] <= iStep Then
-            optnGetText($"[{iStep}/{iTotSteps}] Guardando versión del producto...")
+            SetProgressMessage($"[{iStep}/{iTotSteps}] Guardando versión del producto...")
             Dim productBL As New CoreFoundation.Estuder.BusinessLayer.CLS_ProductInfo()
             productBL.Save()
             updtProggress()
@@ -692,7 +692,7 @@ Public Class CLS_Project
     ''' DoEvents lets the form repaint during long synchronous work. It also processes user
     ''' input, so UI handlers can run again in the middle of a step.
     ''' </summary>
-    Private Sub optnGetText(ByVal msg As String)
+    Private Sub SetProgressMessage(ByVal msg As String)
         ProgressRow.Message = msg
         Application.DoEvents()
     End Sub
