@@ -536,8 +536,8 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
         /// <summary>
         /// Mensajes de consola
         /// </summary>
-        /// <param name="e"></param>
-        private void Log(string e)
+        /// <param name="message"></param>
+        private void Log(string message)
         {
             try
             {
@@ -556,7 +556,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                     fileName = Path.Combine(logPath, $@"run_{LogIdentifier}_{this.idSolicitud}_{DateTime.Now.ToString("yyyy-MM-dd_hh-mm-ss")}.txt");
                 }
 
-                string info = $"{DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss")} Mensaje: {e}{ Environment.NewLine}";
+                string info = $"{DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss")} Mensaje: {message}{ Environment.NewLine}";
                 File.AppendAllText(fileName, info);
             }
             catch (Exception err)
