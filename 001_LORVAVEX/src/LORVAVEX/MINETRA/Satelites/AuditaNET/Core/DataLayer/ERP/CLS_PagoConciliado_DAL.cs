@@ -1344,12 +1344,12 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
             }
         }
 
-        private DataTable AgruparPagos(DataTable e)
+        private DataTable AgruparPagos(DataTable pagos)
         {
             try
             {
                 var results =
-            from myRow in e.AsEnumerable()
+            from myRow in pagos.AsEnumerable()
             group myRow by new
             {
                 RFCEmisorSAT = myRow["RFCEmisorSAT"],
