@@ -17,7 +17,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         {
             StringBuilder sQuery;
             CLS_gMaestraSATFieldNames names = new CLS_gMaestraSATFieldNames();
-            int num = 0;
+            int nominaIndex = 0;
             string cadena = string.Empty;
             if (VersionNomina == StringLookup.wk(996471435))
             {
@@ -31,9 +31,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     sQuery.AppendLine(StringLookup.wk(996635713));
                     sQuery.AppendLine(StringLookup.wk(996590301));
                     sQuery.AppendLine(StringLookup.wk(996590284));
-                    if (num > 0)
+                    if (nominaIndex > 0)
                     {
-                        MaestraInfo.uuid = string.Format(StringLookup.wk(996499184), cadena, num);
+                        MaestraInfo.uuid = string.Format(StringLookup.wk(996499184), cadena, nominaIndex);
                         ComprobanteInfo.UUID = MaestraInfo.uuid;
                     }
                     MaestraInfo.RazonSocialEmisor = (MaestraInfo.RazonSocialEmisor != null) ? MaestraInfo.RazonSocialEmisor : string.Empty;
@@ -55,7 +55,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         MaestraInfo.TipoNomina = ComprobanteInfo.Detalle[0].Descripcion;
                         MaestraInfo.ClaveNomina = string.Format(StringLookup.wk(996525357), new object[] { MaestraInfo.RFCReceptor, entity.Receptor.NumEmpleado, entity.FechaInicialPago.ToString(StringLookup.wk(996471337)), entity.FechaFinalPago.ToString(StringLookup.wk(996471337)), MaestraInfo.uuid.Replace(StringLookup.wk(996499170), string.Empty), MaestraInfo.TipoNomina.Replace(StringLookup.wk(996533749), string.Empty) });
                     }
-                    string str4 = MaestraInfo.FechaPago.ToString(StringLookup.wk(996439066)); str4 = (MaestraInfo.FechaPago.Year == 1) ? StringLookup.wk(996580638) : string.Format(StringLookup.wk(996580714), str4);
+                    string fechaPago = MaestraInfo.FechaPago.ToString(StringLookup.wk(996439066)); fechaPago = (MaestraInfo.FechaPago.Year == 1) ? StringLookup.wk(996580638) : string.Format(StringLookup.wk(996580714), fechaPago);
                     sQuery.AppendLine(string.Format(StringLookup.wk(996638111), Funciones.sqlEscape(MaestraInfo.Origen), Funciones.sqlEscape(MaestraInfo.TipoComprobante), Funciones.sqlEscape(MaestraInfo.uuid)));
                     sQuery.AppendLine(StringLookup.wk(996575104));
                     sQuery.AppendLine(StringLookup.wk(996590636));
@@ -83,7 +83,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     sQuery.Append(names.ClaveNomina + StringLookup.wk(996575047) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.ClaveNomina)) + StringLookup.wk(996575100));
                     sQuery.Append(names.TipoNomina + StringLookup.wk(996575047) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.TipoNomina)) + StringLookup.wk(996575100));
                     sQuery.Append(names.PeriodicidadPago + StringLookup.wk(996575047) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.PeriodicidadPago)) + StringLookup.wk(996575100));
-                    sQuery.Append(names.FechaPago + StringLookup.wk(996575091) + str4 + StringLookup.wk(996420163));
+                    sQuery.Append(names.FechaPago + StringLookup.wk(996575091) + fechaPago + StringLookup.wk(996420163));
                     sQuery.Append(names.FechaFacturacion + StringLookup.wk(996575047) + MaestraInfo.FechaFacturacion.ToString(StringLookup.wk(996439066)) + StringLookup.wk(996575100));
                     sQuery.Append(string.Format(StringLookup.wk(996575081), names.CanceladoContabilizado, (MaestraInfo.CanceladoContabilizado ? StringLookup.wk(996436818) : StringLookup.wk(996436961))));
                     sQuery.Append(names.AcuseCancelado + StringLookup.wk(996575047) + Funciones.sqlEscape(MaestraInfo.AcuseCancelado.Replace(StringLookup.wk(996456288), StringLookup.wk(996439642))) + StringLookup.wk(996575100));
@@ -117,7 +117,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     sQuery.Append(MaestraInfo.Total + StringLookup.wk(996486957) + Funciones.sqlEscape(MaestraInfo.uuid) + StringLookup.wk(996477457) + Funciones.sqlEscape(MaestraInfo.XML.Replace(StringLookup.wk(996456288), StringLookup.wk(996439642))) + StringLookup.wk(996477457) + Funciones.sqlEscape(MaestraInfo.TipoComprobante) + StringLookup.wk(996575100) + MaestraInfo.AgrupacionId + StringLookup.wk(996420163));
                     sQuery.Append(MaestraInfo.Año + StringLookup.wk(996486957) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.Mes)) + StringLookup.wk(996575100) + (MaestraInfo.Cancelado ? StringLookup.wk(996436818) : StringLookup.wk(996436961)) + StringLookup.wk(996486957) + Funciones.sqlEscape(MaestraInfo.Moneda) + StringLookup.wk(996575100) + MaestraInfo.TipoDeCambio + StringLookup.wk(996420163));
                     sQuery.Append(StringLookup.wk(996456288) + Funciones.sqlEscape(MaestraInfo.Informacion) + StringLookup.wk(996575100) + (MaestraInfo.IsValid ? StringLookup.wk(996436818) : StringLookup.wk(996436961)) + StringLookup.wk(996486957) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.ClaveNomina)) + StringLookup.wk(996477457) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.TipoNomina)) + StringLookup.wk(996477457) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.PeriodicidadPago)) + StringLookup.wk(996575100));
-                    sQuery.Append(str4 + StringLookup.wk(996486957) + MaestraInfo.FechaFacturacion.ToString(StringLookup.wk(996439066)) + StringLookup.wk(996575100) + (MaestraInfo.CanceladoContabilizado ? StringLookup.wk(996436818) : StringLookup.wk(996436961)) + StringLookup.wk(996486957) + Funciones.sqlEscape(MaestraInfo.AcuseCancelado.Replace(StringLookup.wk(996456288), StringLookup.wk(996439642))) + StringLookup.wk(996575100) + MaestraInfo.Descuento + StringLookup.wk(996420163));
+                    sQuery.Append(fechaPago + StringLookup.wk(996486957) + MaestraInfo.FechaFacturacion.ToString(StringLookup.wk(996439066)) + StringLookup.wk(996575100) + (MaestraInfo.CanceladoContabilizado ? StringLookup.wk(996436818) : StringLookup.wk(996436961)) + StringLookup.wk(996486957) + Funciones.sqlEscape(MaestraInfo.AcuseCancelado.Replace(StringLookup.wk(996456288), StringLookup.wk(996439642))) + StringLookup.wk(996575100) + MaestraInfo.Descuento + StringLookup.wk(996420163));
                     sQuery.Append(MaestraInfo.ISHPorcentaje + StringLookup.wk(996420163) + MaestraInfo.ISHImporte + StringLookup.wk(996420163) + MaestraInfo.Iva + StringLookup.wk(996486957) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.VersionCFDI)) + StringLookup.wk(996477457) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.FormaDePago)) + StringLookup.wk(996477457) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.MetodoDePago)) + StringLookup.wk(996477457) + Funciones.sqlEscape(Convert.ToString(MaestraInfo.LugarExpedicion)) + StringLookup.wk(996575100));
                     sQuery.Append(StringLookup.wk(996573243) + DateTime.Now.ToString(StringLookup.wk(996439066)) + StringLookup.wk(996477457) + LORVAVEX.PROCNASA.GLOBAL.gUsuario.Iniciales + StringLookup.wk(996573227));
                     sQuery.AppendLine(StringLookup.wk(996573652));
@@ -284,7 +284,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                         string str6 = table.Rows[0][StringLookup.wk(996497270)].ToString();
                         return str6;
                     }
-                    num++;
+                    nominaIndex++;
                 }
             }
             return string.Empty;
