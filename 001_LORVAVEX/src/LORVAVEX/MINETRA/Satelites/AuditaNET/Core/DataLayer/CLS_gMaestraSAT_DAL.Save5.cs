@@ -281,8 +281,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
                     DataTable table = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sQuery.ToString(), base.ConnectionString, 999);
                     if (table.Rows[0][StringLookup.wk(996497270)].ToString() != string.Empty)
                     {
-                        string str6 = table.Rows[0][StringLookup.wk(996497270)].ToString();
-                        return str6;
+                        return table.Rows[0][StringLookup.wk(996497270)].ToString();
                     }
                     nominaIndex++;
                 }
