@@ -312,9 +312,9 @@ Partial Public Class xCNC270010
 
         Try
             Dim formInstall As New Process
-            Dim msg As String = CStr(IIf(SatelliteName = "eBook Estándar", "eBook", SatelliteName))
-            For Each frm As Object In Process.GetProcesses
-                If frm.MainWindowTitle = msg Then
+            Dim windowTitle As String = CStr(IIf(SatelliteName = "eBook Estándar", "eBook", SatelliteName))
+            For Each runningProcess As Object In Process.GetProcesses
+                If runningProcess.MainWindowTitle = windowTitle Then
                 End If
             Next
 
