@@ -33,7 +33,7 @@ Partial Public Class xCNC270010
 
     'Listado de proyectos Actualizados
     Private ReadOnly ProyectCollection As New List(Of CLS_SatelliteInstaller.CLS_ProjectInfo)
-    Private ReadOnly Update As New CLS_SatelliteInstaller
+    Private ReadOnly Installer As New CLS_SatelliteInstaller
     Private ReadOnly _projectInfo As New CLS_SatelliteInstaller.CLS_ProjectInfo
     Private LoadingSplash As CTRL_LoadingSplash
     Private VerificationComplete As Boolean = False
@@ -70,10 +70,10 @@ Partial Public Class xCNC270010
 
             ' The name and version are copied on every run, so a refresh uses the current property
             ' values.
-            Update.SatelliteName = Me.SatelliteName
-            Update.SatelliteVersion = Me.SatelliteVersion
-            Update.VerifyRequirementstInstall()
-            VerificationComplete = Update.VerifyComplete
+            Installer.SatelliteName = Me.SatelliteName
+            Installer.SatelliteVersion = Me.SatelliteVersion
+            Installer.VerifyRequirementstInstall()
+            VerificationComplete = Installer.VerifyComplete
         Catch ex As Exception
             MessageBox.Show($"Ha ocurrido el siguiente error al Verificar: {ex.Message}", MessageTitle.Information,
                                MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -96,24 +96,24 @@ Partial Public Class xCNC270010
                 Directory.CreateDirectory(nPath.LogFullFileName.Substring(0, nPath.LogFullFileName.LastIndexOf(ext.LogFile) + 1))
             End If
             _lgfileName = nPath.LogFullFileName
-            Update.KeepDownloadedFile = False
-            Update.isInstallProcess = True
-            Update.OnlyUpdateDlls = OnlyUpdateDlls
+            Installer.KeepDownloadedFile = False
+            Installer.isInstallProcess = True
+            Installer.OnlyUpdateDlls = OnlyUpdateDlls
 
             'PRODUCT INFO
             Dim nProductInfo = New CLS_SatelliteInstaller.CLS_ProductInfo With {.Name = SatelliteName, .NewVersion = SatelliteVersion}
-            Update.NewInstallSatellites(nProductInfo)
+            Installer.NewInstallSatellites(nProductInfo)
 
             ' InstallProcess runs on a worker thread and reads installComplete once
             ' NewInstallSatellites has returned.
-            Result = Update.installComplete
+            Result = Installer.installComplete
 
 
         Catch ex As Exception
 
-            ' Failures are reported through the callback as INSTALL_RESULT, so Update_CallBack
+            ' Failures are reported through the callback as INSTALL_RESULT, so Installer_CallBack
             ' shows them the same way as step errors.
-            Update.CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "INSTALL_RESULT", .MssgGral = ex.Message})
+            Installer.CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "INSTALL_RESULT", .MssgGral = ex.Message})
 
         End Try
 
@@ -175,7 +175,7 @@ Partial Public Class xCNC270010
                     CHK_NET_UpdatesWizardControl.SelectedPage = CompletionWizardPage1
                 End If
             Case CLS_Process.StatusStepType._Error
-                Update.CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "INSTALL_RESULT", .MssgGral = e.Message})
+                Installer.CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "INSTALL_RESULT", .MssgGral = e.Message})
 
         End Select
 
@@ -213,8 +213,8 @@ Partial Public Class xCNC270010
                 Throw New Exception("Debe completar las propiedades del Actualizador de Satélites para proceder.")
             End If
 
-            Update.CallBack = New CLS_BackgroundCallBack
-            AddHandler Update.CallBack.GralCallBack, AddressOf Update_CallBack
+            Installer.CallBack = New CLS_BackgroundCallBack
+            AddHandler Installer.CallBack.GralCallBack, AddressOf Installer_CallBack
             LoadingSplash = New CTRL_LoadingSplash(Me, CTRL_LoadingSplash.eLoadingType.Normal, HorzAlignment.Default)
 
             ' The status image collection must be assigned before the step tables are filled and
@@ -232,11 +232,11 @@ Partial Public Class xCNC270010
                 Select Case eConfig.BackupFrecuency
                     Case CLS_EstuderConfigurationInfo.backupsFrecuency.Daily
                         Me.CheckEdit1.Checked = False
-                        Update.doBackup = False
+                        Installer.doBackup = False
 
                     Case CLS_EstuderConfigurationInfo.backupsFrecuency.Weekly
                         Me.CheckEdit1.Checked = True
-                        Update.doBackup = True
+                        Installer.doBackup = True
                     Case CLS_EstuderConfigurationInfo.backupsFrecuency.Monthly
 
                         Dim nBuisinessService = New CLS_LicenseServiceProxy
@@ -246,10 +246,10 @@ Partial Public Class xCNC270010
                         Dim lastBackup = SqlHelper.VerifyLastBackup(nBuisinessService.GetProject(CInt(LORVAVEX.PROCNASA.[GLOBAL].CONFIG.ProjectCode)).EbookDatabase).Date
                         If lastBackup = Date.Now.Date Then
                             Me.CheckEdit1.Checked = False
-                            Update.doBackup = False
+                            Installer.doBackup = False
                         Else
                             Me.CheckEdit1.Checked = True
-                            Update.doBackup = True
+                            Installer.doBackup = True
                         End If
                 End Select
             End If
@@ -265,10 +265,10 @@ Partial Public Class xCNC270010
             Me.CHK_NET_UpdatesWizardControl.FinishText = "Finalizar"
             ' Once verification has started, the user cannot go back to the welcome page.
             Me.WizardPage3.AllowBack = False
-            Update.ProyectINFOInstall = ProyectName
-            ' Verification runs on its own thread; its results come back through Update_CallBack
+            Installer.ProyectINFOInstall = ProyectName
+            ' Verification runs on its own thread; its results come back through Installer_CallBack
             ' as STEP_VERIFICATION.
-            Update.CallBack.RunMethod(New Thread(Sub() VerificationRequirement()))
+            Installer.CallBack.RunMethod(New Thread(Sub() VerificationRequirement()))
         Catch ex As Exception
             Me.WizardPage1.AllowCancel = True
             MessageBox.Show($"Ha ocurrido el siguiente error al verificar {ex.Message}", MessageTitle.Information,
@@ -292,7 +292,7 @@ Partial Public Class xCNC270010
                 If response = DialogResult.Yes Then
                     _abortProcess = True
                     WizardPage1.AllowCancel = False
-                    Update.CallBack.Abort()
+                    Installer.CallBack.Abort()
 
                 End If
             Else
@@ -329,8 +329,8 @@ Partial Public Class xCNC270010
 
             ' A new verification starts only when no earlier verification thread is still alive,
             ' so repeated clicks never run two at once.
-            If IsNothing(Update.CallBack.ThreadToRun) OrElse Not Update.CallBack.ThreadToRun.IsAlive Then
-                Update.CallBack.RunMethod(New Thread(Sub() VerificationRequirement()))
+            If IsNothing(Installer.CallBack.ThreadToRun) OrElse Not Installer.CallBack.ThreadToRun.IsAlive Then
+                Installer.CallBack.RunMethod(New Thread(Sub() VerificationRequirement()))
 
             End If
         Catch ex As Exception
@@ -348,11 +348,11 @@ Partial Public Class xCNC270010
             ' The size warning appears only when a full update with backup is requested and
             ' backupSize is 5 or more. Answering No turns the backup off before the step list is
             ' built.
-            If Update.doBackup AndAlso Not OnlyUpdateDlls AndAlso Update.backupSize >= 5 Then
-                Dim response = MessageBox.Show($"Recuerde el proceso de backup es el más lento del proceso, el espacio aproximado a realizar el backup es de {Update.backupSize} 'Gbs', y puede demorar varios minutos..., " + " ¿ Desea continuar con el hacer el backup ?",
+            If Installer.doBackup AndAlso Not OnlyUpdateDlls AndAlso Installer.backupSize >= 5 Then
+                Dim response = MessageBox.Show($"Recuerde el proceso de backup es el más lento del proceso, el espacio aproximado a realizar el backup es de {Installer.backupSize} 'Gbs', y puede demorar varios minutos..., " + " ¿ Desea continuar con el hacer el backup ?",
                                        MessageTitle.Information, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If response = DialogResult.No Then
-                    Update.doBackup = False
+                    Installer.doBackup = False
                 End If
             End If
 
@@ -360,10 +360,10 @@ Partial Public Class xCNC270010
             Me.CHK_NET_UpdatesWizardControl.NextText = "Cancelar"
             ' The step table is built after doBackup is final, so the grid rows match the steps
             ' that will actually run.
-            _stepsDefault = CLS_Process.FillDefaultSteps(OnlyUpdateDlls, Update.doBackup)
+            _stepsDefault = CLS_Process.FillDefaultSteps(OnlyUpdateDlls, Installer.doBackup)
             Me.GridControl1.DataSource = _stepsDefault
             WizardPage1.AllowNext = False
-            Update.CallBack.RunMethod(New Thread(Sub() InstallProcess()))
+            Installer.CallBack.RunMethod(New Thread(Sub() InstallProcess()))
         Catch ex As Exception
 
         End Try
@@ -414,7 +414,7 @@ Partial Public Class xCNC270010
         End Try
     End Sub
 
-    Private Sub Update_CallBack(sender As Object, e As CLS_BackgroundResponse)
+    Private Sub Installer_CallBack(sender As Object, e As CLS_BackgroundResponse)
 
         Try
             Dim installStep As StatusStep
@@ -545,7 +545,7 @@ Partial Public Class xCNC270010
         Try
             ' Also fires when Load sets Checked, which keeps doBackup in step with the check box
             ' either way.
-            Update.doBackup = CheckEdit1.Checked
+            Installer.doBackup = CheckEdit1.Checked
         Catch ex As Exception
             MessageBox.Show($"Ha ocurrido el siguiente error al verificar {ex.Message}",
                             MessageTitle.Information, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -86,7 +86,7 @@ Namespace App
         End Sub
 
         Private Shared Sub WaitForVerification(ByVal wizard As xCNC270010)
-            Dim installer = DirectCast(GetType(xCNC270010).GetField("Update", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wizard), LORVAVEX.MINETRA.WinForms.Chk_Net.Classes.CLS_SatelliteInstaller)
+            Dim installer = DirectCast(GetType(xCNC270010).GetField("Installer", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wizard), LORVAVEX.MINETRA.WinForms.Chk_Net.Classes.CLS_SatelliteInstaller)
             Screens.PumpUntil(Function() installer.CallBack.ThreadToRun IsNot Nothing AndAlso Not installer.CallBack.ThreadToRun.IsAlive)
         End Sub
 
