@@ -191,11 +191,10 @@ Public Class xCNC280010
                         ' earlier today gives 0 and skips the backup. A last backup from yesterday
                         ' gives -1 and turns the backup on. The license service is activated
                         ' before GetProject is called.
-                        Dim isLastBack = SqlHelper.VerifyLastBackup(clsLicenseServiceProxy.GetProject(CInt(PROCNASA.[GLOBAL].CONFIG.ProjectCode)).EbookDatabase).Date()
+                        Dim lastBackup = SqlHelper.VerifyLastBackup(clsLicenseServiceProxy.GetProject(CInt(PROCNASA.[GLOBAL].CONFIG.ProjectCode)).EbookDatabase).Date()
                         Dim nowDate = DateTime.Now.Date
 
-                        Dim vvv = Date.Compare(isLastBack, nowDate)
-                        If vvv = 0 Then
+                        If Date.Compare(lastBackup, nowDate) = 0 Then
                             Me.chkDoBackup.Checked = False
                             Me.mInstaller.doBackup = False
                         Else
