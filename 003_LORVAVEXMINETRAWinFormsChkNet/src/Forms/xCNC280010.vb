@@ -260,7 +260,7 @@ Public Class xCNC280010
         End Try
     End Sub
 
-    Private Sub xCNC280010_ClicxBttnPerformUpdateBetaNew(ByVal sender As Object, ByVal e As EventArgs) Handles btnBulletin.Click
+    Private Sub xCNC280010_ClickBulletin(ByVal sender As Object, ByVal e As EventArgs) Handles btnBulletin.Click
         Try
             ' bEnableEvents blocks a second click while the first is handled. The Finally block
             ' always restores it.
@@ -278,7 +278,7 @@ Public Class xCNC280010
         End Try
     End Sub
 
-    Private Sub xCNC280010_ClickOptions(ByVal sender As Object, ByVal e As EventArgs) Handles btnVerifyAgain.Click
+    Private Sub xCNC280010_ClickVerifyAgain(ByVal sender As Object, ByVal e As EventArgs) Handles btnVerifyAgain.Click
         Try
             ' A new verification starts only if none has run yet or the previous thread has
             ' finished. This keeps two checks from running at once.
@@ -351,7 +351,7 @@ Public Class xCNC280010
         End Try
     End Sub
 
-    Private Sub xWCZ98V0010_CanContinueInstallDependency(ByVal sender As Object, ByVal e As DevExpress.XtraWizard.WizardPageValidatingEventArgs) Handles wzpProgress.PageValidating
+    Private Sub xCNC280010_CanContinueInstallDependency(ByVal sender As Object, ByVal e As DevExpress.XtraWizard.WizardPageValidatingEventArgs) Handles wzpProgress.PageValidating
         Try
             Me.wzpCompletion.AllowCancel = False
             ' A failed or canceled run replaces the completion text. The log is appended whenever
