@@ -455,12 +455,12 @@ Public Class xCNC280010
                                     ' The message must contain a comma, and the text after it must
                                     ' have at least 33 characters. Otherwise Split or Remove
                                     ' throws, and the catch below reports it.
-                                    Dim path = stepInfo.Message.Split(",")(1).Remove(0, 33).Trim
+                                    Dim productName = stepInfo.Message.Split(",")(1).Remove(0, 33).Trim
                                     Dim appInstall As New CLS_SatelliteInstaller.CLS_Processes()
                                     ' The form is hidden while the dependency installer runs, and
                                     ' it receives this form.
                                     Me.Hide()
-                                    appInstall.InstallDependency(Me.ProyectInfo, path, Me, False)
+                                    appInstall.InstallDependency(Me.ProyectInfo, productName, Me, False)
                                 Else
                                     MessageBox.Show(af.ev(-1412526196), af.ev(-1412552820), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     Me.Close()
@@ -545,10 +545,10 @@ Public Class xCNC280010
             Me.mInstaller.KeepDownloadedFile = False
             Me.mInstaller.isInstallProcess = False
             Me.mInstaller.OnlyUpdateDlls = OnlyUpdateDlls
-            Dim proyect As New CLS_SatelliteInstaller.CLS_ProductInfo With {.Name = Me.SatelliteName, .Version = oldVersion, .NewVersion = Me.SatelliteVersion}
+            Dim product As New CLS_SatelliteInstaller.CLS_ProductInfo With {.Name = Me.SatelliteName, .Version = oldVersion, .NewVersion = Me.SatelliteVersion}
             ' This call blocks this thread until the install ends. Progress arrives meanwhile
             ' through the callback.
-            Me.mInstaller.NewInstallSatellites(proyect)
+            Me.mInstaller.NewInstallSatellites(product)
 
             ' This is set after notifyStep may already have set Result from the callback, and it
             ' overwrites that value.
