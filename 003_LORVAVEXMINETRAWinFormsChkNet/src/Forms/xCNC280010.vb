@@ -433,7 +433,7 @@ Public Class xCNC280010
 
                         filter = String.Format(af.ev(-1412526146), af.ev(-1412553080), CType(stepInfo.CurrentStep, Integer))
 
-                        rows = Me.dtVerifySteps.Select(filter.ToString)
+                        rows = Me.dtVerifySteps.Select(filter)
 
                         If rows IsNot Nothing AndAlso rows.Count > 0 Then
                             dr = rows(0)
