@@ -20,7 +20,7 @@ Public Class CC130010
     ''' Licenses of the chosen category, bound to the second list box and read back by the same
     ''' index.
     ''' </summary>
-    Private ProjectInfoList As List(Of LicenseService.CLS_LibraryInfo)
+    Private LibraryLicenseList As List(Of LicenseService.CLS_LibraryInfo)
     Private ProjectBusinessLayer As LORVAVEX.MINETRA.Chk_Net.BusinessLayer.CLS_Project
 
     ''' <summary>
@@ -99,9 +99,9 @@ Public Class CC130010
                 ' third entry (index 2) requests category 3. Reordering or filtering the list
                 ' changes which category is requested.
                 Dim categoryIdentifier As Integer = ListControlItemsListBoxControl.SelectedIndex + 1
-                ProjectInfoList = clsProxy.ObtenLicenciasBibliotecas(categoryIdentifier, LicenseInfo.Id).ToList
+                LibraryLicenseList = clsProxy.ObtenLicenciasBibliotecas(categoryIdentifier, LicenseInfo.Id).ToList
                 With ListControlLibraryLicenseInfoListBoxControl
-                    .DataSource = ProjectInfoList
+                    .DataSource = LibraryLicenseList
                     .DisplayMember = "Description"
                     .ValueMember = "Id"
                     .SelectedIndex = 0
@@ -119,7 +119,7 @@ Public Class CC130010
     Private Sub ListControlLibraryLicenseInfoListBoxControl_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListControlLibraryLicenseInfoListBoxControl.SelectedIndexChanged
         ' SelectedIndex is -1 when the bound list is empty, so guard before indexing.
         If ListControlLibraryLicenseInfoListBoxControl.SelectedIndex >= 0 Then
-            Me.LicenseDescriptionLabelControl.Text = Me.ProjectInfoList(ListControlLibraryLicenseInfoListBoxControl.SelectedIndex).Description
+            Me.LicenseDescriptionLabelControl.Text = Me.LibraryLicenseList(ListControlLibraryLicenseInfoListBoxControl.SelectedIndex).Description
         End If
     End Sub
 
