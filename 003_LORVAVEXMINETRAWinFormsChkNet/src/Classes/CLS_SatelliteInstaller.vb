@@ -430,7 +430,7 @@ Namespace Classes
             Private SessionEndCancelled As New List(Of String)
             Private boolDownloadCanceled As Boolean = False
             Private boolProcessCancelled As Boolean = False
-            Private blockingkillInfinity As New ManualResetEventSlim(False)
+            Private downloadCompleted As New ManualResetEventSlim(False)
             Private PathFiles As CLS_PathFiles
             Private Wclient As WebClient
             Private blnSuccess As Boolean = False
@@ -822,9 +822,9 @@ Namespace Classes
 
                         _WebClient.Credentials = New NetworkCredential("<user>", "<password>")
 
-                        blockingkillInfinity.Reset()
+                        downloadCompleted.Reset()
                         _WebClient.DownloadFileAsync(New Uri(InstalacionInfo.URLDescarga), PathFiles.DownloadFullFileName)
-                        blockingkillInfinity.Wait()
+                        downloadCompleted.Wait()
 
                     End If
 
@@ -886,7 +886,7 @@ Namespace Classes
             End Sub
 
             Private Sub WClient_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-                blockingkillInfinity.Set() ' Se libera
+                downloadCompleted.Set() ' Se libera
             End Sub
 
             Public Function KillProcess() As Boolean
