@@ -285,10 +285,10 @@ Namespace Classes
                 valid = _Processes.CompressBackupFiles()
                 If Not valid Then Exit Sub ' Error on Backup current version
 
-                Dim CLS_InstalacionInfo As Chk_Net.ProductsService.CLS_InstalacionInfo = CLS_ProductsProcess.GetURLBySatelliteVersion(ProductInfo.Name, ProductInfo.NewVersion)
+                Dim installationInfo As Chk_Net.ProductsService.CLS_InstalacionInfo = CLS_ProductsProcess.GetURLBySatelliteVersion(ProductInfo.Name, ProductInfo.NewVersion)
                 Dim EnableBackupDB As Boolean = True
 
-                If Not CLS_InstalacionInfo.Reglas Is Nothing AndAlso CLS_InstalacionInfo.Reglas.Any(Function(e) e.Accion = Chk_Net.ProductsService.CLS_ReglaInfo.enumCLS_ReglaInfoAccion.ACTUALIZAR_BASE_DE_DATOS) Then
+                If Not installationInfo.Reglas Is Nothing AndAlso installationInfo.Reglas.Any(Function(e) e.Accion = Chk_Net.ProductsService.CLS_ReglaInfo.enumCLS_ReglaInfoAccion.ACTUALIZAR_BASE_DE_DATOS) Then
                     EnableBackupDB = False
                 End If
 
@@ -361,11 +361,11 @@ Namespace Classes
                 valid = _Processes.MoveFiles
                 If Not valid Then Exit Sub 'Error on Copy New Version to Program Folder
 
-                Dim CLS_InstalacionInfo As Chk_Net.ProductsService.CLS_InstalacionInfo = CLS_ProductsProcess.GetURLBySatelliteVersion(ProductInfo.Name, ProductInfo.NewVersion)
+                Dim installationInfo As Chk_Net.ProductsService.CLS_InstalacionInfo = CLS_ProductsProcess.GetURLBySatelliteVersion(ProductInfo.Name, ProductInfo.NewVersion)
 
                 Dim EnableBackupDB As Boolean = True
 
-                If Not CLS_InstalacionInfo.Reglas Is Nothing AndAlso CLS_InstalacionInfo.Reglas.Any(Function(e) e.Accion = Chk_Net.ProductsService.CLS_ReglaInfo.enumCLS_ReglaInfoAccion.ACTUALIZAR_BASE_DE_DATOS) Then
+                If Not installationInfo.Reglas Is Nothing AndAlso installationInfo.Reglas.Any(Function(e) e.Accion = Chk_Net.ProductsService.CLS_ReglaInfo.enumCLS_ReglaInfoAccion.ACTUALIZAR_BASE_DE_DATOS) Then
                     EnableBackupDB = False
                 End If
 
