@@ -686,7 +686,6 @@ Namespace Classes
                     End If
                     MsgError = IIf(blnResult, MsgOk, MsgOk)
                     blnSuccess = IIf(blnSuccess, blnResult, blnSuccess)
-                    Dim objClass As New CLS_Processes
                     With requirementStep
                         requirementStep.Status = If(blnResult, CLS_Process.StatusStepType._Completed, CLS_Process.StatusStepType._Error)
                         .Message = MsgError
