@@ -706,16 +706,16 @@ Namespace Classes
             End Function
 
             Public Function InstallDependency(ProyectInfo As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo, NameProduct As String, NameForm As Object, processToPerform As Boolean) As Boolean
-                Dim ICLS_ProductoSatelliteInfo As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo
+                Dim product As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo
                 Dim requirementStep As New StatusVerifyStep
                 Try
                     If Not ProyectInfo Is Nothing AndAlso Not NameProduct Is Nothing Then
-                        ICLS_ProductoSatelliteInfo = New CLS_ProductsProcess().GetProducts(ProyectInfo).Find(Function(e) e.Name = NameProduct)
+                        product = New CLS_ProductsProcess().GetProducts(ProyectInfo).Find(Function(e) e.Name = NameProduct)
 
                         Dim resulAcepted As Boolean = False
-                        If ICLS_ProductoSatelliteInfo IsNot Nothing Then
+                        If product IsNot Nothing Then
 
-                            Dim frm As New Forms.xCNC270010 With {.SatelliteName = ICLS_ProductoSatelliteInfo.Name, .SatelliteVersion = ICLS_ProductoSatelliteInfo.Version, .ProyectName = ProyectInfo}
+                            Dim frm As New Forms.xCNC270010 With {.SatelliteName = product.Name, .SatelliteVersion = product.Version, .ProyectName = ProyectInfo}
 
                             Using frm
                                 ' Abriendo ventana modal de políticas
@@ -730,7 +730,7 @@ Namespace Classes
                             If resulAcepted = True Then
                                 ' Se registra la entrada del satelite en la lista de Satelites disponibles
                                 Dim _BalSatellite As New CoreFoundation.Chk_Net.BusinessLayer.CLS_SatelliteBAL
-                                _BalSatellite.RegisterSatellite(ICLS_ProductoSatelliteInfo.Name, ICLS_ProductoSatelliteInfo.Version)
+                                _BalSatellite.RegisterSatellite(product.Name, product.Version)
 
                                 Dim downloadSatellites As New Controls.DownloadSatellitesXtraUserControl
                                 downloadSatellites.LoadData()
