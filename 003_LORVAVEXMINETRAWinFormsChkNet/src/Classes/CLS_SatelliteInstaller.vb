@@ -1409,13 +1409,13 @@ Namespace Classes
                                                 Dim messageReceived As String = String.Empty
                                                 Dim FullMessageReceived As String = String.Empty
                                                 Dim ByteBuffer() As Byte = New Byte(1024) {}
-                                                Dim temp As Short = 0
+                                                Dim readCount As Short = 0
 
                                                 Do
                                                     pipeServer.Read(ByteBuffer, 0, ByteBuffer.Length)
                                                     messageReceived = System.Text.Encoding.UTF8.GetString(ByteBuffer)
                                                     ByteBuffer = New Byte(ByteBuffer.Length - 1) {}
-                                                    temp = CShort(temp + 1)
+                                                    readCount = CShort(readCount + 1)
                                                     If pipeServer.IsMessageComplete Then
 
                                                         FullMessageReceived = messageReceived.Replace(vbNullChar, String.Empty)
@@ -1428,7 +1428,7 @@ Namespace Classes
                                                     End If
                                                 Loop
 
-                                                If Not WatchTask Is Nothing AndAlso temp <= 1 Then
+                                                If Not WatchTask Is Nothing AndAlso readCount <= 1 Then
                                                     Throw New Exception("No se ha podido validar el inicio de CHK. Para CONTROL PUNTO ejecute manualmente el CHK. Para Consola use el menú Ejecutar: CHK")
                                                 End If
 
