@@ -1615,8 +1615,7 @@ Namespace Classes
                             ' Las versiones más recientes se excluyen de la limpieza
                             If Not ListZipSat Is Nothing AndAlso ListZipSat.Count > 0 Then
                                 For Each _censure As String In ListZipSat
-                                    Dim _Item As String = _censure
-                                    ListCleaned.RemoveAll(Function(e) e.Name.Equals(_Item))
+                                    ListCleaned.RemoveAll(Function(e) e.Name.Equals(_censure))
                                 Next
                             End If
 
