@@ -1614,8 +1614,8 @@ Namespace Classes
 
                             ' Las versiones más recientes se excluyen de la limpieza
                             If Not ListZipSat Is Nothing AndAlso ListZipSat.Count > 0 Then
-                                For Each _censure As String In ListZipSat
-                                    ListCleaned.RemoveAll(Function(e) e.Name.Equals(_censure))
+                                For Each newestZipName As String In ListZipSat
+                                    ListCleaned.RemoveAll(Function(e) e.Name.Equals(newestZipName))
                                 Next
                             End If
 
