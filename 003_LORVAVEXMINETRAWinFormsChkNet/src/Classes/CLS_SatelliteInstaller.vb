@@ -191,10 +191,10 @@ Namespace Classes
                     If _Project.ProductsListInfo Is Nothing Then Continue For
 
                     For Each _Item As CLS_ProductInfo In _Project.ProductsListInfo
-                        Dim Update As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo = _LocalProducts.Find(Function(e) e.Name.Equals(_Item.Name, StringComparison.OrdinalIgnoreCase))
-                        If Not IsNothing(Update) Then
-                            _Item.NewVersion = Update.Version
-                            Dim ExistInList As CLS_ProductInfo = _ListResult.Find(Function(e) e.Name.Equals(Update.Name, StringComparison.OrdinalIgnoreCase) AndAlso e.NewVersion.Equals(Update.Version, StringComparison.OrdinalIgnoreCase))
+                        Dim availableProduct As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo = _LocalProducts.Find(Function(e) e.Name.Equals(_Item.Name, StringComparison.OrdinalIgnoreCase))
+                        If Not IsNothing(availableProduct) Then
+                            _Item.NewVersion = availableProduct.Version
+                            Dim ExistInList As CLS_ProductInfo = _ListResult.Find(Function(e) e.Name.Equals(availableProduct.Name, StringComparison.OrdinalIgnoreCase) AndAlso e.NewVersion.Equals(availableProduct.Version, StringComparison.OrdinalIgnoreCase))
                             If IsNothing(ExistInList) = True Then _ListResult.Add(_Item)
                         End If
                     Next
