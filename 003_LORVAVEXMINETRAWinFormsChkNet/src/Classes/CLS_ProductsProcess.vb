@@ -484,7 +484,6 @@ Public Class CLS_ProductsProcess
     ''' <returns>True if the product had files to check</returns>
     Public Shared Function DeleteProductoByWs(ByVal programCode As String, ByVal version As String, Optional ByVal newVersion As String = "") As Boolean
         Try
-            Dim searchProd As CLS_ArchivoInfo
             Dim app As String
             Dim appPath As String
             Dim productForDelete As CLS_InstalacionInfo = GetURLBySatelliteVersion(programCode, version)
@@ -538,17 +537,15 @@ Public Class CLS_ProductsProcess
             ' files.
             If productForDeleteFiles IsNot Nothing AndAlso productForDeleteFiles.Length > 0 AndAlso filesList IsNot Nothing AndAlso filesList.Count > 0 Then
                 For Each file As CLS_ArchivoInfo In productForDeleteFiles
-                    searchProd = file
-
                     ' When a newVersion is given, any file whose name contains
                     ' Moun_{programCode}_Minetra.exe is kept. Without a newVersion, that file is
                     ' treated like the others.
-                    If String.IsNullOrWhiteSpace(newVersion) OrElse Not searchProd.Nombre.Contains(String.Format("Moun_{0}_Minetra.exe", programCode)) Then
+                    If String.IsNullOrWhiteSpace(newVersion) OrElse Not file.Nombre.Contains(String.Format("Moun_{0}_Minetra.exe", programCode)) Then
                         ' A file of the old version is deleted only when no kept product lists a
                         ' file with exactly the same name. The comparison is ordinal and
                         ' case-sensitive.
-                        If filesList.Find(Function(o) o.Nombre = searchProd.Nombre) Is Nothing Then
-                            appPath = GetPathInsideFolder(Application.StartupPath, searchProd.Nombre)
+                        If filesList.Find(Function(o) o.Nombre = file.Nombre) Is Nothing Then
+                            appPath = GetPathInsideFolder(Application.StartupPath, file.Nombre)
                             If appPath IsNot Nothing AndAlso IO.File.Exists(appPath) Then IO.File.Delete(appPath)
                         End If
                     End If
