@@ -427,7 +427,6 @@ Public Class CLS_ProductsProcess
     End Function
 
     Public Shared Function GetURLBySatelliteVersion(ByVal Satellite As String, Version As String, Optional ByVal ThrowOnError As Boolean = False) As CLS_InstalacionInfo
-        Dim NewInstalacionInfo As CLS_InstalacionInfo = Nothing
         Try
 
             Dim InstalacionInfo As CLS_InstalacionInfo
@@ -441,19 +440,16 @@ Public Class CLS_ProductsProcess
 
             End Using
 
-            If Not InstalacionInfo Is Nothing Then
-                NewInstalacionInfo = InstalacionInfo
-            End If
+            Return InstalacionInfo
 
         Catch
             If ThrowOnError Then Throw
         End Try
 
-        Return NewInstalacionInfo
+        Return Nothing
     End Function
 
     Public Shared Function GetVersiones(ByVal Satellite As String, OldVersion As String, NewVersion As String) As CLS_VersionBoletinInfo()
-        Dim NewHistorialVerInfo As CLS_VersionBoletinInfo() = Nothing
         Try
 
             Dim HistorialVerInfo As CLS_VersionBoletinInfo()
@@ -467,12 +463,12 @@ Public Class CLS_ProductsProcess
 
             End Using
 
-            NewHistorialVerInfo = HistorialVerInfo
+            Return HistorialVerInfo
 
         Catch
         End Try
 
-        Return NewHistorialVerInfo
+        Return Nothing
     End Function
 
     ''' <summary>
