@@ -80,7 +80,6 @@ Namespace Classes
                     Using writer As StreamWriter = New StreamWriter(ms, Encoding.UTF8)
                         Dim serializer As XmlSerializer = New XmlSerializer(Satelite.GetType())
                         serializer.Serialize(writer, Satelite)
-                        Dim result As String = Encoding.UTF8.GetString(ms.ToArray())
                         File.WriteAllBytes(Path.Combine(Environment.CurrentDirectory, filename), ms.ToArray())
                     End Using
                 End Using
