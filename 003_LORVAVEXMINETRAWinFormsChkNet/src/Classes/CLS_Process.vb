@@ -643,7 +643,7 @@ Public Class CLS_Process
             End If
 
             objTable = New DataTable()
-            Dim Formatter As String
+            Dim rowText As String
             If objTable.Columns.Count = 0 Then
                 objTable.Columns.Add("ID", Type.GetType("System.Int32"))
                 objTable.Columns.Add(ColumnNames.Proceso, Type.GetType("System.Int32"))
@@ -660,7 +660,7 @@ Public Class CLS_Process
 
             End If
             For Each item As CLS_SatelliteInstaller.CLS_ProductInfo In ProductsInfo
-                Formatter = String.Format("Instalando Producto... [<SLM_VerDLL>{0}</SLM_VerDLL>]", item.Name.Trim().ToUpper(), item.NewVersion.Trim())
+                rowText = String.Format("Instalando Producto... [<SLM_VerDLL>{0}</SLM_VerDLL>]", item.Name.Trim().ToUpper(), item.NewVersion.Trim())
                 _Row = objTable.NewRow
                 ' ID numbers the rows 1 to 8 within each product and is not the same as Proceso.
                 ' For example, ID 6 carries Proceso 7 (UnzipSatellite), because this table has no
@@ -675,7 +675,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -688,7 +688,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -701,7 +701,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -714,7 +714,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -727,7 +727,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -740,7 +740,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -753,7 +753,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
 
                 _Row = objTable.NewRow
@@ -766,7 +766,7 @@ Public Class CLS_Process
                 _Row("Product") = item.Name.Trim().ToUpper()
                 _Row(ColumnNames.Version) = item.NewVersion.Trim()
 
-                _Row("Texto") = Formatter
+                _Row("Texto") = rowText
                 objTable.Rows.Add(_Row)
             Next
             Return objTable
@@ -785,7 +785,7 @@ Public Class CLS_Process
         Try
 
             objTable = New DataTable()
-            Dim Formatter As String
+            Dim rowText As String
             If objTable.Columns.Count = 0 Then
 
                 objTable.Columns.Add(ColumnNames.Proceso, Type.GetType("System.Int32"))
@@ -806,7 +806,7 @@ Public Class CLS_Process
                 ' Projects with a null or empty product list add no rows at all, not even their
                 ' BackupDB row.
                 If Not Proj.ProductsListInfo Is Nothing AndAlso Proj.ProductsListInfo.Count > 0 Then
-                    Formatter = String.Format("Configurando Proyecto... [<SLM_ProjName>{1}</SLM_ProjName>]", Proj.Id, Proj.ConfigurationName)
+                    rowText = String.Format("Configurando Proyecto... [<SLM_ProjName>{1}</SLM_ProjName>]", Proj.Id, Proj.ConfigurationName)
 
                     _Row = objTable.NewRow
                     _Row(ColumnNames.Proceso) = StepTypeUpdate.BackupDB
@@ -817,7 +817,7 @@ Public Class CLS_Process
                     ' Every row carries the project Id so that rows of the same product in
                     ' different projects can be told apart.
                     _Row(ColumnNames.ProyectoId) = Proj.Id
-                    _Row("Texto") = Formatter
+                    _Row("Texto") = rowText
                     objTable.Rows.Add(_Row)
 
 
@@ -831,7 +831,7 @@ Public Class CLS_Process
                         _Row("Product") = item.Name.Trim().ToUpper()
                         _Row(ColumnNames.Version) = item.NewVersion.Trim()
                         _Row(ColumnNames.ProyectoId) = Proj.Id
-                        _Row("Texto") = Formatter
+                        _Row("Texto") = rowText
                         objTable.Rows.Add(_Row)
                     Next
                 End If
