@@ -715,7 +715,7 @@ Namespace Classes
                         Dim resulAcepted As Boolean = False
                         If product IsNot Nothing Then
 
-                            Dim frm As New Forms.xCNC270010 With {.SatelliteName = product.Name, .SatelliteVersion = product.Version, .ProyectName = ProyectInfo}
+                            Dim frm As New Forms.xCNC270010 With {.SatelliteName = product.Name, .SatelliteVersion = product.Version, .ProyectInfo = ProyectInfo}
 
                             Using frm
                                 ' Abriendo ventana modal de políticas

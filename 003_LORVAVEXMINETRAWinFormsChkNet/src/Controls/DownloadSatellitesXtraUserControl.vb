@@ -132,7 +132,7 @@ Public Class DownloadSatellitesXtraUserControl
                         Dim installed As Boolean
                         Using frmDonw As New xCNC270010
                             With frmDonw
-                                .ProyectName = Project
+                                .ProyectInfo = Project
                                 .SatelliteName = satelliteName
                                 .SatelliteVersion = LayoutView.GetFocusedRowCellValue(LayoutViewColumn9)
                                 .OnlyUpdateDlls = downloadOnlyNeeded

@@ -27,7 +27,7 @@ Partial Public Class xCNC270010
     'Propiedades
     Public Property SatelliteName As String
     Public Property SatelliteVersion As String
-    Public Property ProyectName As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
+    Public Property ProyectInfo As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
     Public Property EnableForm As Boolean
     Public Property NameForm As Form
 
@@ -265,7 +265,7 @@ Partial Public Class xCNC270010
             Me.CHK_NET_UpdatesWizardControl.FinishText = "Finalizar"
             ' Once verification has started, the user cannot go back to the welcome page.
             Me.WizardPage3.AllowBack = False
-            Installer.ProyectINFOInstall = ProyectName
+            Installer.ProyectINFOInstall = ProyectInfo
             ' Verification runs on its own thread; its results come back through Installer_CallBack
             ' as STEP_VERIFICATION.
             Installer.CallBack.RunMethod(New Thread(Sub() VerificationRequirement()))
@@ -493,7 +493,7 @@ Partial Public Class xCNC270010
                                 ' The form is hidden rather than closed and passed as an argument,
                                 ' so the dependency installer can work with it afterwards.
                                 Me.Hide()
-                                nProcesses.InstallDependency(ProyectName, verifyStep.ProductName, Me, True)
+                                nProcesses.InstallDependency(ProyectInfo, verifyStep.ProductName, Me, True)
 
                             Else
                                 MessageBox.Show("Se requiere que su proyecto tenga las dependencias para poder actualizar.El Actulizador se cerrará por ello, comuniquese para obtenerlos",

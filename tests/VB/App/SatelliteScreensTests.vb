@@ -67,7 +67,7 @@ Namespace App
         Public Sub InstallWizardShowsEachCheckAndStepInItsRow()
             Dim connection As String = Nothing, search As String = Nothing
             Screens.Run(Sub()
-                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectName = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
+                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectInfo = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
                             Dim checks = DirectCast(wizard.GridControl2.DataSource, DataTable)
                             Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
                             WaitForVerification(wizard)
@@ -94,7 +94,7 @@ Namespace App
         Public Sub InstallWizardStopsTheVerificationAtTheFailedConnectionCheck()
             Dim messages As String() = Nothing
             Screens.Run(Sub()
-                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectName = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
+                            Dim wizard = Screens.Show(New xCNC270010 With {.ProyectInfo = ProjectManagerTests.Project(), .SatelliteName = "AuditaNET", .SatelliteVersion = "4.0.0.8"})
                             Dim checks = DirectCast(wizard.GridControl2.DataSource, DataTable)
                             Screens.ClickNext(wizard.CHK_NET_UpdatesWizardControl)
                             WaitForVerification(wizard)
