@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.Data;
+using System.Data.SqlClient;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Properties;
 using LORVAVEX.MINETRA.Satelites.Zalrevik.Core.DataLayer;
 using LORVAVEX.PROCNASA.DataAccess;
@@ -29,15 +30,24 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer
         public override DataTable GetRangofechas(string FechaInicial, string FechaFinal, bool MostrarCancelados, string Origen)
         {
             if (string.IsNullOrEmpty(Origen))
-                Origen = " A.LOCATION LIKE '%.XML' ";
+                Origen = "%.XML";
             else
-                Origen = Origen.Replace("CT-e", "A.LOCATION LIKE '%CTe40.XML'");
+                Origen = Origen.Replace("CT-e", "%CTe40.XML");
             string CanceladosSN;
             if (MostrarCancelados)
                 CanceladosSN = " AND A.CANCELDT is not null ";
             else
                 CanceladosSN = " AND A.CANCELDT is null ";
-            return SqlHelper.ExecuteDatatable(Resources.usp_RPT_AUDITANET_RANGOFECHA.Replace("@i_FINI", FechaInicial).Replace("@i_FFIN", FechaFinal).Replace("@i_CANCELADOSSN", CanceladosSN).Replace("@i_ORGSN", Origen).ToString(), this.ConnectionString, 1800);
+            using (SqlConnection cn = new SqlConnection(this.ConnectionString))
+            using (SqlCommand cmd = new SqlCommand(Resources.usp_RPT_AUDITANET_RANGOFECHA.Replace("@i_CANCELADOSSN", CanceladosSN).Replace("@i_ORGSN", " A.LOCATION LIKE @i_Origen "), cn) { CommandTimeout = 1800 })
+            {
+                cmd.Parameters.AddWithValue("@i_FINI", FechaInicial);
+                cmd.Parameters.AddWithValue("@i_FFIN", FechaFinal);
+                cmd.Parameters.AddWithValue("@i_Origen", Origen);
+                DataTable table = new DataTable();
+                new SqlDataAdapter(cmd).Fill(table);
+                return table;
+            }
         }
 
         public DataTable GetResumenMensualCancelados(int Anio, int Mes, string Origen, string NombreReporte)
