@@ -156,24 +156,24 @@ internal sealed class BalanzaRepository {
         return result;
     }
 
-    public void DeleteBalanzaRows(int balanzaId, string keyFilter)
+    public void DeleteBalanzaRows(int year, string month)
     {
         string sqlText;
 
 
         try
         {
-            if (balanzaId > 0 && !string.IsNullOrEmpty(keyFilter) && !string.IsNullOrEmpty(tableH) && !string.IsNullOrEmpty(tableD))
+            if (year > 0 && !string.IsNullOrEmpty(month) && !string.IsNullOrEmpty(tableH) && !string.IsNullOrEmpty(tableD))
             {
-                string safeKeyFilter = keyFilter.Replace("'", "''");
+                string safeMonth = month.Replace("'", "''");
 
                 //Elimina el detalle.
-                sqlText = String.Format("Delete [Libro_009_BalanzaDetail_v1_3]  FROM [{0}] BCH Inner join [{1}] BC on BCH.[{2}] = BC.[{3}] Where BC.{5} = '{6}'  AND BCH.Id = {7}",
-                    tableD, tableH, "[250]", "[252]", safeKeyFilter, balanzaId);
+                sqlText = String.Format("Delete BCH FROM [{0}] BCH Inner join [{1}] BC on BCH.[NUM_DOC] = BC.[NUM_DOC] Where BC.{2} = '{4}'  AND BC.{3} = {5}",
+                    tableD, tableH, "[250]", "[252]", safeMonth, year);
                 SqlHelper.ExecuteScalar(sqlText, GetConnectionString(), 0);
 
                 //Eliminar la cabecera.
-                sqlText = String.Format("DELETE [{0}] From [{1}] Where {2} = '{3}' AND [{4}] = {5}", tableH, "[250]", "[252]", safeKeyFilter, balanzaId);
+                sqlText = String.Format("DELETE [{0}] From [{1}] Where {2} = '{3}' AND [{4}] = {5}", tableH, "[250]", "[252]", safeMonth, year);
                 SqlHelper.ExecuteScalar(sqlText, GetConnectionString(), 0);
             }
         }
