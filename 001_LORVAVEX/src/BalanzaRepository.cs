@@ -173,7 +173,7 @@ internal sealed class BalanzaRepository {
                 SqlHelper.ExecuteScalar(sqlText, GetConnectionString(), 0);
 
                 //Eliminar la cabecera.
-                sqlText = String.Format("DELETE [{0}] From [{1}] Where {2} = '{3}' AND [{4}] = {5}", tableH, "[250]", "[252]", safeMonth, year);
+                sqlText = String.Format("DELETE FROM [{0}] Where {1} = '{3}' AND {2} = {4}", tableH, "[250]", "[252]", safeMonth, year);
                 SqlHelper.ExecuteScalar(sqlText, GetConnectionString(), 0);
             }
         }
