@@ -2578,7 +2578,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
         /// <summary>
         /// Updates the import status and sets error message
         /// </summary>
-        /// <param name="EstatusImportacion">Import status value</param>
+        /// <param name="EstatusImportacion">Import status value; the caller passes the current process Id (SesionId), which selects the row</param>
         /// <param name="T">Invoice or Received</param>
         /// <param name="ErrorMessage">Custom Error message</param>
         public void UpdateImportSATProcess(int EstatusImportacion, int T, string ErrorMessage)
@@ -2595,18 +2595,18 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.SATProcess
 
                 if (string.IsNullOrEmpty(ErrorMessage))
                 {
-                    SQLString += String.Format(@" UPDATE {0} SET Status = {1}, {2} = {3}, {4} = 0, Comments = Comments + ' Importación realizada. ' ", ProcessTableName, EstatusImportacion, CampoEstatus, status, CampoRetry);
+                    SQLString += String.Format(@" UPDATE {0} SET Status = {1}, {2} = {3}, {4} = 0, Comments = Comments + ' Importación realizada. ' WHERE Id = '{5}' ", ProcessTableName, EstatusImportacion, CampoEstatus, status, CampoRetry, EstatusImportacion);
                 }
                 else
                 {
                     SQLString += String.Format(@" BEGIN TRY ");
                     SQLString += String.Format(@" BEGIN TRANSACTION ");
-                    SQLString += String.Format(@" UPDATE {0} SET Status = {1} ", ProcessTableName, status);
+                    SQLString += String.Format(@" UPDATE {0} SET Status = {1} WHERE Id = '{2}' ", ProcessTableName, status, EstatusImportacion);
                     SQLString += String.Format(@" COMMIT TRANSACTION ");
                     SQLString += String.Format(@" END TRY ");
                     SQLString += String.Format(@" BEGIN CATCH ");
                     SQLString += String.Format(@" IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION; ");
-                    SQLString += String.Format(@" UPDATE {0} SET Status = {1}, {2} = {3}, {4} = {4} + 1, Comments = Comments + ' Reintentando importación. ' + '. Se actualizaron los datos de la sesión.' ", ProcessTableName, EstatusImportacion, CampoEstatus, status, CampoRetry);
+                    SQLString += String.Format(@" UPDATE {0} SET Status = {1}, {2} = {3}, {4} = {4} + 1, Comments = Comments + ' Reintentando importación. ' + '. Se actualizaron los datos de la sesión.' WHERE Id = '{5}' ", ProcessTableName, EstatusImportacion, CampoEstatus, status, CampoRetry, EstatusImportacion);
                     SQLString += String.Format(@" END CATCH ");
                 }
                 SQLString += String.Format(GlobalClass.CFSQL_SET_DATEFORMAT, GlobalClass.DBZeroDate);
