@@ -119,6 +119,7 @@ internal sealed class ErpCsvImporter
                 List<string> loadedFiles = new List<string>();
                 foreach (var item in Directory.GetFiles(Funciones.mod_path_(path), "*.csv"))
                 {
+                    int fileFirstRow = DT.Rows.Count;
                     try
                     {
                         foreach (DataRow dr in LORVAVEX.PROCNASA.BusinessLayer.CLS_Excel.GetCSVFileData(item).Rows)
@@ -156,6 +157,7 @@ internal sealed class ErpCsvImporter
                     }
                     catch
                     {
+                        while (DT.Rows.Count > fileFirstRow) DT.Rows.RemoveAt(fileFirstRow);
                         nameFile = System.IO.Path.GetFileName(item);
 
                         if (!Directory.Exists(damagedFolder))
