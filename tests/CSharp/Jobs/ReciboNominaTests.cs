@@ -1,11 +1,15 @@
 // The import job's payroll receipts: CLS_ReciboSAT_BAL reads the payroll complement 1.2 of a CFDI into the rows of
-// book gRecibosSAT (one per perception, deduction, other payment and disability) and into CFDLib's entities.
+// book gRecibosSAT (one per perception, deduction, other payment and disability) and into CFDLib's entities, as the import
+// loader (CLS_LoaderDataSet) reads that of a 4.0 CFDI.
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Runtime.Serialization;
 using System.Xml;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer;
+using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Importacion;
 using LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer;
 using LORVAVEX.PROCNASA;
 using LORVAVEX.PROCNASA.BusinessLayer;
@@ -94,6 +98,30 @@ namespace AuditaNET.Tests.Jobs
                 Assert.Equal(string.Empty, row["ReceptorCalle"]);
                 Assert.True(row.IsNull("ReceptorCodigoPostal"));
             }
+        }
+
+        // The import loader's payroll entity of a 4.0 CFDI (CLS_LoaderDataSet, built without its data sets, which it does not read):
+        // the overtime keeps its hours and its days.
+        [Fact]
+        public void TheLoaderKeepsTheOvertimeHoursAndDaysOfA40Receipt()
+        {
+            var xml = new XmlDocument();
+            xml.Load(File12);
+            var ds = new DataSet();
+            ds.ReadXml(File12);
+            var comprobante = new CFDlibSerializer.Entities.Cfd40.Comprobante
+            {
+                Complemento = new CFDlibSerializer.Entities.Cfd40.ComprobanteComplemento { Any = xml.GetElementsByTagName("nomina12:Nomina").OfType<XmlElement>().ToArray() }
+            };
+            var loader = FormatterServices.GetUninitializedObject(typeof(CLS_LoaderDataSet));
+
+            var nomina = (CFDLib.Entities.Complementos.Nomina12.NominaEntity)typeof(CLS_LoaderDataSet)
+                .GetMethod("BuildPayrollEntity", BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { typeof(DataSet), comprobante.GetType() }, null)
+                .Invoke(loader, new object[] { ds, comprobante });
+
+            var horas = Assert.Single(nomina.Percepciones.Percepciones[1].HorasExtra);
+            Assert.Equal(4, horas.HorasExtra);
+            Assert.Equal(2, horas.Dias);
         }
     }
 }

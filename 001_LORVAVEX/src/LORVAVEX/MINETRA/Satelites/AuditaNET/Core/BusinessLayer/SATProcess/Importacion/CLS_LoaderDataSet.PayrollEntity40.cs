@@ -392,10 +392,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 															horasExtra.TipoHoras = horasExtraAttribute.Value;
 															break;
 														case "HorasExtra":
-															horasExtra.Dias = Convert.ToInt32(horasExtraAttribute.Value);
+															horasExtra.HorasExtra = Convert.ToInt32(horasExtraAttribute.Value);
 															break;
 														case "Dias":
-															horasExtra.HorasExtra = Convert.ToInt32(horasExtraAttribute.Value);
+															horasExtra.Dias = Convert.ToInt32(horasExtraAttribute.Value);
 															break;
 														case "ImportePagado":
 															horasExtra.ImportePagado = Convert.ToDecimal(horasExtraAttribute.Value);
