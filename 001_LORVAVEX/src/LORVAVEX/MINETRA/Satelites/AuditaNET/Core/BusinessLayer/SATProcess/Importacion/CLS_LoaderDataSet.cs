@@ -159,7 +159,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
 
                                 foreach (XmlNode oComprobanteNode in oChildNode.ChildNodes)
                                 {
-                                    if (oComprobanteNode.Name == "pago10:TrasladosP")
+                                    if (oComprobanteNode.Name == "pago10:RetencionP")
                                     {
                                         foreach (XmlAttribute oAttribute in oComprobanteNode.Attributes)
                                         {
