@@ -389,7 +389,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess.Imp
                 DataRow band, band2;
                 Int32 RegistroImpuesto;
                 Int32 RegistroRelacionado;
-                string noRegComprobante = dataSet.Tables[Const.NombreTablaConceptos].Rows[noReg - 1][Const.CampoRfcPac].ToString();
+                string noRegComprobante = dataSet.Tables["Bas_CFDEncabezado"].Rows[noReg - 1]["RfcProveedorCertificacion"].ToString();
                 foreach (ComprobanteCfdiRelacionados rowTraslado in e.CfdiRelacionados)
                 {
                     if (rowTraslado != null)
