@@ -561,20 +561,20 @@ Public Class MigrateProjectsXtraUserControl
                     Me.LoadingImport.Show()
 
                 ' Sent last on every path: after UpdateProgressProject, or after an error that ended
-                ' the pass before it.
+                ' the pass before it. While the second pass runs, the buttons stay disabled: a
+                ' reload or a new run would empty the dtTmp tables it is writing.
                 Case UpdateProgressStop
                     Me.LoadingImport.Hide()
-                    EnableControl(True)
+                    EnableControl(Me.LoadingRelationsBackground.ThreadToRun Is Nothing OrElse Not Me.LoadingRelationsBackground.ThreadToRun.IsAlive)
 
                 Case UpdateProgressProject
                     Me.LoadingImport.Hide()
                     If Not Me.dtTmpProjects Is Nothing AndAlso Me.dtTmpProjects.Rows.Count > 0 Then
                         ' The second pass starts only when at least one project was queued. The
-                        ' buttons are enabled again as soon as it is launched, not when it
-                        ' finishes.
+                        ' buttons are enabled again when it stops, not when it is launched.
                         Me.LoadingRelationsBackground.RunMethod(New Threading.Thread(Sub() LoadingRelations(Me.LoadingRelationsBackground)))
                     End If
-                    EnableControl(True)
+                    EnableControl(Me.LoadingRelationsBackground.ThreadToRun Is Nothing OrElse Not Me.LoadingRelationsBackground.ThreadToRun.IsAlive)
             End Select
         Catch ex As Exception
             MessageBox.Show(String.Format(My.Resources.Text_Msg_Error_LoadImportBackground, ex.Message), My.Resources.Text_ConfirmationRequired, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -832,6 +832,7 @@ Public Class MigrateProjectsXtraUserControl
 
                 Case UpdateProgressStop
                     Me.LoadingRelationsSplash.Hide()
+                    EnableControl(True)
                 Case LoadUpdatProject
                     Dim readProcessStatus As ProcessStatus = TryCast(e.Response.Obj, ProcessStatus)
                     Dim selectRows As DataRow() = Me.dtProjects.Select(String.Format(My.Resources.Text_ProjectContains, readProcessStatus.ProjectId))

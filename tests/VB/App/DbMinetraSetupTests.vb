@@ -75,6 +75,31 @@ Namespace App
         End Sub
 
         <Fact>
+        Public Sub MigrationKeepsItsButtonsDisabledUntilTheWritingPassStops()
+            Dim enabledWhileWriting As Boolean = True, enabledAfter As Boolean
+            Screens.Run(Sub()
+                            Dim wizard = Screens.Show(New xCNC300010 With {.LicenseInfo = ProjectManagerTests.Licence, .LicenseServiceProxy = New CLS_LicenseServiceProxy})
+                            wizard.WizardControl1.SelectedPage = wizard.WizardPage7
+                            Dim migrate = wizard.MigrateProjectsXtraUserControl1, field = Function(name As String) migrate.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+                            Screens.PumpUntil(Function() migrate.SimpleButton2.Enabled)
+                            ' Without SQL Server the read pass stops at DbMinetra: the test queues a project and ends the pass as it would.
+                            Dim projects = DirectCast(migrate.GetType().GetMethod("ConverToDataTable", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(migrate, New Object() {New List(Of CLS_ProjectInfo) From {ProjectManagerTests.Project()}}), DataTable)
+                            field("dtTmpProjects").SetValue(migrate, projects.Copy())
+                            Dim import = DirectCast(field("LoadingImportBackground").GetValue(migrate), CLS_BackgroundCallBack)
+                            Dim relations = DirectCast(field("LoadingRelationsBackground").GetValue(migrate), CLS_BackgroundCallBack)
+                            import.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = LORVAVEX.PROCNASA.[GLOBAL].UpdateProgressProject})
+                            import.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = LORVAVEX.PROCNASA.[GLOBAL].UpdateProgressStop})
+                            ' The writing pass waits for this thread to report its start: a click now would empty its tables.
+                            enabledWhileWriting = migrate.SimpleButton1.Enabled OrElse migrate.SimpleButton2.Enabled
+                            Screens.PumpUntil(Function() Not relations.ThreadToRun.IsAlive)
+                            Screens.Pump()
+                            enabledAfter = migrate.SimpleButton1.Enabled AndAlso migrate.SimpleButton2.Enabled
+                        End Sub)
+            Assert.False(enabledWhileWriting)
+            Assert.True(enabledAfter, String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
         Public Sub ProductUpdatesReadTheLicencesProjectsFromDbMinetra()
             Dim serial As String = Nothing
             Screens.Run(Sub()
