@@ -703,7 +703,7 @@ Public Class MigrateProjectsXtraUserControl
                                     Else
                                         Dim rowsGroupRelationsLocal As DataRow() = Me.dtTmpGroupsLocal.Select(where)
                                         If rowsGroupRelationsLocal.Length > 0 Then
-                                            If rowsGroupRelationsLocal(0)("IdDbMinetra") > 0 Then
+                                            If rowsGroupRelationsLocal(0)("IdDbMinetra") IsNot DBNull.Value AndAlso rowsGroupRelationsLocal(0)("IdDbMinetra") > 0 Then
                                                 UserProject.GroupId = rowsGroupRelationsLocal(0)("IdDbMinetra")
                                             End If
                                         Else
@@ -717,7 +717,7 @@ Public Class MigrateProjectsXtraUserControl
                                     Else
                                         Dim rowsPuestoLocalSegRelations As DataRow() = Me.dtTmpPuestosLocal.Select(wherePuesto)
                                         If rowsPuestoLocalSegRelations.Length > 0 Then
-                                            If rowsPuestoLocalSegRelations(0)("IdDbMinetra") > 0 Then
+                                            If rowsPuestoLocalSegRelations(0)("IdDbMinetra") IsNot DBNull.Value AndAlso rowsPuestoLocalSegRelations(0)("IdDbMinetra") > 0 Then
                                                 UserProject.Puesto = rowsPuestoLocalSegRelations(0)("IdDbMinetra")
                                             End If
                                         Else
