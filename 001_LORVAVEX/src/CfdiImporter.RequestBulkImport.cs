@@ -325,6 +325,9 @@ internal sealed partial class CfdiImporter
                     filesProcessed++;
                     string sMessageError = string.Empty;
                     bool fileValido = true;
+                    // Renglones y folios antes del archivo: si falla, se quita lo que alcanzó a agregar
+                    int[] rowsBefore = sATProcess_DAL.BooksList.Select(x => x.DataContent.Rows.Count).ToArray();
+                    int idMaestraBefore = sATProcess_DAL.IdMaestra, idComprobanteBefore = sATProcess_DAL.IdComprobante;
 
                     try
                     {
@@ -684,6 +687,10 @@ internal sealed partial class CfdiImporter
                     {
                         sMessageError = ex.Message;
                         List_Errores.Add(currentUuid);
+                        for (int b = 0; b < rowsBefore.Length; b++)
+                            while (sATProcess_DAL.BooksList[b].DataContent.Rows.Count > rowsBefore[b]) sATProcess_DAL.BooksList[b].DataContent.Rows.RemoveAt(rowsBefore[b]);
+                        sATProcess_DAL.IdMaestra = idMaestraBefore;
+                        sATProcess_DAL.IdComprobante = idComprobanteBefore;
                     }
                     finally
                     {

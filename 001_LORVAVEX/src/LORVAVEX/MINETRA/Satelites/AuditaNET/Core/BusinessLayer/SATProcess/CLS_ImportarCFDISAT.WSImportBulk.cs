@@ -292,6 +292,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                         ContFilesProcessed++;
                         string Mssg = string.Empty;
                         bool deleteFile = true;
+                        // Renglones y folios antes del archivo: si falla, se quita lo que alcanzó a agregar
+                        int[] rowsBefore = objIoXML.BooksList.Select(x => x.DataContent.Rows.Count).ToArray();
+                        int idMaestraBefore = objIoXML.IdMaestra, idComprobanteBefore = objIoXML.IdComprobante;
                         try
                         {
                             UUIDFile = fileName.Substring(fileName.LastIndexOf("\\") + 1, (fileName.LastIndexOf(".") - fileName.LastIndexOf("\\")) - 1);
@@ -701,6 +704,10 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                         {
                             Mssg = ex.Message;
                             importattionResultError.Add(UUIDActivo);
+                            for (int b = 0; b < rowsBefore.Length; b++)
+                                while (objIoXML.BooksList[b].DataContent.Rows.Count > rowsBefore[b]) objIoXML.BooksList[b].DataContent.Rows.RemoveAt(rowsBefore[b]);
+                            objIoXML.IdMaestra = idMaestraBefore;
+                            objIoXML.IdComprobante = idComprobanteBefore;
                         }
                         finally
                         {
