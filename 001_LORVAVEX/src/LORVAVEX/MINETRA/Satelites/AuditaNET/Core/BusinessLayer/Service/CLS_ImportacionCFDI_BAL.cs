@@ -350,10 +350,16 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
 
                     int attempt = 0;
                     bool success = false;
+                    string backupError = string.Empty;
                     while (attempt < 3 && !success)
                     {
-                        success = string.IsNullOrEmpty(SavePackageBackOnCentralServer(item));
+                        backupError = SavePackageBackOnCentralServer(item);
+                        success = string.IsNullOrEmpty(backupError);
                         attempt++;
+                    }
+                    if (!success)
+                    {
+                        throw new Exception($"Error al respaldar el paquete {item.IdPaquete} en el servidor central: {backupError}");
                     }
                     currentProgress += 100.00 / downloads.Count;
                 }
