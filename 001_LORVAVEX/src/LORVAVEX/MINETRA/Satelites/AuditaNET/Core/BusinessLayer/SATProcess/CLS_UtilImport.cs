@@ -151,7 +151,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
             DateTime start = new DateTime(this._InitialDate.Year, this._InitialDate.Month, this._InitialDate.Day, 00, 00, 00);
             DateTime finish = new DateTime(this._FinalDate.Year, this._FinalDate.Month, this._FinalDate.Day, 23, 59, 59);
             string strQuery =
-                string.Format(@"SELECT ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS NUMERO, FE_XML_STR FROM ARCHIVOS_GENERADOS_FE a INNER JOIN 
+                string.Format(@"SELECT ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS CFDI_ID, ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS NUMERO, a.UUID, FE_XML_STR FROM ARCHIVOS_GENERADOS_FE a INNER JOIN 
                                 FACTURAS FA ON FA.DOCUMENTO_ID = a.DOCUMENTO_ID AND FA.TIPO_TRANSACCION = a.TIPO_TRANSACCION
                                 LEFT JOIN FACTURAS_RENTAS FAR ON FAR.DOCUMENTO_ID = a.DOCUMENTO_ID AND FAR.TIPO_TRANSACCION = a.TIPO_TRANSACCION
                                 LEFT JOIN PAGOS_CLIENTES PAG ON PAG.Documento_ID = a.DOCUMENTO_ID AND PAG.TIPO_TRANSACCION = a.TIPO_TRANSACCION
@@ -165,7 +165,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                                              .ToList();
                 List<string> paramNames = uuidList.Select((x, i) => "@UUID" + i).ToList();
 
-                strQuery = string.Format(@"SELECT ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS NUMERO, FE_XML_STR FROM ARCHIVOS_GENERADOS_FE a INNER JOIN 
+                strQuery = string.Format(@"SELECT ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS CFDI_ID, ISNULL(FA.NUMERO,ISNULL(FAR.NUMERO,PAG.NUMERO)) AS NUMERO, a.UUID, FE_XML_STR FROM ARCHIVOS_GENERADOS_FE a INNER JOIN 
                                 FACTURAS FA ON FA.DOCUMENTO_ID = a.DOCUMENTO_ID AND FA.TIPO_TRANSACCION = a.TIPO_TRANSACCION
                                 LEFT JOIN FACTURAS_RENTAS FAR ON FAR.DOCUMENTO_ID = a.DOCUMENTO_ID AND FAR.TIPO_TRANSACCION = a.TIPO_TRANSACCION
                                 LEFT JOIN PAGOS_CLIENTES PAG ON PAG.Documento_ID = a.DOCUMENTO_ID AND PAG.TIPO_TRANSACCION = a.TIPO_TRANSACCION
@@ -206,6 +206,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.SATProcess
                 strMessage = string.Empty;
                 DataRow rwLog = null;
                 var dtLog = dtCFDIs.Clone();
+                dtLog.Columns.Add("MssgLog");
                 int nrow = 0;
                 foreach (DataRow row in dtCFDIs.Rows)
                 {
