@@ -623,7 +623,7 @@ internal sealed partial class CfdiImporter
                                             {
                                                 DataRow ComprobanteDET_DataRow_temp = sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.NewRow();
 
-                                                foreach (DataColumn dt_column in sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.Comprobante).DataContent.Columns)
+                                                foreach (DataColumn dt_column in sATProcess_DAL.BooksList.Find(x => x.BookName == BooksNames.ComprobanteDET).DataContent.Columns)
                                                 {
                                                     ComprobanteDET_DataRow_temp[dt_column.ColumnName] = compdt[dt_column.ColumnName];
                                                 }
