@@ -361,10 +361,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes
 
 							if (obj == null)
 							{
-								MessageBox.Show(string.Format("No se ha encontrado ninguna configuración con el ID {0}.", subdomainNumber));
-								Environment.Exit(0);
-
-								return;
+								throw new Exception(string.Format("No se ha encontrado ninguna configuración con el ID {0}.", subdomainNumber));
 							}
 
 							configuration = new LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo();
@@ -414,10 +411,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.Classes
 
 					if (!SqlHelper.VerifyDatabaseConnection(GLOBAL.CONFIG.SystemConnectionString))
 					{
-						MessageBox.Show(string.Format("No se ha podido establecer la Cadena de Conexión para el ProyectoId : {0}. El proyecto no puede iniciar.", subdomainNumber));
-						Environment.Exit(0);
-
-						return;
+						throw new Exception(string.Format("No se ha podido establecer la Cadena de Conexión para el ProyectoId : {0}. El proyecto no puede iniciar.", subdomainNumber));
 					}
 				}
 			}
