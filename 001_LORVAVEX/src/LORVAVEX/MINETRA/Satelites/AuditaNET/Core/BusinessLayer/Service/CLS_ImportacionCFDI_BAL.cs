@@ -244,11 +244,14 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer.Service
                 timer.Stop();
                 var info = request_Info;
 
-                new CLS_RequestService().UpdateStatusRequestOnServer(info, "Paquete descargado y extraído correctamente.");
-                UpdateStatus(ref info, m_isImporting ? CLS_SolicitudInfo.Estatus.Importada : CLS_SolicitudInfo.Estatus.Descargada);
+                if (string.IsNullOrWhiteSpace(result))
+                {
+                    new CLS_RequestService().UpdateStatusRequestOnServer(info, "Paquete descargado y extraído correctamente.");
+                }
+                UpdateStatus(ref info, !string.IsNullOrWhiteSpace(result) ? CLS_SolicitudInfo.Estatus.ImportacionFallida : m_isImporting ? CLS_SolicitudInfo.Estatus.Importada : CLS_SolicitudInfo.Estatus.Descargada);
 
                 GetRequest();
-                CLS_ResultSATProcess_BAL.sendEmail(string.Empty, info, importa?.GetResumenImport(), false);
+                CLS_ResultSATProcess_BAL.sendEmail(result, info, importa?.GetResumenImport(), !string.IsNullOrWhiteSpace(result));
                 m_WithBackup = false;
             }
         }
