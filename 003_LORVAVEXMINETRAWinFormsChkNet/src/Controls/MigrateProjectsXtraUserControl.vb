@@ -1380,6 +1380,7 @@ Public Class MigrateProjectsXtraUserControl
                 Next
             Catch ex As Exception
                 MessageBox.Show(String.Format(My.Resources.Text_Error_LoadUsers, ex.Message), My.Resources.Text_ConfirmationRequired, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Throw
             End Try
         End If
         Return resultImport

@@ -100,6 +100,29 @@ Namespace App
         End Sub
 
         <Fact>
+        Public Sub MigrationPassesOnAUserRowItCannotReadSoTheProjectIsNotQueued()
+            Dim failure As Exception = Nothing
+            Screens.Run(Sub()
+                            Dim migrate As New LORVAVEX.MINETRA.WinForms.Chk_Net.Controls.MigrateProjectsXtraUserControl
+                            ' Without SQL Server the read pass stops at DbMinetra: the test gives the users' loader the tables it reads,
+                            ' a project's user row without Iniciales.
+                            Dim central As New DataTable, users As New DataTable
+                            central.Columns.Add("Iniciales") : central.Columns.Add("Email")
+                            users.Columns.Add("Iniciales") : users.Columns.Add("Email")
+                            users.Rows.Add(DBNull.Value, "ana@x.mx")
+                            migrate.GetType().GetField("dtTmpUsersSegDbMinetra", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(migrate, central)
+                            Try
+                                migrate.GetType().GetMethod("LoadingImportProject_Users", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(migrate, New Object() {users})
+                            Catch ex As TargetInvocationException
+                                failure = ex.InnerException
+                            End Try
+                        End Sub)
+            ' The project's Catch, which skips queueing it, is reached only if the failure leaves the loader.
+            Assert.IsType(Of InvalidCastException)(failure)
+            Assert.True(Screens.SawText("Ocurrió un error al leer los usuarios"), String.Join(" | ", Screens.Seen))
+        End Sub
+
+        <Fact>
         Public Sub ProductUpdatesReadTheLicencesProjectsFromDbMinetra()
             Dim serial As String = Nothing
             Screens.Run(Sub()
