@@ -1856,7 +1856,7 @@ order by [Monto] desc";
                     myTabEstInfo.Field1 = "Clave";
                     myTabEstInfo.Field2 = "Producto";
                     myTabEstInfo.Code = String.Format(
-                        "#catalogo(d(BAK,P)) lin()", dal_Maestra.GetBookIdbyTableName(headerTableName));
+                        "#catalogo(d({0},P)) lin()", dal_Maestra.GetBookIdbyTableName(headerTableName));
                     myTabEstInfo.Header1 = "Clave";
                     myTabEstInfo.Header2 = "Producto";
                     myTabEstInfo.TableName = headerTableName;
