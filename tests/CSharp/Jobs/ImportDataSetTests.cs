@@ -1,5 +1,5 @@
 // The import job's data set: ImportDataSetFromXMLsBySAT builds it (CLS_SchemaTables) from the CFDI XML files of a group;
-// and the importers' 3.3 branch, chosen by the version GetVersionComprobante answers, reading the master and the payments from the CFDI.
+// and the importers' 3.3 branch, chosen by the version GetVersionComprobante answers, reading the master, the payments and the carta porte complement from the CFDI.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -102,6 +102,52 @@ namespace AuditaNET.Tests.Jobs
             ioXml.GetXMLInfo3_3(new CLS_gMaestraInfo(), LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.Comprobante.LoadFromFile(file), new CLS_BitacoraInfo());
             AppDomain.CurrentDomain.SetData("Pagos", string.Join(";", ioXml.GetPagos().Select(p => string.Join("|", p.FechaPago, p.Monto, p.NumOperacion,
                 string.Join(",", p.Documentos.Select(d => d.IdDocumento + "=" + d.ImpPagado))))));
+        }
+
+        [Fact]
+        public void ReadsTheCartaPorteComplementOfA33Cfdi()
+        {
+            var domain = JobsEnvironment.CreateConfiguredDomain();
+            try
+            {
+                domain.DoCallBack(ReadCartaPorte);
+                Assert.Equal("1.0|7318150100", (string)domain.GetData("CartaPorte"));
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+            }
+        }
+
+        private static void ReadCartaPorte()
+        {
+            GLOBAL.CONFIG = new CLS_Config99();
+            GLOBAL.gUsuario = new LORVAVEX.PROCNASA.Classes.CLS_USUARIO { Login = "prueba" };
+            string file = Path.Combine(Path.GetTempPath(), "CartaPorte10_" + Guid.NewGuid().ToString("N") + ".xml");
+            File.WriteAllText(file,
+                "<?xml version=\"1.0\" encoding=\"utf-8\"?>" +
+                "<cfdi:Comprobante xmlns:cfdi=\"http://www.sat.gob.mx/cfd/3\" xmlns:cartaporte10=\"http://www.sat.gob.mx/CartaPorte\" xmlns:tfd=\"http://www.sat.gob.mx/TimbreFiscalDigital\" Version=\"3.3\" Serie=\"T\" Folio=\"3\" Fecha=\"2024-05-02T09:00:00\" SubTotal=\"0\" Moneda=\"XXX\" Total=\"0\" TipoDeComprobante=\"T\" LugarExpedicion=\"06000\">" +
+                "<cfdi:Emisor Rfc=\"CCC010101CCC\" Nombre=\"PROVEEDOR DOS\" RegimenFiscal=\"601\"/>" +
+                "<cfdi:Receptor Rfc=\"AAA010101AAA\" Nombre=\"PRUEBA\" UsoCFDI=\"P01\"/>" +
+                "<cfdi:Conceptos><cfdi:Concepto ClaveProdServ=\"31161500\" Cantidad=\"1\" ClaveUnidad=\"H87\" Descripcion=\"Tornillos\" ValorUnitario=\"0\" Importe=\"0\"/></cfdi:Conceptos>" +
+                "<cfdi:Complemento>" +
+                "<cartaporte10:CartaPorte Version=\"1.0\" TranspInternac=\"No\">" +
+                "<cartaporte10:Mercancias NumTotalMercancias=\"1\"><cartaporte10:Mercancia BienesTransp=\"31161500\" Descripcion=\"Tornillos\" Cantidad=\"1\" ClaveUnidad=\"H87\" FraccionArancelaria=\"7318150100\"/></cartaporte10:Mercancias>" +
+                "</cartaporte10:CartaPorte>" +
+                "<tfd:TimbreFiscalDigital Version=\"1.1\" UUID=\"6f1c2a34-1b2c-4d5e-8f90-0a1b2c3d4e06\" FechaTimbrado=\"2024-05-02T09:01:00\"/>" +
+                "</cfdi:Complemento></cfdi:Comprobante>");
+            try
+            {
+                var ioXml = new CLS_IoXML_BAL { GralConfig = new CLS_GeneralConfig_Info(), AgrupacionesList = new List<CLS_AgrupacionesInfo>() };
+                ioXml.IsValid(file);
+                ioXml.GetXMLInfo3_3(new CLS_gMaestraInfo(), LORVAVEX.MINETRA.Satelites.Zalrevik.Core.EntityObjects.cfdv3_3.Comprobante.LoadFromFile(file), new CLS_BitacoraInfo());
+                AppDomain.CurrentDomain.SetData("CartaPorte", string.Join(";", ioXml.GetComercioExteriorList().Select(c => c.Version + "|" +
+                    string.Join(",", c.Mercancias.Select(m => m.FraccionArancelaria)))));
+            }
+            finally
+            {
+                File.Delete(file);
+            }
         }
     }
 }

@@ -1043,60 +1043,60 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                 name = atributo.Name.ToLower();
                                 switch (name)
                                 {
-                                    case "cartaporte:certificadoorigen":
+                                    case "certificadoorigen":
                                         ComercioExterior.CertificadoOrigen = Convert.ToInt32(atributo.Value);
                                         break;
-                                    case "cartaporte:clavedepedimento":
+                                    case "clavedepedimento":
                                         ComercioExterior.ClaveDePedimento = atributo.Value;
                                         break;
-                                    case "cartaporte:incoterm":
+                                    case "incoterm":
                                         ComercioExterior.Incoterm = atributo.Value;
                                         break;
-                                    case "cartaporte:motivotraslado":
+                                    case "motivotraslado":
                                         ComercioExterior.MotivoTraslado = atributo.Value;
                                         break;
-                                    case "cartaporte:numcertificadoorigen":
+                                    case "numcertificadoorigen":
                                         ComercioExterior.NumCertificadoOrigen = atributo.Value;
                                         break;
-                                    case "cartaporte:numeroexportadorconfiable":
+                                    case "numeroexportadorconfiable":
                                         ComercioExterior.NumeroExportadorConfiable = atributo.Value;
                                         break;
-                                    case "cartaporte:subdivision":
+                                    case "subdivision":
                                         ComercioExterior.Subdivision = Convert.ToInt32(atributo.Value);
                                         break;
-                                    case "cartaporte:tipocambiousd":
+                                    case "tipocambiousd":
                                         ComercioExterior.TipoCambioUSD = Convert.ToDecimal(atributo.Value);
                                         break;
-                                    case "cartaporte:tipooperacion":
+                                    case "tipooperacion":
                                         ComercioExterior.TipoOperacion = atributo.Value;
                                         break;
-                                    case "cartaporte:totalusd":
+                                    case "totalusd":
                                         ComercioExterior.TotalUSD = Convert.ToDecimal(atributo.Value);
                                         break;
-                                    case "cartaporte:version":
+                                    case "version":
                                         ComercioExterior.Version = atributo.Value;
                                         break;
-                                    case "cartaporte:observaciones":
+                                    case "observaciones":
                                         ComercioExterior.Observaciones = atributo.Value;
                                         break;
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Emisor"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte10:Emisor"))
                             {
                                 var emisor = new CLS_EmisorSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
                                 {
                                     name = datos.Name.ToLower();
 
-                                    if (name == "cfdi:curp")
+                                    if (name == "curp")
                                     {
                                         emisor.Curp = datos.Value;
                                     }
                                 }
                                 foreach (XmlNode domicilio2 in domicilio.ChildNodes)
                                 {
-                                    if (domicilio2.Name == "cartaporte:domicilio")
+                                    if (domicilio2.Name == "cartaporte10:Domicilio")
                                     {
                                         foreach (XmlAttribute datoDom in domicilio2.Attributes)
                                         {
@@ -1104,34 +1104,34 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                             name = datoDom.Name.ToLower();
                                             switch (name)
                                             {
-                                                case "cartaporte:calle":
+                                                case "calle":
                                                     emisor.Domicilio.Calle = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numeroexterior":
+                                                case "numeroexterior":
                                                     emisor.Domicilio.NumeroExterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numerointerior":
+                                                case "numerointerior":
                                                     emisor.Domicilio.NumeroInterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:colonia":
+                                                case "colonia":
                                                     emisor.Domicilio.Colonia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:localidad":
+                                                case "localidad":
                                                     emisor.Domicilio.Localidad = datoDom.Value;
                                                     break;
-                                                case "cartaporte:referencia":
+                                                case "referencia":
                                                     emisor.Domicilio.Referencia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:municipio":
+                                                case "municipio":
                                                     emisor.Domicilio.Municipio = datoDom.Value;
                                                     break;
-                                                case "cartaporte:estado":
+                                                case "estado":
                                                     emisor.Domicilio.Estado = datoDom.Value;
                                                     break;
-                                                case "cartaporte:pais":
+                                                case "pais":
                                                     emisor.Domicilio.Pais = datoDom.Value;
                                                     break;
-                                                case "cartaporte:codigopostal":
+                                                case "codigopostal":
                                                     emisor.Domicilio.CodigoPostal = datoDom.Value;
                                                     break;
                                             }
@@ -1144,43 +1144,43 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Propietario"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte10:Propietario"))
                             {
                                 var propietario = new CLS_PropietarioSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
                                 {
                                     name = datos.Name.ToLower();
 
-                                    if (name == "cartaporte:numregidtrib")
+                                    if (name == "numregidtrib")
                                     {
                                         propietario.NumRegIdTrib = datos.Value;
                                     }
-                                    else if (name == "cartaporte:residenciafiscal")
+                                    else if (name == "residenciafiscal")
                                     {
                                         propietario.ResidenciaFiscal = datos.Value;
                                     }
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Receptor"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte10:Receptor"))
                             {
                                 var receptor = new CLS_ReceptorSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
                                 {
                                     name = datos.Name.ToLower();
 
-                                    if (name == "cfdi:curp")
+                                    if (name == "curp")
                                     {
                                         receptor.Curp = datos.Value;
                                     }
-                                    else if (name == "cartaporte:numregidtrib")
+                                    else if (name == "numregidtrib")
                                     {
                                         receptor.NumRegIdTrib = datos.Value;
                                     }
                                 }
                                 foreach (XmlNode domicilio2 in domicilio.ChildNodes)
                                 {
-                                    if (domicilio2.Name == "cartaporte:domicilio")
+                                    if (domicilio2.Name == "cartaporte10:Domicilio")
                                     {
                                         foreach (XmlAttribute datoDom in domicilio2.Attributes)
                                         {
@@ -1188,34 +1188,34 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                             name = datoDom.Name.ToLower();
                                             switch (name)
                                             {
-                                                case "cartaporte:calle":
+                                                case "calle":
                                                     receptor.Domicilio.Calle = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numeroexterior":
+                                                case "numeroexterior":
                                                     receptor.Domicilio.NumeroExterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numerointerior":
+                                                case "numerointerior":
                                                     receptor.Domicilio.NumeroInterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:colonia":
+                                                case "colonia":
                                                     receptor.Domicilio.Colonia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:localidad":
+                                                case "localidad":
                                                     receptor.Domicilio.Localidad = datoDom.Value;
                                                     break;
-                                                case "cartaporte:referencia":
+                                                case "referencia":
                                                     receptor.Domicilio.Referencia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:municipio":
+                                                case "municipio":
                                                     receptor.Domicilio.Municipio = datoDom.Value;
                                                     break;
-                                                case "cartaporte:estado":
+                                                case "estado":
                                                     receptor.Domicilio.Estado = datoDom.Value;
                                                     break;
-                                                case "cartaporte:pais":
+                                                case "pais":
                                                     receptor.Domicilio.Pais = datoDom.Value;
                                                     break;
-                                                case "cartaporte:codigopostal":
+                                                case "codigopostal":
                                                     receptor.Domicilio.CodigoPostal = datoDom.Value;
                                                     break;
                                             }
@@ -1228,32 +1228,32 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Destinatario"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte10:Destinatario"))
                             {
                                 var destinatario = new CLS_DestinatarioSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
                                 {
                                     name = datos.Name.ToLower();
-                                    if (name == "cfdi:curp")
+                                    if (name == "curp")
                                     {
                                         destinatario.Curp = datos.Value;
                                     }
-                                    else if (name == "cartaporte:numregidtrib")
+                                    else if (name == "numregidtrib")
                                     {
                                         destinatario.NumRegIdTrib = datos.Value;
                                     }
-                                    else if (name == "cartaporte:rfc")
+                                    else if (name == "rfc")
                                     {
                                         destinatario.Rfc = datos.Value;
                                     }
-                                    else if (name == "cartaporte:nombre")
+                                    else if (name == "nombre")
                                     {
                                         destinatario.Nombre = datos.Value;
                                     }
                                 }
                                 foreach (XmlNode domicilio2 in domicilio.ChildNodes)
                                 {
-                                    if (domicilio2.Name == "cartaporte:domicilio")
+                                    if (domicilio2.Name == "cartaporte10:Domicilio")
                                     {
                                         foreach (XmlAttribute datoDom in domicilio2.Attributes)
                                         {
@@ -1261,34 +1261,34 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                             name = datoDom.Name.ToLower();
                                             switch (name)
                                             {
-                                                case "cartaporte:calle":
+                                                case "calle":
                                                     destinatario.Domicilio.Calle = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numeroexterior":
+                                                case "numeroexterior":
                                                     destinatario.Domicilio.NumeroExterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:numerointerior":
+                                                case "numerointerior":
                                                     destinatario.Domicilio.NumeroInterior = datoDom.Value;
                                                     break;
-                                                case "cartaporte:colonia":
+                                                case "colonia":
                                                     destinatario.Domicilio.Colonia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:localidad":
+                                                case "localidad":
                                                     destinatario.Domicilio.Localidad = datoDom.Value;
                                                     break;
-                                                case "cartaporte:referencia":
+                                                case "referencia":
                                                     destinatario.Domicilio.Referencia = datoDom.Value;
                                                     break;
-                                                case "cartaporte:municipio":
+                                                case "municipio":
                                                     destinatario.Domicilio.Municipio = datoDom.Value;
                                                     break;
-                                                case "cartaporte:estado":
+                                                case "estado":
                                                     destinatario.Domicilio.Estado = datoDom.Value;
                                                     break;
-                                                case "cartaporte:pais":
+                                                case "pais":
                                                     destinatario.Domicilio.Pais = datoDom.Value;
                                                     break;
-                                                case "cartaporte:codigopostal":
+                                                case "codigopostal":
                                                     destinatario.Domicilio.CodigoPostal = datoDom.Value;
                                                     break;
                                             }
@@ -1301,58 +1301,58 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.BusinessLayer
                                 }
                             }
 
-                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte:Mercancia"))
+                            foreach (XmlNode domicilio in element.GetElementsByTagName("cartaporte10:Mercancia"))
                             {
                                 var mercancia = new CLS_MercanciaSATInfo();
                                 foreach (XmlAttribute datos in domicilio.Attributes)
                                 {
                                     name = datos.Name.ToLower();
-                                    if (name == "cartaporte:noidentificacion")
+                                    if (name == "noidentificacion")
                                     {
                                         mercancia.NoIdentificacion = datos.Value;
                                     }
-                                    else if (name == "cartaporte:fraccionarancelaria")
+                                    else if (name == "fraccionarancelaria")
                                     {
                                         mercancia.FraccionArancelaria = datos.Value;
                                     }
-                                    else if (name == "cartaporte:cantidadaduana")
+                                    else if (name == "cantidadaduana")
                                     {
                                         mercancia.CantidadAduana = Convert.ToDecimal(datos.Value);
                                     }
-                                    else if (name == "cartaporte:unidadaduana")
+                                    else if (name == "unidadaduana")
                                     {
                                         mercancia.UnidadAduana = datos.Value;
                                     }
-                                    else if (name == "cartaporte:valorunitarioaduana")
+                                    else if (name == "valorunitarioaduana")
                                     {
                                         mercancia.ValorUnitarioAduana = Convert.ToDecimal(datos.Value);
                                     }
-                                    else if (name == "cartaporte:valordolares")
+                                    else if (name == "valordolares")
                                     {
                                         mercancia.ValorDolares = Convert.ToDecimal(datos.Value);
                                     }
                                 }
                                 foreach (XmlNode domicilio2 in domicilio.ChildNodes)
                                 {
-                                    if (domicilio2.Name == "cartaporte:descripcionespecifica")
+                                    if (domicilio2.Name == "cartaporte10:DescripcionesEspecificas")
                                     {
                                         var desc = new CLS_DescipcionEspecificaSATInfo();
                                         foreach (XmlAttribute aux in domicilio2.Attributes)
                                         {
                                             name = aux.Name.ToLower();
-                                            if (name == "cartaporte:marca")
+                                            if (name == "marca")
                                             {
                                                 desc.Marca = aux.Value;
                                             }
-                                            else if (name == "cartaporte:modelo")
+                                            else if (name == "modelo")
                                             {
                                                 desc.Modelo = aux.Value;
                                             }
-                                            else if (name == "cartaporte:submodelo")
+                                            else if (name == "submodelo")
                                             {
                                                 desc.SubModelo = aux.Value;
                                             }
-                                            else if (name == "cartaporte:numeroserie")
+                                            else if (name == "numeroserie")
                                             {
                                                 desc.NumeroSerie = aux.Value;
                                             }
