@@ -2,6 +2,7 @@
 // whose steps reach the callback; with no SQL Server here the stored procedure's call is where it stops. A payment is
 // stored in the book PagosERP that the install creates, under the columns the DAL writes, reads and queries. The
 // reconciled rows are grouped by payment with the key, id and payment UUID by which the save step relates their invoices.
+// An imported row that cannot be converted stops the import with its error instead of being left out.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -52,6 +53,28 @@ namespace AuditaNET.Tests.Jobs
                 .Where(p => p.Name.StartsWith("CLS_PagosERP_")).Select(p => (string)p.GetValue(null, null)));
             Assert.Contains("FROM " + CLS_PagosERP_DAL.BookName + " P", queries);
             Assert.All(Regex.Matches(queries, @"\b[PE]\.(\w+)").Cast<Match>(), column => Assert.True(table.Columns.Contains(column.Groups[1].Value), column.Value));
+        }
+
+        [Fact]
+        public void AnImportedRowWhoseErrorFlagIsNoBooleanStopsTheImportInsteadOfBeingDropped()
+        {
+            var book = JobsEnvironment.HeaderTable(JobsEnvironment.InstalledBook(CLS_PagosERP_DAL.BookName));
+            var origen = book.Clone();
+            origen.Columns.Remove("has_error");
+            origen.Columns.Add("has_error", typeof(int));
+            var fila = origen.Rows.Add();
+            fila["NoDocumentoPago"] = "PAGO-1";
+            fila["MontoPago"] = "1160.5";
+            fila["has_error"] = 1;
+            var dal = new CLS_PagosERP_DAL();
+            typeof(CLS_PagosERP_DAL).GetField("_entity", BindingFlags.NonPublic | BindingFlags.Instance)
+                .SetValue(dal, new LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo { Id = 7 });
+
+            var error = Assert.Throws<TargetInvocationException>(() => typeof(CLS_PagosERP_DAL).GetMethod("InsertarBookPagoERP", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(dal, new object[] { book, fila, 0 })).InnerException;
+
+            Assert.StartsWith("Error al insertar el pago del ERP: ", error.Message);
+            Assert.Empty(book.Rows);
         }
 
         [Fact]

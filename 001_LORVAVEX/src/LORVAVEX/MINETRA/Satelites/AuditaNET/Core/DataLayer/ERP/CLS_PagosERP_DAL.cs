@@ -1932,8 +1932,9 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                 dtPagosERP.Rows.Add(drNewRow);
             }
 
-            catch (Exception)
+            catch (Exception ex)
             {
+                throw new Exception(string.Format(Resources.CLS_PagosERP_Error, ex.Message));
             }
         }
 
