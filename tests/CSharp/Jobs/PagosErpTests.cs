@@ -3,6 +3,7 @@
 // stored in the book PagosERP that the install creates, under the columns the DAL writes, reads and queries. The
 // reconciled rows are grouped by payment with the key, id and payment UUID by which the save step relates their invoices.
 // An imported row that cannot be converted stops the import with its error instead of being left out.
+// The payments report shows each SAT payment once, related to the ERP invoices of its document.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -75,6 +76,29 @@ namespace AuditaNET.Tests.Jobs
 
             Assert.StartsWith("Error al insertar el pago del ERP: ", error.Message);
             Assert.Empty(book.Rows);
+        }
+
+        [Fact]
+        public void TheReportRelatesEachSatPaymentToTheErpInvoicesOfItsDocument()
+        {
+            var resultado = new DataSet();
+            var filas = resultado.Tables.Add("Table");
+            foreach (var columna in new[] { "NoDocumentoPago", "UUIDPago", "SerieFactura", "FolioFactura", "UUIDFactura", "Resultado", "Comentarios" })
+                filas.Columns.Add(columna);
+            filas.Columns.Add("ImporteFactura", typeof(decimal));
+            filas.Columns.Add("Importe_Pagado_ERP", typeof(decimal));
+            filas.Rows.Add("PAGO-1", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02", "A", "10", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E01", "Pago Completo", null, 580.25m, 580.25m);
+            filas.Rows.Add("PAGO-1", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02", "A", "11", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E03", "Pago Completo", null, 580.25m, null);
+            filas.Rows.Add("PAGO-2", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E05", "B", "20", "6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E04", "No Pagado", null, 100m, null);
+
+            var reporte = (DataSet)typeof(CLS_PagosERP_DAL).GetMethod("AgregarSubTablas", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(new CLS_PagosERP_DAL(), new object[] { filas });
+
+            Assert.Equal(new[] { "Principal", "SAT", "ERP" }, reporte.Tables.Cast<DataTable>().Select(t => t.TableName));
+            Assert.Equal(2, reporte.Tables["SAT"].Rows.Count);
+            var pago = reporte.Tables["SAT"].Rows[0];
+            Assert.Equal("6F1C2A34-1B2C-4D5E-8F90-0A1B2C3D4E02", pago["UUIDPago"]);
+            Assert.Equal(new[] { "10", "11" }, pago.GetChildRows("ERP").Select(f => (string)f["FolioFactura"]));
         }
 
         [Fact]

@@ -1046,7 +1046,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                         }
                     }
                 }
-                ds.Tables.Add(dow(dt));
+                ds.Tables.Add(dt.DefaultView.ToTable(Resources.SubSQL, true, dt.Columns.Cast<DataColumn>().Select(c => c.ColumnName).ToArray()));
                 ds.Tables.Add(dtErp);
                 ds.Tables[1].TableName = Resources.SubSQL;
                 ds.Tables[2].TableName = Resources.SubErp;
