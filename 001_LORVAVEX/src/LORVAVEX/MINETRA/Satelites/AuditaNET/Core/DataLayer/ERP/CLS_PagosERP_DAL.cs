@@ -846,7 +846,7 @@ namespace LORVAVEX.MINETRA.Satelites.AuditaNET.Core.DataLayer.ERP
                                     var PagadoSAT = tasaCambioPagoSAT > 0.00M ? tasaCambioPagoSAT * ImportePagadoSAT : ImportePagadoSAT;
                                     var PagadoERP = tasaCambioPagoERP > 0.00M ? tasaCambioPagoERP * ImportePagadoERP : ImportePagadoERP;
 
-                                    dr["DF_IMPORTE"] = Math.Abs(PagadoSAT - PagadoERP);
+                                    dr["DF_PAGADO"] = Math.Abs(PagadoSAT - PagadoERP);
 
                                     if (PagadoSAT != PagadoERP && decDiferenciaPermitida < Math.Abs(PagadoSAT - PagadoERP))
                                     {
